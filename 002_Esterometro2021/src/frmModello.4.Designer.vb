@@ -1,0 +1,4 @@
+Partial Class frmModello
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,3 @@
+Public Class frmDownloadFile
+
+End Class
