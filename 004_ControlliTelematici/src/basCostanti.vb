@@ -49,7 +49,10 @@ Module basCostanti
             If System.IO.File.Exists(NF) = True Then
                 ApriLink(NF, NomeFileWRI)
             Else
-                ApriLink(NomeFileWRI)
+                Dim frmEsito As New frmRicevuta
+                frmEsito.lblFile.Text = NomeFileWRI
+                frmEsito.txtEsito.Text = System.IO.File.ReadAllText(NomeFileWRI)
+                frmEsito.Show()
             End If
         Catch ex As Exception
             Try

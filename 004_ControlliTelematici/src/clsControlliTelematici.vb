@@ -25,7 +25,7 @@ Public Class clsControlliTelematici
             csv.HasColumnNames = False
             csv.Delimiter = ";"
             Dim success As Boolean
-            success = csv.LoadFile("C:\WelvaNor\Java\TabellaAssociazioniControlli.csv")
+            success = csv.LoadFile(My.Settings.PathJava & "\TabellaAssociazioniControlli.csv")
             If (success <> True) Then
                 MsgBox(csv.LastErrorText)
                 Return False
@@ -44,32 +44,32 @@ Public Class clsControlliTelematici
                 End If
             Next Conta
             FaseDelControllo = "2"
-            If System.IO.Directory.Exists("C:\WelvaNor\Java") = False Then
-                System.IO.Directory.CreateDirectory("C:\WelvaNor\Java")
+            If System.IO.Directory.Exists(My.Settings.PathJava) = False Then
+                System.IO.Directory.CreateDirectory(My.Settings.PathJava)
             End If
-            If System.IO.Directory.Exists("C:\WelvaNor\Java\Controlli") = False Then
-                System.IO.Directory.CreateDirectory("C:\WelvaNor\Java\Controlli")
+            If System.IO.Directory.Exists(My.Settings.PathJava & "\Controlli") = False Then
+                System.IO.Directory.CreateDirectory(My.Settings.PathJava & "\Controlli")
             End If
-            If System.IO.Directory.Exists("C:\WelvaNor\Java\Controlli\" & codiceFornitura) = False Then
-                System.IO.Directory.CreateDirectory("C:\WelvaNor\Java\Controlli\" & codiceFornitura)
+            If System.IO.Directory.Exists(My.Settings.PathJava & "\Controlli\" & codiceFornitura) = False Then
+                System.IO.Directory.CreateDirectory(My.Settings.PathJava & "\Controlli\" & codiceFornitura)
             End If
             If Len(NomeFileControlli) = 0 Then
                 MsgBox("Nessuno controllo trovato sul sito dell'agenzia delle entrate", vbInformation, "Controllo:")
                 ControllaFile = False
                 Exit Function
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) = False Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) = False Then
                 Call AggiornaControlli(codiceFornitura)
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") = False Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") = False Then
                 Call AggiornaControlli(codiceFornitura)
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) = False Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) = False Then
                 MsgBox("Nessuno controllo trovato sul sito dell'agenzia delle entrate", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Controllo:")
                 ControllaFile = False
                 Exit Function
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") = False Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") = False Then
                 MsgBox("Nessuno controllo trovato sul sito dell'agenzia delle entrate", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Controllo:")
                 ControllaFile = False
                 Exit Function
@@ -102,15 +102,15 @@ Public Class clsControlliTelematici
                 Catch ex As Exception
                 End Try
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli\Controllo.bat") Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli\Controllo.bat") Then
                 Try
-                    Kill("C:\WelvaNor\Java\Controlli\Controllo.bat")
+                    Kill(My.Settings.PathJava & "\Controlli\Controllo.bat")
                 Catch ex As Exception
                 End Try
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli\Visualizza.bat") Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli\Visualizza.bat") Then
                 Try
-                    Kill("C:\WelvaNor\Java\Controlli\Visualizza.bat")
+                    Kill(My.Settings.PathJava & "\Controlli\Visualizza.bat")
                 Catch ex As Exception
                 End Try
             End If
@@ -122,20 +122,20 @@ Public Class clsControlliTelematici
 
             Dim NomeF As String
             Dim NomeFMemo As System.IO.StreamWriter
-            NomeF = "C:\WelvaNor\Java\Controlli\Controllo.bat"
+            NomeF = My.Settings.PathJava & "\Controlli\Controllo.bat"
             NomeFMemo = IO.File.CreateText(NomeF)
             NomeFMemo.WriteLine("@ECHO OFF")
-            NomeFMemo.WriteLine("set _JAVA_PATH=C:\WelvaNor\Java\jre7\bin")
-            NomeFMemo.WriteLine("set _CLASSPATH=C:\WelvaNor\Java\Controlli\" & codiceFornitura & "\SuppTelem.jar;C:\WelvaNor\Java\Controlli\" & codiceFornitura & "\" & NomeFileControlli & "")
+            NomeFMemo.WriteLine("set _JAVA_PATH=" & My.Settings.PathJava & "\jre7\bin")
+            NomeFMemo.WriteLine("set _CLASSPATH=" & My.Settings.PathJava & "\Controlli\" & codiceFornitura & "\SuppTelem.jar;" & My.Settings.PathJava & "\Controlli\" & codiceFornitura & "\" & NomeFileControlli & "")
             NomeFMemo.WriteLine(stringa)
             NomeFMemo.Flush()
             NomeFMemo.Close()
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli\Controllo.bat") Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli\Controllo.bat") Then
 
                 Dim myProcess As Process
                 Dim myProcessId As Integer
 
-                myProcess = System.Diagnostics.Process.Start("C:\WelvaNor\Java\Controlli\Controllo.bat")
+                myProcess = System.Diagnostics.Process.Start(My.Settings.Interprete, My.Settings.ArgomentiInterprete & " """ & My.Settings.PathJava & "\Controlli\Controllo.bat""")
                 myProcessId = myProcess.Id
 
                 ' tell it to wait for exit!!!
@@ -159,20 +159,20 @@ Public Class clsControlliTelematici
 
             Dim NomeF1 As String
             Dim NomeFMemo1 As System.IO.StreamWriter
-            NomeF1 = "C:\WelvaNor\Java\Controlli\Visualizza.bat"
+            NomeF1 = My.Settings.PathJava & "\Controlli\Visualizza.bat"
             NomeFMemo1 = IO.File.CreateText(NomeF1)
             NomeFMemo1.WriteLine("@ECHO OFF")
-            NomeFMemo1.WriteLine("set _JAVA_PATH=C:\WelvaNor\Java\jre7\bin")
-            NomeFMemo1.WriteLine("set _CLASSPATH=C:\WelvaNor\Java\Controlli\" & codiceFornitura & "\SuppTelem.jar;C:\WelvaNor\Java\Controlli\" & codiceFornitura & "\" & NomeFileControlli & "")
+            NomeFMemo1.WriteLine("set _JAVA_PATH=" & My.Settings.PathJava & "\jre7\bin")
+            NomeFMemo1.WriteLine("set _CLASSPATH=" & My.Settings.PathJava & "\Controlli\" & codiceFornitura & "\SuppTelem.jar;" & My.Settings.PathJava & "\Controlli\" & codiceFornitura & "\" & NomeFileControlli & "")
             NomeFMemo1.WriteLine(stringa1)
             NomeFMemo1.Flush()
             NomeFMemo1.Close()
 
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli\Visualizza.bat") Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli\Visualizza.bat") Then
                 Dim myProcess As Process
                 Dim myProcessId As Integer
 
-                myProcess = System.Diagnostics.Process.Start("C:\WelvaNor\Java\Controlli\Visualizza.bat")
+                myProcess = System.Diagnostics.Process.Start(My.Settings.Interprete, My.Settings.ArgomentiInterprete & " """ & My.Settings.PathJava & "\Controlli\Visualizza.bat""")
                 myProcessId = myProcess.Id
 
                 ' tell it to wait for exit!!!
@@ -204,32 +204,33 @@ Public Class clsControlliTelematici
 
     Sub AggiornaControlli(ByVal codiceFornitura As String)
         Try
-            If System.IO.File.Exists("C:\WelvaNor\Java\TabellaAssociazioniControlli.json") Then
-                Kill("C:\WelvaNor\Java\TabellaAssociazioniControlli.json")
+            If System.IO.File.Exists(My.Settings.PathJava & "\TabellaAssociazioniControlli.json") Then
+                Kill(My.Settings.PathJava & "\TabellaAssociazioniControlli.json")
             End If
 
-            Dim request As WebRequest = WebRequest.Create("http://jws.agenziaentrate.it/telematicoControlliAssoSoftware/Documentazione/TabellaAssociazioniControlli.json")
+            Dim request As WebRequest = WebRequest.Create(My.Settings.SitoControlli & "/Documentazione/TabellaAssociazioniControlli.json")
             Using resposta = request.GetResponse()
                 Using dataStream As New StreamReader(resposta.GetResponseStream())
                     Dim responseFromServer As String
                     responseFromServer = dataStream.ReadToEnd()
                     Dim NomeFileCSV As String
-                    NomeFileCSV = "C:\WelvaNor\Java\TabellaAssociazioniControlli.json"
+                    NomeFileCSV = My.Settings.PathJava & "\TabellaAssociazioniControlli.json"
                     System.IO.File.WriteAllText(NomeFileCSV, responseFromServer)
                 End Using
             End Using
 
-            If System.IO.File.Exists("C:\WelvaNor\Java\TabellaAssociazioniControlli.json") = False Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\TabellaAssociazioniControlli.json") = False Then
                 MsgBox("Impossibile scaricare il file TabellaAssociazioniControlli.json, verificare la connessione ad internet", vbInformation, "Controllo:")
                 Exit Sub
             End If
 
             Dim myString As String
-            myString = System.IO.File.ReadAllText("C:\WelvaNor\Java\TabellaAssociazioniControlli.json")
+            myString = System.IO.File.ReadAllText(My.Settings.PathJava & "\TabellaAssociazioniControlli.json")
             myString = Replace(myString, "}", "")
             myString = Replace(myString, "{", "")
             myString = Replace(myString, """:""", ";")
             myString = Replace(myString, """", "")
+            myString = Replace(myString, ",codiceFornitura;", vbCrLf)
             myString = Replace(myString, "codiceFornitura;", "")
             myString = Replace(myString, ",descrizione", "")
             myString = Replace(myString, ",link:", ";")
@@ -239,7 +240,7 @@ Public Class clsControlliTelematici
             myString = Replace(myString, ",mainDiagnostico", "")
 
             Dim FileMemo As IO.StreamWriter
-            FileMemo = IO.File.CreateText("C:\WelvaNor\Java\TabellaAssociazioniControlli.csv")
+            FileMemo = IO.File.CreateText(My.Settings.PathJava & "\TabellaAssociazioniControlli.csv")
             FileMemo.WriteLine(myString)
             FileMemo.Flush()
             FileMemo.Close()
@@ -252,7 +253,7 @@ Public Class clsControlliTelematici
             LinkControlli = ""
             NomeFileControlli = ""
             Dim success As Boolean
-            success = csv.LoadFile("C:\WelvaNor\Java\TabellaAssociazioniControlli.csv")
+            success = csv.LoadFile(My.Settings.PathJava & "\TabellaAssociazioniControlli.csv")
             If (success <> True) Then
                 MsgBox(csv.LastErrorText)
                 Exit Sub
@@ -268,52 +269,52 @@ Public Class clsControlliTelematici
                 End If
             Next Conta
 
-            If System.IO.Directory.Exists("C:\WelvaNor\Java") = False Then
-                System.IO.Directory.CreateDirectory("C:\WelvaNor\Java")
+            If System.IO.Directory.Exists(My.Settings.PathJava) = False Then
+                System.IO.Directory.CreateDirectory(My.Settings.PathJava)
             End If
-            If System.IO.Directory.Exists("C:\WelvaNor\Java\Controlli") = False Then
-                System.IO.Directory.CreateDirectory("C:\WelvaNor\Java\Controlli")
+            If System.IO.Directory.Exists(My.Settings.PathJava & "\Controlli") = False Then
+                System.IO.Directory.CreateDirectory(My.Settings.PathJava & "\Controlli")
             End If
-            If System.IO.Directory.Exists("C:\WelvaNor\Java\Controlli\" & codiceFornitura) = False Then
-                System.IO.Directory.CreateDirectory("C:\WelvaNor\Java\Controlli\" & codiceFornitura)
+            If System.IO.Directory.Exists(My.Settings.PathJava & "\Controlli\" & codiceFornitura) = False Then
+                System.IO.Directory.CreateDirectory(My.Settings.PathJava & "\Controlli\" & codiceFornitura)
             End If
             If Len(LinkControlli) = 0 Then
                 MsgBox("Nessuno controllo trovato sul sito dell'agenzia delle entrate", vbInformation, "Controllo:")
                 Exit Sub
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) <> False Then
-                Kill("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli)
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) <> False Then
+                Kill(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli)
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") <> False Then
-                Kill("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar")
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") <> False Then
+                Kill(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar")
             End If
 
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) = False Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) = False Then
                 Dim frmdowload As New frmDownloadFile
                 frmdowload.Show()
                 frmdowload.TopMost = True
                 frmdowload.Refresh()
                 frmdowload.Label1.Refresh()
-                My.Computer.Network.DownloadFile(LinkControlli, "C:\WelvaNor\Java\Controlli\" & codiceFornitura & "\" & NomeFileControlli)
+                My.Computer.Network.DownloadFile(LinkControlli, My.Settings.PathJava & "\Controlli\" & codiceFornitura & "\" & NomeFileControlli)
                 frmdowload.Close()
                 frmdowload.Dispose()
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") = False Then
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") = False Then
                 Dim frmdowload As New frmDownloadFile
                 frmdowload.Show()
                 frmdowload.TopMost = True
                 frmdowload.Refresh()
                 frmdowload.Label1.Refresh()
-                My.Computer.Network.DownloadFile("http://jws.agenziaentrate.it/telematicoControlliAssoSoftware/SupportoTelematico/SuppTelem.jar", "C:\WelvaNor\Java\Controlli\" & codiceFornitura & "\SuppTelem.jar")
+                My.Computer.Network.DownloadFile(My.Settings.SitoControlli & "/SupportoTelematico/SuppTelem.jar", My.Settings.PathJava & "\Controlli\" & codiceFornitura & "\SuppTelem.jar")
                 frmdowload.Close()
                 frmdowload.Dispose()
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) = False Then
-                MsgBox("Impossibile scaricare il file C:\WelvaNor\Java\Controlli\" & codiceFornitura & "\" & NomeFileControlli & "", vbInformation, "Controllo:")
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\" & NomeFileControlli) = False Then
+                MsgBox("Impossibile scaricare il file " & My.Settings.PathJava & "\Controlli\" & codiceFornitura & "\" & NomeFileControlli & "", vbInformation, "Controllo:")
                 Exit Sub
             End If
-            If System.IO.File.Exists("C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") = False Then
-                MsgBox("Impossibile scaricare il file C:\WelvaNor\Java\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar", vbInformation, "Controllo:")
+            If System.IO.File.Exists(My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar") = False Then
+                MsgBox("Impossibile scaricare il file " & My.Settings.PathJava & "\Controlli" & "\" & codiceFornitura & "\SuppTelem.jar", vbInformation, "Controllo:")
                 Exit Sub
             End If
             MsgBox("Aggiornamento terminato", vbInformation, "Controllo:")

@@ -43,5 +43,57 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://jws.agenziaentrate.it/telematicoControlliAssoSoftware")>  _
+        Public ReadOnly Property SitoControlli() As String
+            Get
+                Return CType(Me("SitoControlli"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("C:\WelvaNor\Java")>  _
+        Public ReadOnly Property PathJava() As String
+            Get
+                Return CType(Me("PathJava"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("cmd.exe")>  _
+        Public ReadOnly Property Interprete() As String
+            Get
+                Return CType(Me("Interprete"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("/c")>  _
+        Public ReadOnly Property ArgomentiInterprete() As String
+            Get
+                Return CType(Me("ArgomentiInterprete"),String)
+            End Get
+        End Property
     End Class
+End Namespace
+
+Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.ControlliTelematici.My.MySettings
+            Get
+                Return Global.ControlliTelematici.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace

@@ -1,0 +1,114 @@
+Imports System.IO
+Imports System.Net
+Imports System.Reflection
+Imports System.Threading
+Imports ControlliTelematici
+Imports Xunit
+
+' Starts the agency's site stand-in on a free port, points the library's settings at it and at the
+' control-software stand-in, and runs the update once (its closing MsgBox is answered and kept).
+Public Class Ambiente
+    Implements IDisposable
+    Public ReadOnly Cartella As String = Path.Combine(Path.GetTempPath(), "ct" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Sito As Process
+    Public ReadOnly MessaggiAggiornamento As List(Of String)
+
+    Public Sub New()
+        Dim Bin = AppDomain.CurrentDomain.BaseDirectory
+        Directory.CreateDirectory(Path.Combine(Cartella, "Java"))
+        Directory.CreateDirectory(Path.Combine(Cartella, "Ricevute"))
+        Dim Libero As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        Libero.Start()
+        Dim Porta = CType(Libero.LocalEndpoint, IPEndPoint).Port
+        Libero.Stop()
+        Sito = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Bin, "SitoAgenzia.exe") & """ " & Porta) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim Indirizzo = Sito.StandardOutput.ReadLine()
+        Dim Impostazioni = CType(GetType(clsControlliTelematici).Assembly.GetType("ControlliTelematici.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
+        Impostazioni("SitoControlli") = Indirizzo
+        Impostazioni("PathJava") = Path.Combine(Cartella, "Java")
+        Impostazioni("Interprete") = "mono"
+        Impostazioni("ArgomentiInterprete") = """" & Path.Combine(Bin, "ControlliAgenzia.exe") & """"
+        MessaggiAggiornamento = Esegui(Sub() Call New clsControlliTelematici().AggiornaControlli("DAT20"), Nothing)
+    End Sub
+
+    ' Runs the library's call on its own thread, answering each MsgBox (its text is returned);
+    ' the result forms (frmRicevuta) it leaves open are handed back.
+    Public Shared Function Esegui(ByVal Azione As Action, ByVal Ricevute As List(Of Form)) As List(Of String)
+        Dim Messaggi As New List(Of String), Chiusi As New HashSet(Of Form)
+        Dim Lavoro As New Thread(Sub() Azione())
+        Lavoro.SetApartmentState(ApartmentState.STA)
+        Lavoro.Start()
+        Dim Limite = Now.AddSeconds(90)
+        Do Until Lavoro.Join(200)
+            Assert.True(Now < Limite, "nessuna risposta: " & String.Join(" | ", Messaggi))
+            For Each F In Aperti().Where(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso Chiusi.Add(x))
+                Messaggi.Add(CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
+                F.BeginInvoke(New MethodInvoker(AddressOf F.Close))
+            Next
+        Loop
+        If Ricevute IsNot Nothing Then Ricevute.AddRange(Aperti().OfType(Of frmRicevuta))
+        Return Messaggi
+    End Function
+
+    Private Shared Function Aperti() As List(Of Form)
+        Try
+            Return Application.OpenForms.OfType(Of Form).ToList()
+        Catch ex As InvalidOperationException
+            Return New List(Of Form)
+        End Try
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Sito.Kill()
+        Directory.Delete(Cartella, True)
+    End Sub
+End Class
+
+Public Class ControlliTelematiciTests
+    Implements IClassFixture(Of Ambiente)
+    Private ReadOnly A As Ambiente
+
+    Public Sub New(ByVal Ambiente As Ambiente)
+        A = Ambiente
+    End Sub
+
+    <Fact>
+    Public Sub AggiornaControlli_ScaricaTabellaEModuli()
+        Assert.Equal({"Aggiornamento terminato"}, A.MessaggiAggiornamento)
+        Dim Tabella = File.ReadAllLines(Path.Combine(A.Cartella, "Java", "TabellaAssociazioniControlli.csv")).Where(Function(r) r <> "").ToList()
+        Assert.Equal(2, Tabella.Count)
+        Assert.StartsWith("DAT20;", Tabella(1))
+        Assert.EndsWith(";it.controlli.dat20.Controllo;it.controlli.dat20.Diagnostico", Tabella(1))
+        Assert.True(File.Exists(Path.Combine(A.Cartella, "Java", "Controlli", "DAT20", "ControlliDAT20.jar")))
+        Assert.True(File.Exists(Path.Combine(A.Cartella, "Java", "Controlli", "DAT20", "SuppTelem.jar")))
+    End Sub
+
+    Private Function Controlla(ByVal Nome As String, ByVal Xml As String, ByRef Esito As String) As Boolean
+        Dim FileIn = Path.Combine(A.Cartella, Nome & ".xml"), Ricevute As New List(Of Form), Risultato As Boolean
+        File.WriteAllText(FileIn, Xml)
+        Assert.Empty(Ambiente.Esegui(Sub() Risultato = New clsControlliTelematici().ControllaFile(FileIn, Path.Combine(A.Cartella, "Ricevute"), "DAT20"), Ricevute))
+        Dim Forma = Ricevute.Single(Function(f) f.Controls("lblFile").Text.EndsWith(Nome & ".wri"))
+        Esito = Forma.Controls("txtEsito").Text
+        Forma.Dispose()
+        Return Risultato
+    End Function
+
+    <Fact>
+    Public Sub ControllaFile_FileBuono_MostraFileConforme()
+        Dim Esito As String = ""
+        Assert.True(Controlla("buono", "<ns2:DatiFattura versione=""DAT20"" xmlns:ns2=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v2.0""><DatiFatturaHeader/></ns2:DatiFattura>", Esito))
+        Assert.Contains("File conforme", Esito)
+        Assert.True(File.Exists(Path.Combine(A.Cartella, "Ricevute", "buono.dcm")))
+    End Sub
+
+    <Theory>
+    <InlineData("rotto", "<ns2:DatiFattura xmlns:ns2=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v2.0""><DTE></ns2:DatiFattura>", "E001")>
+    <InlineData("altro", "<Fornitura><Frontespizio/></Fornitura>", "E002")>
+    Public Sub ControllaFile_FileErrato_MostraFileScartato(ByVal Nome As String, ByVal Xml As String, ByVal Codice As String)
+        Dim Esito As String = ""
+        Assert.True(Controlla(Nome, Xml, Esito))
+        Assert.Contains("File scartato", Esito)
+        Assert.Contains(Codice & " ", Esito)
+        Assert.False(File.Exists(Path.Combine(A.Cartella, "Ricevute", Nome & ".dcm")))
+    End Sub
+End Class
