@@ -2589,7 +2589,7 @@ namespace Janus.Windows.CalendarCombo
 					// Reads one character at a time. previous lets equal characters join the same
 					// run.
 					string c = format.Substring(index, 1);
-					if (c == "")
+					if (c == "'")
 					{
 						inQuotes = !inQuotes;
 						if (inQuotes && current.Length > 0)
@@ -2614,18 +2614,18 @@ namespace Janus.Windows.CalendarCombo
 							}
 							isLiteral = false;
 						}
-						else if (c == "")
+						else if (c == "/")
 						{
 							if (current.Length > 0)
 								list.Add(new DateProtion(false, current, this.maskedValidation, this.UseCompatibleTextRendering));
-							list.Add(new DateProtion(false, "", this.maskedValidation, this.UseCompatibleTextRendering));
+							list.Add(new DateProtion(false, "/", this.maskedValidation, this.UseCompatibleTextRendering));
 							current = "";
 						}
-						else if (c == "")
+						else if (c == ":")
 						{
 							if (current.Length > 0)
 								list.Add(new DateProtion(false, current, this.maskedValidation, this.UseCompatibleTextRendering));
-							list.Add(new DateProtion(false, "", this.maskedValidation, this.UseCompatibleTextRendering));
+							list.Add(new DateProtion(false, ":", this.maskedValidation, this.UseCompatibleTextRendering));
 							current = "";
 						}
 						else
@@ -2682,19 +2682,21 @@ namespace Janus.Windows.CalendarCombo
 		/// </summary>
 		private bool IsFormatChar(string c)
 		{
-			if (c == "")
+			if (c == "y")
 				return true;
 			if (c == "''")
 				return true;
 			if (c == "d")
 				return true;
-			if (c == "")
+			if (c == "M")
 				return true;
-			if (c == "")
+			if (c == "h")
 				return true;
-			if (c == "")
+			if (c == "H")
 				return true;
-			if (c == "")
+			if (c == "m")
+				return true;
+			if (c == "s")
 				return true;
 			if (c == "t")
 				return true;

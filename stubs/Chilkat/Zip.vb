@@ -15,7 +15,12 @@ Namespace Chilkat
     Public Class Zip
         Public Event OnPercentDone(ByVal sender As Object, ByVal args As PercentDoneEventArgs)
         Public Property EnableEvents As Boolean
-        Public Property LastErrorText As String = ""
+        Private Errore As String = ""
+        Public ReadOnly Property LastErrorText As String
+            Get
+                Return Errore
+            End Get
+        End Property
 
         Private Const GiorniProva As Integer = 30
         Private Sbloccato As Boolean
@@ -33,10 +38,10 @@ Namespace Chilkat
                 End If
                 Dim Inizio As Date = Date.ParseExact(File.ReadAllText(FileProva).Trim(), "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
                 Sbloccato = (Date.Today - Inizio).TotalDays < GiorniProva
-                LastErrorText = If(Sbloccato, "", "UnlockComponent: the 30-day trial period has expired (began " & Inizio.ToString("yyyy-MM-dd") & ").")
+                Errore = If(Sbloccato, "", "UnlockComponent: the 30-day trial period has expired (began " & Inizio.ToString("yyyy-MM-dd") & ").")
             Catch ex As Exception
                 Sbloccato = False
-                LastErrorText = "UnlockComponent: " & ex.Message
+                Errore = "UnlockComponent: " & ex.Message
             End Try
             Return Sbloccato
         End Function
@@ -57,7 +62,7 @@ Namespace Chilkat
                 Modello = Path.GetFileName(filePattern)
             End If
             If String.IsNullOrEmpty(Radice) OrElse Not Directory.Exists(Radice) Then
-                LastErrorText = "AppendFiles: directory not found: " & filePattern
+                Errore = "AppendFiles: directory not found: " & filePattern
                 Return False
             End If
             Dim Base As String = Path.GetFullPath(Radice).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
@@ -79,7 +84,7 @@ Namespace Chilkat
                 Voci.Clear()
                 Return True
             Catch ex As Exception
-                LastErrorText = "WriteZipAndClose: " & ex.Message
+                Errore = "WriteZipAndClose: " & ex.Message
                 Return False
             End Try
         End Function
@@ -90,7 +95,7 @@ Namespace Chilkat
                 NomeFile = zipPath
                 Return True
             Catch ex As Exception
-                LastErrorText = "OpenZip: " & ex.Message
+                Errore = "OpenZip: " & ex.Message
                 Return False
             End Try
         End Function
@@ -119,13 +124,13 @@ Namespace Chilkat
                 End Using
                 Return Conta
             Catch ex As Exception
-                LastErrorText = "Unzip: " & ex.Message
+                Errore = "Unzip: " & ex.Message
                 Return -1
             End Try
         End Function
 
         Private Function Rifiuta() As Boolean
-            If LastErrorText = "" Then LastErrorText = "Component not unlocked: call UnlockComponent first."
+            If Errore = "" Then Errore = "Component not unlocked: call UnlockComponent first."
             Return False
         End Function
 

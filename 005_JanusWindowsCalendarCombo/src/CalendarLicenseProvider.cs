@@ -1,0 +1,77 @@
+using System;
+using System.ComponentModel;
+
+namespace Janus.Windows.CalendarCombo
+{
+	/// <summary>
+	/// Licence provider of the CalendarCombo. No key of the product is known to this build, so it
+	/// grants no CalendarLicense: it gives an unvalidated licence, which CalendarCombo.ValidateLicense
+	/// leaves unvalidated at run time and refuses (its cast throws) at design time.
+	/// </summary>
+	internal class CalendarLicenseProvider : LicenseProvider
+	{
+		public override License GetLicense(LicenseContext context, Type type, object instance, bool allowExceptions)
+		{
+			string key = context != null ? context.GetSavedLicenseKey(type, null) : null;
+			return new UnvalidatedLicense(key ?? "");
+		}
+
+		/// <summary>The licence given when no valid key is present.</summary>
+		private class UnvalidatedLicense : License
+		{
+			private readonly string key;
+
+			public UnvalidatedLicense(string key)
+			{
+				this.key = key;
+			}
+
+			public override string LicenseKey
+			{
+				get { return this.key; }
+			}
+
+			public override void Dispose()
+			{
+			}
+		}
+
+		/// <summary>A validated licence of the control (never granted by this provider).</summary>
+		internal class CalendarLicense : License
+		{
+			private readonly LicenseInfo info;
+
+			private CalendarLicense(LicenseInfo info)
+			{
+				this.info = info;
+			}
+
+			public override string LicenseKey
+			{
+				get { return this.info.Key; }
+			}
+
+			public LicenseInfo GetInfo()
+			{
+				return this.info;
+			}
+
+			public override void Dispose()
+			{
+			}
+		}
+
+		internal class LicenseInfo
+		{
+			public string Key { get; set; }
+		}
+	}
+
+	/// <summary>
+	/// The run-time licence context the control validates in, so that no other context in the
+	/// process decides its licence. It holds no saved key.
+	/// </summary>
+	internal class CalendarLicenseContext : LicenseContext
+	{
+	}
+}
