@@ -318,7 +318,7 @@ Public Class clsFIleFattureXml
                 ' The test runs on the lower-cased name, so ".XML" also counts as a single XML
                 ' file. Anything else is treated as a ZIP.
                 If LCase(Path.GetExtension(F.FileName)) = ".xml" Then
-                    RitornoFile = ImportaFileXmlVendite(LCase(F.FileName))
+                    RitornoFile = ImportaFileXmlVendite(F.FileName)
                 Else
                     frmA = New frmImportZIP
                     frmA.Pbar.Maximum = 100
@@ -361,7 +361,7 @@ Public Class clsFIleFattureXml
                         frmA.Close()
                         Exit Sub
                     End If
-                    success2 = zip.OpenZip(LCase(F.FileName))
+                    success2 = zip.OpenZip(F.FileName)
                     If (success2 <> True) Then
                         MsgBox(zip.LastErrorText, MsgBoxStyle.Critical, "Controllo:")
                         frmA.Close()
@@ -409,7 +409,7 @@ Public Class clsFIleFattureXml
 
                 End Try
                 ' The folder is remembered even when some files failed.
-                SaveSetting("Esterometro2021", "Costanti", "UltimaPath", Path.GetDirectoryName(LCase(F.FileName)))
+                SaveSetting("Esterometro2021", "Costanti", "UltimaPath", Path.GetDirectoryName(F.FileName))
                 If RitornoFile = True Then
                     MsgBox("Import terminato", MsgBoxStyle.Information, "Controllo:")
                 Else

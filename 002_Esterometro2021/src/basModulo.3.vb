@@ -188,7 +188,7 @@ Partial Module basModulo
             cliente.Endpoint.EndpointBehaviors.Add(New BasicAuthenticationBehavior("", ""))
             ' Accepts the server certificate only when there are no SSL policy errors.
             ServicePointManager.ServerCertificateValidationCallback = New System.Net.Security.RemoteCertificateValidationCallback(Function(sende As Object, certificate As System.Security.Cryptography.X509Certificates.X509Certificate, chain As System.Security.Cryptography.X509Certificates.X509Chain, erroriSsl As System.Net.Security.SslPolicyErrors) erroriSsl = System.Net.Security.SslPolicyErrors.None)
-            certificato.Import(My.Resources.sogei_authclient, "<CERTIFICATE_PASSWORD>", System.Security.Cryptography.X509Certificates.X509KeyStorageFlags.DefaultKeySet)
+            certificato = New System.Security.Cryptography.X509Certificates.X509Certificate2(My.Resources.sogei_authclient, "<CERTIFICATE_PASSWORD>", System.Security.Cryptography.X509Certificates.X509KeyStorageFlags.DefaultKeySet)
             cliente.ClientCredentials.ClientCertificate.Certificate = certificato
             cliente.Open()
 
@@ -314,7 +314,7 @@ Partial Module basModulo
             cliente = New sdiFatture.SdITrasmissioneFileClient(myBinding, eAdd)
             cliente.Endpoint.EndpointBehaviors.Add(New BasicAuthenticationBehavior("", ""))
             ServicePointManager.ServerCertificateValidationCallback = New System.Net.Security.RemoteCertificateValidationCallback(Function(sende As Object, certificate As System.Security.Cryptography.X509Certificates.X509Certificate, chain As System.Security.Cryptography.X509Certificates.X509Chain, erroriSsl As System.Net.Security.SslPolicyErrors) erroriSsl = System.Net.Security.SslPolicyErrors.None)
-            certificato.Import(My.Resources.sogei_authclient, "<CERTIFICATE_PASSWORD>", System.Security.Cryptography.X509Certificates.X509KeyStorageFlags.DefaultKeySet)
+            certificato = New System.Security.Cryptography.X509Certificates.X509Certificate2(My.Resources.sogei_authclient, "<CERTIFICATE_PASSWORD>", System.Security.Cryptography.X509Certificates.X509KeyStorageFlags.DefaultKeySet)
             cliente.ClientCredentials.ClientCertificate.Certificate = certificato
 
             cliente.Open()

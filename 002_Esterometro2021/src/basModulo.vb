@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports Microsoft.VisualBasic.MsgBoxResult
 Imports System.Diagnostics
 Imports System.IO
 

@@ -25,10 +25,8 @@ Public Class frmGestioneModello
         ' The counter starts at 0 and stays there when no row exists for the transmitter code.
         txtProgressivoInvio.Text = "0"
 
-        ' Without a selected company, nothing is loaded and the company list is shown instead.
+        ' Without a selected company (a new one), nothing is loaded.
         If CodiceAz = "" Then
-            frmInputAzienda.Show()
-            Me.Dispose()
         Else
 
 

@@ -39,7 +39,7 @@ Partial Class frmModello
         Me.cmdSalva1 = New Janus.Windows.UI.CommandBars.UICommand("cmdSalva")
         Me.cmdInviaFile1 = New Janus.Windows.UI.CommandBars.UICommand("cmdInviaFile")
         Me.Separator2 = New Janus.Windows.UI.CommandBars.UICommand("Separator")
-        Me.cmdImportDaJalvevio1 = New Janus.Windows.UI.CommandBars.UICommand("ImportDaJalvevio")
+        Me.cmdImportDaAbaco1 = New Janus.Windows.UI.CommandBars.UICommand("ImportDaAbaco")
         Me.Separator3 = New Janus.Windows.UI.CommandBars.UICommand("Separator")
         Me.Separator7 = New Janus.Windows.UI.CommandBars.UICommand("Separator")
         Me.Elimina1 = New Janus.Windows.UI.CommandBars.UICommand("Elimina")
@@ -71,15 +71,15 @@ Partial Class frmModello
         Me.UiCommand1 = New Janus.Windows.UI.CommandBars.UICommand("Esegui controllo formale")
         Me.UiCommand2 = New Janus.Windows.UI.CommandBars.UICommand("Importa dati")
         Me.UiCommand5 = New Janus.Windows.UI.CommandBars.UICommand("Importa da file CSV (Excel)")
-        Me.ImportDaJalvevio1 = New Janus.Windows.UI.CommandBars.UICommand("ImportDaJalvevio")
+        Me.ImportDaAbaco1 = New Janus.Windows.UI.CommandBars.UICommand("ImportDaAbaco")
         Me.ImportaFatturazione1 = New Janus.Windows.UI.CommandBars.UICommand("ImportaFatturazione")
         Me.ImportaParcellazione1 = New Janus.Windows.UI.CommandBars.UICommand("ImportaParcellazione")
         Me.UiCommand4 = New Janus.Windows.UI.CommandBars.UICommand("Importa da file CSV (Excel)")
-        Me.ImportDaJalvevio = New Janus.Windows.UI.CommandBars.UICommand("ImportDaJalvevio")
-        Me.cmdImportDaJalvevioVendite1 = New Janus.Windows.UI.CommandBars.UICommand("cmdImportDaJalvevioVendite")
-        Me.cmdImportDaJalvevioAcqusiti1 = New Janus.Windows.UI.CommandBars.UICommand("cmdImportDaJalvevioAcqusiti")
-        Me.cmdImportDaJalvevioVendite = New Janus.Windows.UI.CommandBars.UICommand("cmdImportDaJalvevioVendite")
-        Me.cmdImportDaJalvevioAcqusiti = New Janus.Windows.UI.CommandBars.UICommand("cmdImportDaJalvevioAcqusiti")
+        Me.ImportDaAbaco = New Janus.Windows.UI.CommandBars.UICommand("ImportDaAbaco")
+        Me.cmdImportDaAbacoVendite1 = New Janus.Windows.UI.CommandBars.UICommand("cmdImportDaAbacoVendite")
+        Me.cmdImportDaAbacoAcqusiti1 = New Janus.Windows.UI.CommandBars.UICommand("cmdImportDaAbacoAcqusiti")
+        Me.cmdImportDaAbacoVendite = New Janus.Windows.UI.CommandBars.UICommand("cmdImportDaAbacoVendite")
+        Me.cmdImportDaAbacoAcqusiti = New Janus.Windows.UI.CommandBars.UICommand("cmdImportDaAbacoAcqusiti")
         Me.ImportaParcellazione = New Janus.Windows.UI.CommandBars.UICommand("ImportaParcellazione")
         Me.cmdImportParcellazioneVendite1 = New Janus.Windows.UI.CommandBars.UICommand("cmdImportParcellazioneVendite")
         Me.cmdImportParcellazioneAcquisti1 = New Janus.Windows.UI.CommandBars.UICommand("cmdImportParcellazioneAcquisti")
@@ -258,7 +258,7 @@ Partial Class frmModello
         Me.uiCommandManagerStandard.BottomRebar = Me.BottomRebar1
         Me.uiCommandManagerStandard.BuiltInTextsData = "<LocalizableData ID=""LocalizableStrings"" Collection=""true""><AddRemoveButtons>Aggiungi Rimuovi bottoni</AddRemoveButtons></LocalizableData>"
         Me.uiCommandManagerStandard.CommandBars.AddRange(New Janus.Windows.UI.CommandBars.UICommandBar() {Me.UiCommandBarMenu, Me.UiCommandBarBottoni})
-        Me.uiCommandManagerStandard.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.File, Me.MenuAbout, Me.cmdSalva, Me.Elimina, Me.cmdElimina, Me.cmdEliminaElencoA, Me.cmdEliminaElencoV, Me.cmdCambiaModello, Me.cmdInformazioniSu, Me.cmdInviaFile, Me.cmdStampaModello, Me.cmdAbout, Me.cmdInserisci, Me.cmdModifica, Me.cmdEliminaFattura, Me.cmdStampaElenco, Me.RETTIFICAV, Me.ANNULLAV, Me.RETTIFICAA, Me.ANNULLAA, Me.UiCommand1, Me.UiCommand2, Me.UiCommand4, Me.ImportDaJalvevio, Me.cmdImportDaJalvevioVendite, Me.cmdImportDaJalvevioAcqusiti, Me.ImportaParcellazione, Me.cmdImportParcellazioneVendite, Me.cmdImportParcellazioneAcquisti, Me.ImportaFatturazione, Me.cmdImportFatturazioneVendite, Me.cmdImportFatturazioneAcquisti, Me.cmdStampaElencoConDettaglio, Me.mStampa, Me.mTabelle, Me.cmdStatiEsteri})
+        Me.uiCommandManagerStandard.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.File, Me.MenuAbout, Me.cmdSalva, Me.Elimina, Me.cmdElimina, Me.cmdEliminaElencoA, Me.cmdEliminaElencoV, Me.cmdCambiaModello, Me.cmdInformazioniSu, Me.cmdInviaFile, Me.cmdStampaModello, Me.cmdAbout, Me.cmdInserisci, Me.cmdModifica, Me.cmdEliminaFattura, Me.cmdStampaElenco, Me.RETTIFICAV, Me.ANNULLAV, Me.RETTIFICAA, Me.ANNULLAA, Me.UiCommand1, Me.UiCommand2, Me.UiCommand4, Me.ImportDaAbaco, Me.cmdImportDaAbacoVendite, Me.cmdImportDaAbacoAcqusiti, Me.ImportaParcellazione, Me.cmdImportParcellazioneVendite, Me.cmdImportParcellazioneAcquisti, Me.ImportaFatturazione, Me.cmdImportFatturazioneVendite, Me.cmdImportFatturazioneAcquisti, Me.cmdStampaElencoConDettaglio, Me.mStampa, Me.mTabelle, Me.cmdStatiEsteri})
         Me.uiCommandManagerStandard.ContainerControl = Me
         Me.uiCommandManagerStandard.ContextMenus.AddRange(New Janus.Windows.UI.CommandBars.UIContextMenu() {Me.UiContextMenuVendite, Me.UiContextMenuAcquisti})
         Me.uiCommandManagerStandard.EditContextMenu.Key = ""
@@ -399,7 +399,7 @@ Partial Class frmModello
         '
         'File
         '
-        Me.File.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.cmdCambiaModello1, Me.Separator1, Me.cmdSalva1, Me.cmdInviaFile1, Me.Separator2, Me.cmdImportDaJalvevio1, Me.Separator3, Me.Separator7, Me.Elimina1})
+        Me.File.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.cmdCambiaModello1, Me.Separator1, Me.cmdSalva1, Me.cmdInviaFile1, Me.Separator2, Me.cmdImportDaAbaco1, Me.Separator3, Me.Separator7, Me.Elimina1})
         Me.File.Key = "File"
         Me.File.Name = "File"
         Me.File.Text = "&File"
@@ -431,10 +431,10 @@ Partial Class frmModello
         Me.Separator2.Key = "Separator"
         Me.Separator2.Name = "Separator2"
         '
-        'cmdImportDaJalvevio1
+        'cmdImportDaAbaco1
         '
-        Me.cmdImportDaJalvevio1.Key = "ImportDaJalvevio"
-        Me.cmdImportDaJalvevio1.Name = "cmdImportDaJalvevio1"
+        Me.cmdImportDaAbaco1.Key = "ImportDaAbaco"
+        Me.cmdImportDaAbaco1.Name = "cmdImportDaAbaco1"
         '
         'Separator3
         '
@@ -627,7 +627,7 @@ Partial Class frmModello
         '
         'UiCommand2
         '
-        Me.UiCommand2.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.UiCommand5, Me.ImportDaJalvevio1, Me.ImportaFatturazione1, Me.ImportaParcellazione1})
+        Me.UiCommand2.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.UiCommand5, Me.ImportDaAbaco1, Me.ImportaFatturazione1, Me.ImportaParcellazione1})
         Me.UiCommand2.Key = "Importa dati"
         Me.UiCommand2.Name = "UiCommand2"
         Me.UiCommand2.Text = "Importa dati"
@@ -637,10 +637,10 @@ Partial Class frmModello
         Me.UiCommand5.Key = "Importa da file CSV (Excel)"
         Me.UiCommand5.Name = "UiCommand5"
         '
-        'ImportDaJalvevio1
+        'ImportDaAbaco1
         '
-        Me.ImportDaJalvevio1.Key = "ImportDaJalvevio"
-        Me.ImportDaJalvevio1.Name = "ImportDaJalvevio1"
+        Me.ImportDaAbaco1.Key = "ImportDaAbaco"
+        Me.ImportDaAbaco1.Name = "ImportDaAbaco1"
         '
         'ImportaFatturazione1
         '
@@ -658,36 +658,36 @@ Partial Class frmModello
         Me.UiCommand4.Name = "UiCommand4"
         Me.UiCommand4.Text = "Importa da file CSV (Excel)"
         '
-        'ImportDaJalvevio
+        'ImportDaAbaco
         '
-        Me.ImportDaJalvevio.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.cmdImportDaJalvevioVendite1, Me.cmdImportDaJalvevioAcqusiti1})
-        Me.ImportDaJalvevio.Enabled = Janus.Windows.UI.InheritableBoolean.[False]
-        Me.ImportDaJalvevio.ImageIndex = 14
-        Me.ImportDaJalvevio.Key = "ImportDaJalvevio"
-        Me.ImportDaJalvevio.Name = "ImportDaJalvevio"
-        Me.ImportDaJalvevio.Text = "Importa da Jalvevio Enterprise"
+        Me.ImportDaAbaco.Commands.AddRange(New Janus.Windows.UI.CommandBars.UICommand() {Me.cmdImportDaAbacoVendite1, Me.cmdImportDaAbacoAcqusiti1})
+        Me.ImportDaAbaco.Enabled = Janus.Windows.UI.InheritableBoolean.[False]
+        Me.ImportDaAbaco.ImageIndex = 14
+        Me.ImportDaAbaco.Key = "ImportDaAbaco"
+        Me.ImportDaAbaco.Name = "ImportDaAbaco"
+        Me.ImportDaAbaco.Text = "Importa da Jalvevio Enterprise"
         '
-        'cmdImportDaJalvevioVendite1
+        'cmdImportDaAbacoVendite1
         '
-        Me.cmdImportDaJalvevioVendite1.Key = "cmdImportDaJalvevioVendite"
-        Me.cmdImportDaJalvevioVendite1.Name = "cmdImportDaJalvevioVendite1"
+        Me.cmdImportDaAbacoVendite1.Key = "cmdImportDaAbacoVendite"
+        Me.cmdImportDaAbacoVendite1.Name = "cmdImportDaAbacoVendite1"
         '
-        'cmdImportDaJalvevioAcqusiti1
+        'cmdImportDaAbacoAcqusiti1
         '
-        Me.cmdImportDaJalvevioAcqusiti1.Key = "cmdImportDaJalvevioAcqusiti"
-        Me.cmdImportDaJalvevioAcqusiti1.Name = "cmdImportDaJalvevioAcqusiti1"
+        Me.cmdImportDaAbacoAcqusiti1.Key = "cmdImportDaAbacoAcqusiti"
+        Me.cmdImportDaAbacoAcqusiti1.Name = "cmdImportDaAbacoAcqusiti1"
         '
-        'cmdImportDaJalvevioVendite
+        'cmdImportDaAbacoVendite
         '
-        Me.cmdImportDaJalvevioVendite.Key = "cmdImportDaJalvevioVendite"
-        Me.cmdImportDaJalvevioVendite.Name = "cmdImportDaJalvevioVendite"
-        Me.cmdImportDaJalvevioVendite.Text = "Jalvevio - Fatture emesse"
+        Me.cmdImportDaAbacoVendite.Key = "cmdImportDaAbacoVendite"
+        Me.cmdImportDaAbacoVendite.Name = "cmdImportDaAbacoVendite"
+        Me.cmdImportDaAbacoVendite.Text = "Jalvevio - Fatture emesse"
         '
-        'cmdImportDaJalvevioAcqusiti
+        'cmdImportDaAbacoAcqusiti
         '
-        Me.cmdImportDaJalvevioAcqusiti.Key = "cmdImportDaJalvevioAcqusiti"
-        Me.cmdImportDaJalvevioAcqusiti.Name = "cmdImportDaJalvevioAcqusiti"
-        Me.cmdImportDaJalvevioAcqusiti.Text = "Jalvevio - Fatture ricevute"
+        Me.cmdImportDaAbacoAcqusiti.Key = "cmdImportDaAbacoAcqusiti"
+        Me.cmdImportDaAbacoAcqusiti.Name = "cmdImportDaAbacoAcqusiti"
+        Me.cmdImportDaAbacoAcqusiti.Text = "Jalvevio - Fatture ricevute"
         '
         'ImportaParcellazione
         '

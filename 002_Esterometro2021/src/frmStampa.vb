@@ -167,7 +167,7 @@ ErroreFiltro:
             FileEsporta.DefaultExt = "xml"
 
             FileEsporta.Filter = "file dati xml|*xml"
-            If FileEsporta.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If FileEsporta.ShowDialog = System.Windows.Forms.DialogResult.OK Then
 
                 ' FileMode.Create overwrites an existing file with the same name.
                 Dim FileStr As New FileStream(FileEsporta.FileName, FileMode.Create)

@@ -73,7 +73,7 @@ Public Class frmStartClient
 
                 Dim CreaAggiornamento As Boolean = False
 
-                dsRelease = WSRelease.RestituisciDataset("SELECT * FROM Release WHERE NomeProgramma='" & Replace(NomeProgramma, "'", "''") & "'" & " AND DataInizioValitida<=#" & Format(Now, "MM/dd/yyyy") & "# AND Priorita>=" & CLng(Val(Priorita)) & " ORDER BY RelDisponibile DESC;", "Release")
+                dsRelease = WSRelease.RestituisciDataset("SELECT * FROM Release WHERE NomeProgramma='" & Replace(NomeProgramma, "'", "''") & "'" & " AND DataInizioValidita<=#" & Format(Now, "MM/dd/yyyy") & "# AND Priorita>=" & CLng(Val(Priorita)) & " ORDER BY RelDisponibile DESC;", "Release")
                 If dsRelease.Tables("Release").Rows.Count > 0 Then
                     dwRelease = dsRelease.Tables("Release").Rows(0)
 
