@@ -11,3 +11,6 @@ Imports System.Runtime.InteropServices
 
 <Assembly: AssemblyVersion("1.0.0.0")>
 <Assembly: AssemblyFileVersion("1.0.0.0")>
+
+' The tests drive the modules and default form instances, which are Friend.
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Esterometro2021.Tests")>

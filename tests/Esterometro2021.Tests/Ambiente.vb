@@ -1,0 +1,109 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' The program's forms and modules share one database connection (basModulo.Base): tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What frmStart does after the licence check, on a new database made from the shipped schema in a temp
+''' folder; and the answers to the message boxes the program shows (read and closed by a timer).
+''' </summary>
+Public Class Ambiente
+    Implements IDisposable
+
+    Public ReadOnly Cartella As String = Path.Combine(Path.GetTempPath(), "est2021" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Db As String = Path.Combine(Cartella, "Dati2021.mdb")
+    ''' <summary>Texts of the message boxes shown, in order ("title: text").</summary>
+    Public ReadOnly Messaggi As New List(Of String)
+    ''' <summary>Answers for the next message boxes (DialogResult), in order; with none left, the box's default.</summary>
+    Public ReadOnly Risposte As New Queue(Of DialogResult)
+    Private WithEvents Orologio As New Timer With {.Interval = 50, .Enabled = True}
+
+    Public Shared ReadOnly Radice As String = TrovaRadice()
+
+    Private Shared Function TrovaRadice() As String
+        Dim r As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(r, "002_Esterometro2021"))
+            r = Path.GetDirectoryName(r.TrimEnd("/"c))
+        End While
+        Return r
+    End Function
+
+    Public Sub New()
+        Directory.CreateDirectory(Cartella)
+        Sqlite(Db, ".read '" & Path.Combine(Radice, "002_Esterometro2021", "src", "Dati2021.sql") & "'")
+        SaveSetting("Esterometro2021", "Costanti", "Connessione", Db)
+        ' frmStart.EseguiProgramma from the connection string on, past PrimoControlloLicenza.
+        ChiudiBase()
+        ConnessioneVista = "Provider=Microsoft.Jet.OLEDB.4.0;" & "Data Source=" & Db & ";" & "Mode=ReadWrite|Share Deny None;" & "Persist Security Info=False;" & "Jet OLEDB:Database Password=DATABASE_PASSWORD;"
+        Base.ConnectionString = ConnessioneVista
+        CartellaLocale = Cartella
+        PathAllegati = Cartella & "\Allegati"
+        For Each Sotto In {"", "\Filexml", "\Filezip", "\Filefirmati"}
+            Directory.CreateDirectory((PathAllegati & Sotto).Replace("\", "/"))
+        Next
+        Base.CursorLocation = ADODB.CursorLocationEnum.adUseClient
+        Base.Open()
+        VerificaProgrammaFirma()
+        Assert.True(Conversioni())
+    End Sub
+
+    ''' <summary>Runs a statement or query on the database with the sqlite3 tool; returns its output.</summary>
+    Public Shared Function Sqlite(ByVal File As String, ByVal Comando As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("sqlite3", """" & File & """ """ & Comando.Replace("""", "\""") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim Testo As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return Testo.Trim()
+        End Using
+    End Function
+
+    Public Function Sql(ByVal Comando As String) As String
+        Return Sqlite(Db, Comando)
+    End Function
+
+    ''' <summary>Pumps messages until the condition holds (at most 20 s).</summary>
+    Public Shared Sub Attendi(ByVal Condizione As Func(Of Boolean))
+        Dim Limite As Date = Now.AddSeconds(20)
+        While Not Condizione()
+            Assert.True(Now < Limite, "timed out")
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Public Shared Function Controllo(Of T As Control)(ByVal Modulo As Form, ByVal Nome As String) As T
+        Return CType(Modulo.Controls.Find(Nome, True)(0), T)
+    End Function
+
+    Private Sub Orologio_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Orologio.Tick
+        For Each F As Form In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+            Messaggi.Add(F.Text & ": " & CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
+            If Risposte.Count > 0 Then
+                F.DialogResult = Risposte.Dequeue()
+            Else
+                F.Close()
+            End If
+        Next
+    End Sub
+
+    Private Shared Sub ChiudiBase()
+        Try
+            Base.Close()
+        Catch
+        End Try
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Orologio.Dispose()
+        For Each F As Form In Application.OpenForms.OfType(Of Form)().ToList()
+            F.Dispose()
+        Next
+        ChiudiBase()
+        Try
+            Directory.Delete(Cartella, True)
+        Catch
+        End Try
+    End Sub
+End Class
