@@ -161,7 +161,7 @@ Partial Public Class frmModello
             rVT.MoveLast()
             rVT.MoveFirst()
         End If
-        daVT.Fill(dsVT, rVT, "VENDITE_TESTATA")
+        RiempiDaRecordset(dsVT, rVT, "VENDITE_TESTATA")
         ' Only the header table is bound to a grid. The body table below is loaded into dsVC
         ' without binding here.
         rptcListaVendite.SetDataBinding(dsVT, "VENDITE_TESTATA")
@@ -172,7 +172,7 @@ Partial Public Class frmModello
             rVC.MoveLast()
             rVC.MoveFirst()
         End If
-        daVC.Fill(dsVC, rVC, "VENDITE_CORPO")
+        RiempiDaRecordset(dsVC, rVC, "VENDITE_CORPO")
 
         'Acquisti testata
         Dim rAT As New ADODB.Recordset
@@ -183,7 +183,7 @@ Partial Public Class frmModello
             rAT.MoveLast()
             rAT.MoveFirst()
         End If
-        daAT.Fill(dsAT, rAT, "ACQUISTI_TESTATA")
+        RiempiDaRecordset(dsAT, rAT, "ACQUISTI_TESTATA")
         rptcListaAcquisti.SetDataBinding(dsAT, "ACQUISTI_TESTATA")
 
         Dim rAC As New ADODB.Recordset
@@ -192,7 +192,7 @@ Partial Public Class frmModello
             rAC.MoveLast()
             rAC.MoveFirst()
         End If
-        daAC.Fill(dsAC, rAC, "ACQUISTI_CORPO")
+        RiempiDaRecordset(dsAC, rAC, "ACQUISTI_CORPO")
 
         Exit Sub
 ERRORE:

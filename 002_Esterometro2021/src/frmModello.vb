@@ -83,18 +83,18 @@ Partial Public Class frmModello
     ''' with the dataset of the same suffix when filling or updating.
     ''' </summary>
     Public daVT As OleDb.OleDbDataAdapter
-    Public dsVT As DataSet
+    Public dsVT As New DataSet
     Public daVC As OleDb.OleDbDataAdapter
-    Public dsVC As DataSet
+    Public dsVC As New DataSet
 
     ''' <summary>
     ''' This is the second set of adapter and dataset pairs, with the same Public visibility and the
     ''' same Nothing starting value as the set above.
     ''' </summary>
     Public daAT As OleDb.OleDbDataAdapter
-    Public dsAT As DataSet
+    Public dsAT As New DataSet
     Public daAC As OleDb.OleDbDataAdapter
-    Public dsAC As DataSet
+    Public dsAC As New DataSet
 
     ''' <summary>
     ''' This is Private and starts False, unlike the Public data fields above. Only code inside this

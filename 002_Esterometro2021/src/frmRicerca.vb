@@ -218,7 +218,7 @@ ErroreRicerca:
 
                 ' Copies the rows of the ADO recordset into a DataSet table whose name must match
                 ' the member passed to SetDataBinding.
-                OBJdatM.Fill(OBJdataT, cr, "STATI_ESTERI")
+                RiempiDaRecordset(OBJdataT, cr, "STATI_ESTERI")
                 rptcListaCerca.SetDataBinding(OBJdataT, "STATI_ESTERI")
                 ' Selects the first row so Ok or Enter has something to return.
                 If rptcListaCerca.RowCount > 0 Then rptcListaCerca.Row = 0
@@ -302,7 +302,7 @@ ErroreRicerca:
                     cr.Open(pla, Base, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
                 End If
 
-                OBJdatM.Fill(OBJdataT, cr, TabAnaEsterometro)
+                RiempiDaRecordset(OBJdataT, cr, TabAnaEsterometro)
                 rptcListaCerca.SetDataBinding(OBJdataT, TabAnaEsterometro)
                 If rptcListaCerca.RowCount > 0 Then rptcListaCerca.Row = 0
 

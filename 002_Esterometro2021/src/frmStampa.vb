@@ -45,7 +45,7 @@ Public Class frmStampa
             If Not rors.EOF Then rors.MoveLast() : rors.MoveFirst()
             ' The joined header and line columns all go into one table named after the header
             ' table, and the grid binds to that name.
-            mData.Fill(mDataSet, rors, "VENDITE_TESTATA")
+            RiempiDaRecordset(mDataSet, rors, "VENDITE_TESTATA")
             rptcLista.SetDataBinding(mDataSet, "VENDITE_TESTATA")
         Else
             Dim Where As String
@@ -56,7 +56,7 @@ Public Class frmStampa
             Dim rors As New Recordset
             rors.Open("SELECT ACQUISTI_TESTATA.*, ACQUISTI_CORPO.* FROM ACQUISTI_TESTATA INNER JOIN ACQUISTI_CORPO ON (ACQUISTI_TESTATA.IDTESTATA = ACQUISTI_CORPO.IDTESTATA) AND (ACQUISTI_TESTATA.IDCOMUNICAZIONE = ACQUISTI_CORPO.IDCOMUNICAZIONE) " & Where & ";", basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             If Not rors.EOF Then rors.MoveLast() : rors.MoveFirst()
-            mData.Fill(mDataSet, rors, "ACQUISTI_TESTATA")
+            RiempiDaRecordset(mDataSet, rors, "ACQUISTI_TESTATA")
             rptcLista.SetDataBinding(mDataSet, "ACQUISTI_TESTATA")
         End If
     End Sub

@@ -15,7 +15,7 @@ Public Class frmTabellaStatiEsteri
         Dim rsTotalePrimaNota As New Recordset
 
         rsTotalePrimaNota.Open("SELECT * FROM STATI_ESTERI ORDER BY STATO", Base, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
-        oleDbPriMaster.Fill(dataSetTotalePrimaNota, rsTotalePrimaNota, "STATI_ESTERI")
+        RiempiDaRecordset(dataSetTotalePrimaNota, rsTotalePrimaNota, "STATI_ESTERI")
         rptcListaTabella.SetDataBinding(dataSetTotalePrimaNota, "STATI_ESTERI")
 
         ' Setting Row on an empty grid is skipped.
