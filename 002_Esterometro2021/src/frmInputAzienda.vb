@@ -351,7 +351,7 @@ Errore:
 
                     ' Shell does not wait for the helper, and the End below terminates this
                     ' process right after launching it.
-                    Shell(Application.StartupPath & "\" & "GallaLor.exe CDF2021 BACKUP", AppWinStyle.MinimizedFocus)
+                    Shell(Application.StartupPath & IO.Path.DirectorySeparatorChar & "GallaLor.exe CDF2021 BACKUP", AppWinStyle.MinimizedFocus)
 
                     Try
                         Me.Dispose()
@@ -381,7 +381,7 @@ Errore:
                     Catch ex As Exception
                     End Try
 
-                    Shell(Application.StartupPath & "\" & "GallaLor.exe CDF2021 RIPRISTINO", AppWinStyle.MinimizedFocus)
+                    Shell(Application.StartupPath & IO.Path.DirectorySeparatorChar & "GallaLor.exe CDF2021 RIPRISTINO", AppWinStyle.MinimizedFocus)
 
                     Try
                         Me.Dispose()
