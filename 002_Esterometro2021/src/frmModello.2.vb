@@ -115,6 +115,58 @@ Partial Public Class frmModello
 
     End Sub
 
+    Private Sub chkAttivaFiltroVendite_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAttivaFiltroVendite.CheckedChanged
+        AttivaFiltroColonne(rptcListaVendite, chkAttivaFiltroVendite.Checked)
+    End Sub
+
+    Private Sub chkAttivaFiltroAcquisti_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAttivaFiltroAcquisti.CheckedChanged
+        AttivaFiltroColonne(rptcListaAcquisti, chkAttivaFiltroAcquisti.Checked)
+    End Sub
+
+    Private Sub txtFiltroVendite_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFiltroVendite.TextChanged
+        FiltraElenco(rptcListaVendite, txtFiltroVendite.Text)
+    End Sub
+
+    Private Sub txtFiltroAcquisti_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFiltroAcquisti.TextChanged
+        FiltraElenco(rptcListaAcquisti, txtFiltroAcquisti.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Shows or hides the grid's row of column filters.
+    ''' </summary>
+    Private Sub AttivaFiltroColonne(ByVal Griglia As GridEX, ByVal Attiva As Boolean)
+        If Attiva = True Then
+            Griglia.FilterMode = FilterMode.Automatic
+            Griglia.FilterRowButtonStyle = FilterRowButtonStyle.ConditionOperatorDropDown
+        Else
+            Griglia.FilterMode = FilterMode.None
+            Griglia.FilterRowButtonStyle = FilterRowButtonStyle.NoButton
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Keeps in the list the rows where any column contains the text (all rows when it is empty).
+    ''' </summary>
+    Private Sub FiltraElenco(ByVal Griglia As GridEX, ByVal Testo As String)
+        On Error GoTo ErroreFiltro
+
+        Dim objGroupLevelFilter As New GridEXFilterCondition
+        Dim j As Short
+        For j = 0 To Griglia.RootTable.Columns.Count - 1
+            If j = 0 Then
+                objGroupLevelFilter.AddCondition(New GridEXFilterCondition(Griglia.RootTable.Columns(j), ConditionOperator.Contains, Testo))
+            Else
+                objGroupLevelFilter.AddCondition(LogicalOperator.Or, New GridEXFilterCondition(Griglia.RootTable.Columns(j), ConditionOperator.Contains, Testo))
+            End If
+        Next j
+        Griglia.RootTable.FilterCondition = objGroupLevelFilter
+        Exit Sub
+ErroreFiltro:
+        If GestioneERRORE(Err.Number, Err.Description, Me.Text & " - FiltraElenco", False) <> "N" Then
+            Resume Next
+        End If
+    End Sub
+
     Private Sub frmModello_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Errore
 
