@@ -397,7 +397,7 @@ Partial Module basModulo
 
                     End If
 
-                    Shell(sPathDike & "  -o " & ComandoDike6 & " -f " & NOMEFILZIP & Chr(34), AppWinStyle.MinimizedFocus, False)
+                    Shell(sPathDike & "  -o " & ComandoDike6 & " -f " & Chr(34) & NOMEFILZIP & Chr(34), AppWinStyle.MinimizedFocus, False)
                 End If
             ElseIf Len(sPathAruba) > 0 Then
                 Try
@@ -414,7 +414,7 @@ Partial Module basModulo
                     Stream33.Close()
                     If File.Exists(PathAllegati & "\LAruba.bat") Then
 
-                        Shell(PathAllegati & "\LAruba.bat", AppWinStyle.MinimizedFocus, False)
+                        Shell(Stringa, AppWinStyle.MinimizedFocus, False)
                     End If
                 Catch Errore33 As Exception
                     GestioneERRORE(0, Errore33.Message, "firmafilearuba3", False)
@@ -432,7 +432,7 @@ Partial Module basModulo
                     Streamfileprotector.Close()
                     If File.Exists(PathAllegati & "\LFILEPROTECTOR.bat") Then
 
-                        Shell(PathAllegati & "\LFILEPROTECTOR.bat", AppWinStyle.MinimizedFocus, False)
+                        Shell(Stringa, AppWinStyle.MinimizedFocus, False)
 
                     End If
                 Catch Errore33 As Exception
@@ -456,7 +456,7 @@ Partial Module basModulo
                     Stream33.Close()
                     If File.Exists(PathAllegati & "\LCerta.bat") Then
 
-                        Shell(PathAllegati & "\LCerta.bat", AppWinStyle.MinimizedFocus, False)
+                        Shell(Stringa, AppWinStyle.MinimizedFocus, False)
                     End If
                 Catch Errore33 As Exception
                     GestioneERRORE(0, Errore33.Message, "firmacerta3", False)
@@ -464,9 +464,9 @@ Partial Module basModulo
 
             ElseIf Len(sPathAltro) > 0 Then
 
-                If File.Exists(NOMEFILZIP) Then
+                If File.Exists(NomeFileFirmato) Then
                     Try
-                        Kill(NOMEFILZIP)
+                        Kill(NomeFileFirmato)
                     Catch ex As Exception
                         GestioneERRORE(0, ex.Message, "firmafileAltro1", False)
                     End Try
@@ -482,7 +482,7 @@ Partial Module basModulo
                     Stream33.Flush()
                     Stream33.Close()
                     If File.Exists(PathAllegati & "\LAltro.bat") Then
-                        Shell(PathAllegati & "\LAltro.bat", AppWinStyle.MinimizedFocus, False)
+                        Shell(Stringa, AppWinStyle.MinimizedFocus, False)
                     End If
                 Catch Errore32 As Exception
                     GestioneERRORE(0, Errore32.Message, "firmafileAltro3", False)

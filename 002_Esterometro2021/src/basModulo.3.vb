@@ -15,7 +15,7 @@ Partial Module basModulo
         Dim strDirFilesa As String
         Dim PASSW As String = ""
         Try
-            If System.IO.File.Exists("C:\WelvaNor\Java\Entratel-Multifile\prog\ConfiguratoreMultifile.exe") = False Then
+            If System.IO.File.Exists(My.Settings.CartellaEntratelMF & "\prog\ConfiguratoreMultifile.exe") = False Then
                 MsgBox("Nessun programma di firma trovato", MsgBoxStyle.Information, "Controllo:")
                 Dim Opz As frmOpzioni
 
@@ -44,32 +44,32 @@ Partial Module basModulo
             ' Both working folders are emptied and recreated so that files from an earlier run are
             ' neither signed again nor counted as signed. The files must go first because
             ' Directory.Delete without recursion fails on a non-empty folder.
-            For Each FILEFIRMATOMF In System.IO.Directory.GetFiles("C:\WelvaNor\Java\Entratel-Multifile\Entratel_MF_cartelle\file_da_firmare")
+            For Each FILEFIRMATOMF In System.IO.Directory.GetFiles(My.Settings.CartellaEntratelMF & "\Entratel_MF_cartelle\file_da_firmare")
                 Kill(FILEFIRMATOMF)
             Next
-            For Each FILEFIRMATOMF In System.IO.Directory.GetFiles("C:\WelvaNor\Java\Entratel-Multifile\Entratel_MF_cartelle\file_firmati")
+            For Each FILEFIRMATOMF In System.IO.Directory.GetFiles(My.Settings.CartellaEntratelMF & "\Entratel_MF_cartelle\file_firmati")
                 Kill(FILEFIRMATOMF)
             Next
-            Directory.Delete("C:\WelvaNor\Java\Entratel-Multifile\Entratel_MF_cartelle\file_da_firmare")
-            Directory.CreateDirectory("C:\WelvaNor\Java\Entratel-Multifile\Entratel_MF_cartelle\file_da_firmare")
-            Directory.Delete("C:\WelvaNor\Java\Entratel-Multifile\Entratel_MF_cartelle\file_firmati")
-            Directory.CreateDirectory("C:\WelvaNor\Java\Entratel-Multifile\Entratel_MF_cartelle\file_firmati")
+            Directory.Delete(My.Settings.CartellaEntratelMF & "\Entratel_MF_cartelle\file_da_firmare")
+            Directory.CreateDirectory(My.Settings.CartellaEntratelMF & "\Entratel_MF_cartelle\file_da_firmare")
+            Directory.Delete(My.Settings.CartellaEntratelMF & "\Entratel_MF_cartelle\file_firmati")
+            Directory.CreateDirectory(My.Settings.CartellaEntratelMF & "\Entratel_MF_cartelle\file_firmati")
             If NOMEFILZIPCOLL Is Nothing = False Then
                 For II As Integer = 1 To NOMEFILZIPCOLL.Count
-                    System.IO.File.Copy(NOMEFILZIPCOLL.Item(II), "C:\WelvaNor\Java\Entratel-Multifile\Entratel_MF_cartelle\file_da_firmare\" & System.IO.Path.GetFileName(NOMEFILZIPCOLL.Item(II)))
+                    System.IO.File.Copy(NOMEFILZIPCOLL.Item(II), My.Settings.CartellaEntratelMF & "\Entratel_MF_cartelle\file_da_firmare\" & System.IO.Path.GetFileName(NOMEFILZIPCOLL.Item(II)))
                     ' The expected output name adds .p7m after .xml, for example "A.xml" becomes
                     ' "A.xml.p7m". The loop below relies on this list lining up index by index
                     ' with NOMEFILZIPCOLL.
-                    NomeFileFirmatoFIRMA.Add("C:\WelvaNor\Java\Entratel-Multifile\Entratel_MF_cartelle\file_firmati\" & Replace(System.IO.Path.GetFileName(NOMEFILZIPCOLL.Item(II)), ".xml", ".xml.p7m"))
+                    NomeFileFirmatoFIRMA.Add(My.Settings.CartellaEntratelMF & "\Entratel_MF_cartelle\file_firmati\" & Replace(System.IO.Path.GetFileName(NOMEFILZIPCOLL.Item(II)), ".xml", ".xml.p7m"))
                 Next
             End If
 
-            If System.IO.File.Exists("C:\WelvaNor\Java\Entratel-Multifile\prog\runFirma.bat") = True Then
+            If System.IO.File.Exists(My.Settings.CartellaEntratelMF & "\prog\runFirma.bat") = True Then
 
                 Dim processCurrent As Process
                 ' The password is the batch's only argument. WaitForExit blocks the calling thread
                 ' until signing ends.
-                processCurrent = Process.Start("C:\WelvaNor\Java\Entratel-Multifile\prog\runFirma.bat", PASSW)
+                processCurrent = Process.Start(My.Settings.CartellaEntratelMF & "\prog\runFirma.bat", PASSW)
                 PIDCONFIG = processCurrent.Id
                 processCurrent.WaitForExit()
                 Dim processExitCode As Integer = -1
@@ -101,7 +101,7 @@ Partial Module basModulo
                 Base.Open()
             Else
 
-                MsgBox("C:\WelvaNor\Java\Entratel-Multifile\prog\runFirma.bat non trovato", MsgBoxStyle.Information, "Controllo:")
+                MsgBox(My.Settings.CartellaEntratelMF & "\prog\runFirma.bat non trovato", MsgBoxStyle.Information, "Controllo:")
             End If
 
         End If
@@ -123,7 +123,7 @@ Partial Module basModulo
             If rs.EOF = False Then
                 If IsDBNull(rs.Fields("ENTRATELMF").Value) = False Then
                     If Len(rs.Fields("ENTRATELMF").Value) > 0 Then
-                        If System.IO.File.Exists("C:\WelvaNor\Java\Entratel-Multifile\prog\ConfiguratoreMultifile.exe") = True Then
+                        If System.IO.File.Exists(My.Settings.CartellaEntratelMF & "\prog\ConfiguratoreMultifile.exe") = True Then
                             ok = True
                         End If
                     End If
@@ -172,7 +172,7 @@ Partial Module basModulo
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
             ServicePointManager.Expect100Continue = True
 
-            eAdd = New System.ServiceModel.EndpointAddress("https://servizi.fatturapa.it/dati-fattura")
+            eAdd = New System.ServiceModel.EndpointAddress(My.Settings.IndirizzoSdI)
             ' Transport security with a certificate credential means the client authenticates with
             ' the certificate imported from the embedded resource.
             myBinding = New ServiceModel.BasicHttpBinding(ServiceModel.BasicHttpSecurityMode.Transport)
@@ -290,7 +290,7 @@ Partial Module basModulo
             Dim NOMEFILERICEVUTA As String = ""
             Dim strDirFilesa As String
 
-            eAdd = New System.ServiceModel.EndpointAddress("https://servizi.fatturapa.it/dati-fattura")
+            eAdd = New System.ServiceModel.EndpointAddress(My.Settings.IndirizzoSdI)
             myBinding = New ServiceModel.BasicHttpBinding(ServiceModel.BasicHttpSecurityMode.Transport)
             RispostaEsito_Type = New sdiFatture.RispostaEsito_Type
             esitoType = New sdiFatture.Esito_Type

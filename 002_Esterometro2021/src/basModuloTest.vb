@@ -40,7 +40,7 @@ Module basModuloTest
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
             ServicePointManager.Expect100Continue = True
-            Dim endpoint As New EndpointAddress("https://testservizi.fatturapa.it/dati-fattura")
+            Dim endpoint As New EndpointAddress(My.Settings.IndirizzoSdITest)
 
 
             ' Transport security with the Certificate credential type presents the client
@@ -66,7 +66,7 @@ Module basModuloTest
             ' Import the certificate and assign it before Open(), because WCF makes
             ' ClientCredentials read-only once the client is opened. The same steps are repeated
             ' in ScaricaEsitoSdiTest.
-            cCertificato.Import(My.Resources.sogei_authclient, "<CERT_PASSWORD>", Cryptography.X509Certificates.X509KeyStorageFlags.DefaultKeySet)
+            cCertificato = New Cryptography.X509Certificates.X509Certificate2(My.Resources.sogei_authclient, "<CERT_PASSWORD>", Cryptography.X509Certificates.X509KeyStorageFlags.DefaultKeySet)
 
             channelFactory.ClientCredentials.ClientCertificate.Certificate = cCertificato
             'Open the ChannelFactory
@@ -150,7 +150,7 @@ Module basModuloTest
         Try
             MsgBox("Ambiente di test")
             Dim cCertificato As New Cryptography.X509Certificates.X509Certificate2
-            Dim endpoint As New EndpointAddress("https://testservizi.fatturapa.it/dati-fattura")
+            Dim endpoint As New EndpointAddress(My.Settings.IndirizzoSdITest)
             Dim nbinding As New System.ServiceModel.BasicHttpBinding(BasicHttpSecurityMode.Transport)
             Dim risp As New sdiFattureTest.RispostaEsito_Type
             Dim esitoFile As New sdiFattureTest.Esito_Type
@@ -180,7 +180,7 @@ Module basModuloTest
             ' The certificate chain is validated by the platform's default validation
             ServicePointManager.ServerCertificateValidationCallback = Nothing
 
-            cCertificato.Import(My.Resources.sogei_authclient, "<CERT_PASSWORD>", Cryptography.X509Certificates.X509KeyStorageFlags.DefaultKeySet)
+            cCertificato = New Cryptography.X509Certificates.X509Certificate2(My.Resources.sogei_authclient, "<CERT_PASSWORD>", Cryptography.X509Certificates.X509KeyStorageFlags.DefaultKeySet)
             channelFactory.ClientCredentials.ClientCertificate.Certificate = cCertificato
 
             channelFactory.Open()

@@ -69,7 +69,7 @@ Public Class frmAnnullamento
             If VersioneDemo() Then
             ElseIf FirmaConEntratelMF() Then
                 ' Collects every existing checked file and signs them all in one FirmaMultiFile
-                ' call. This branch writes neither FILECREATI nor the grid's NOMEFILEDAINVIARE.
+                ' call, which writes FILECREATI; the signed files found go to NOMEFILEDAINVIARE.
                 Dim Errto As New Microsoft.VisualBasic.Collection
                 Dim mIndice As Integer
                 For mIndice = 0 To ListaRighe.Length - 1
@@ -85,13 +85,17 @@ Public Class frmAnnullamento
                         End If
                     End If
                 Next mIndice
-                FirmaMultiFile(Errto, Me)
+                For Each NomeFileCertificato In FirmaMultiFile(Errto, Me)
+                    For Each mRiga In ListaRighe
+                        If System.IO.File.Exists(NomeFileCertificato) AndAlso mRiga.Cells("NOMEFILEDAFIRMARE").Value & ".p7m" = Path.GetFileName(NomeFileCertificato) Then mRiga.Cells("NOMEFILEDAINVIARE").Value = Path.GetFileName(NomeFileCertificato)
+                    Next
+                Next
             Else
                 Dim mIndice As Integer
                 For mIndice = 0 To ListaRighe.Length - 1
                     mRiga = ListaRighe(mIndice)
                     If mRiga.IsChecked Then
-                        NomeFileDaFirmare = PathAllegati & "\FileXml\" & mRiga.Cells("NOMEFILEDAFIRMARE").Value
+                        NomeFileDaFirmare = PathAllegati & "\Filexml\" & mRiga.Cells("NOMEFILEDAFIRMARE").Value
                         If Len(NomeFileDaFirmare) > 0 Then
                             If System.IO.File.Exists(NomeFileDaFirmare) Then
                                 NomeFileCertificato = FirmaFile(NomeFileDaFirmare, Me)
@@ -272,7 +276,7 @@ Public Class frmAnnullamento
                         rs = Nothing
                         ' Format pads to five digits. Progressive 7 gives "IT" & fiscal code &
                         ' "_DF_00007.xml". Values above 99999 simply grow longer.
-                        NomeFileDestinazione = PathAllegati & "\FileXML\IT" & codicefiscale & "_DF_" & Format(mProgressivoInvio, "00000") & ".xml"
+                        NomeFileDestinazione = PathAllegati & "\Filexml\IT" & codicefiscale & "_DF_" & Format(mProgressivoInvio, "00000") & ".xml"
                         If System.IO.File.Exists(NomeFileDestinazione) Then
                             If MsgBox("File " & NomeFileDestinazione & " già esistente. Sovrascrivo?", vbYesNo + vbQuestion + vbDefaultButton2) = vbYes Then
                                 ' The prompt defaults to No.
@@ -286,8 +290,7 @@ Public Class frmAnnullamento
 
                         mRiga.BeginEdit()
                         ' Only the file name is kept. The signing and export steps rebuild the
-                        ' path under PathAllegati, and Windows paths ignore the
-                        ' FileXML/FileXml/Filexml case differences.
+                        ' path under PathAllegati\Filexml.
                         mRiga.Cells("NOMEFILEDAFIRMARE").Value = Path.GetFileName(NomeFileDestinazione)
                         ' InviaElenco sends under this new progressive, not the row's original
                         ' PROGRESSIVOINVIO.
@@ -328,8 +331,8 @@ vaiAvanti:
     End Sub
 
     Private Sub cmdEsporta_Click(sender As Object, e As EventArgs) Handles cmdEsporta.Click
-        ' If GestioneERRORE returns anything other than "N", the End below terminates the whole
-        ' application, not just this handler.
+        ' If GestioneERRORE returns "N", the End below terminates the whole application, not just
+        ' this handler.
         On Error GoTo errHandler
         Dim NomeFileTelematico As String = ""
         Dim DesktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
@@ -364,7 +367,7 @@ vaiAvanti:
                             System.IO.File.Delete(DesktopFolder & "\" & Path.GetFileName(NomeFileTelematico))
                         End If
                     End If
-                    FileCopy(NomeFileTelematico, DesktopFolder & "\" & Path.GetFileName(NomeFileTelematico))
+                    If Not System.IO.File.Exists(DesktopFolder & "\" & Path.GetFileName(NomeFileTelematico)) Then FileCopy(NomeFileTelematico, DesktopFolder & "\" & Path.GetFileName(NomeFileTelematico))
                 End If
             End If
         Next indice
@@ -375,7 +378,7 @@ vaiAvanti:
         Me.Enabled = True
         Exit Sub
 errHandler:
-        If GestioneERRORE(Err.Number, Err.Description, Me.Text & " - cmdTelematico_Click", False) = "N" Then
+        If GestioneERRORE(Err.Number, Err.Description, Me.Text & " - cmdTelematico_Click", False) <> "N" Then
             Resume Next
         End If
         End
@@ -420,7 +423,7 @@ errHandler:
                             ' Replaces any earlier signed copy with the same name.
                             If System.IO.File.Exists(PathAllegati & "\Filefirmati\" & NomeFileFirmato) Then Kill(PathAllegati & "\Filefirmati\" & NomeFileFirmato)
                             System.IO.File.Copy(dlg.FileNames(indice), PathAllegati & "\Filefirmati\" & NomeFileFirmato)
-                            Base.Execute("UPDATE FILECREATI SET NOMEFILEFIRMATO='" & Replace(NomeFileFirmato, "'", "''") & "' WHERE NOMEFILEZIP='" & Replace(mRiga.Cells("NOMEFILEDAFIRMARE").Value, "'", "''") & "'")
+                            Base.Execute("UPDATE FILECREATI SET NOMEFILEFIRMATO='" & Replace(NomeFileFirmato, "'", "''") & "' WHERE NOMEFILEXML='" & Replace(mRiga.Cells("NOMEFILEDAFIRMARE").Value, "'", "''") & "'")
                             mRiga.BeginEdit()
                             mRiga.Cells("NOMEFILEDAINVIARE").Value = NomeFileFirmato
                             mRiga.EndEdit()

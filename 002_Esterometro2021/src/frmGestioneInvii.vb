@@ -662,7 +662,7 @@ Gest_Error:
         ' the quotes are doubled.
         rs.Open("SELECT * FROM FILECREATI WHERE IDINVIO='" & Replace(currentRowCopy.Cells.Item(3).Value & "", "'", "''") & "'", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
         If Not rs.EOF Then
-            NFileCopy = PathAllegati & "\FileXml\" & rs.Fields("NOMEFILEXML").Value
+            NFileCopy = PathAllegati & "\Filexml\" & rs.Fields("NOMEFILEXML").Value
         End If
         rs.Close()
         rs = Nothing
@@ -675,7 +675,7 @@ Gest_Error:
                         File.Delete(FolderToSave & "\" & Path.GetFileName(NFileCopy))
                     End If
                 End If
-                FileCopy(NFileCopy, FolderToSave & "\" & Path.GetFileName(NFileCopy))
+                If Not File.Exists(FolderToSave & "\" & Path.GetFileName(NFileCopy)) Then FileCopy(NFileCopy, FolderToSave & "\" & Path.GetFileName(NFileCopy))
 
             End If
         End If

@@ -27,6 +27,7 @@ Partial Public Class frmModello
                 ' InviaFile makes FormClosing open frmInvioTelematico instead of
                 ' frmGestioneModello, whether the user saves or discards.
                 InviaFile = True
+                ControllaUscita = True
                 On Error Resume Next
                 Me.Close()
                 On Error GoTo 0
