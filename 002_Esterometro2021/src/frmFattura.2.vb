@@ -240,7 +240,7 @@ errlb:
     Private Function TestoNatura(ByVal CodiceNatura As String) As String
         Dim Risultato As String = ""
 
-        If CodiceNatura = "N1" Then Risultato = "N1 escluse ex art.15"
+        If CodiceNatura = "N1" Then Risultato = "N1   escluse ex art.15"
         If CodiceNatura = "N2.1" Then Risultato = "N2.1 non soggette ad IVA ai sensi degli artt. da 7 a 7-septies del DPR 633/72"
         If CodiceNatura = "N2.2" Then Risultato = "N2.2 non soggette - altri casi"
         If CodiceNatura = "N3.1" Then Risultato = "N3.1 non imponibili - esportazioni"
@@ -249,9 +249,9 @@ errlb:
         If CodiceNatura = "N3.4" Then Risultato = "N3.4 non imponibili - operazioni assimilate alle cessioni all'esportazione"
         If CodiceNatura = "N3.5" Then Risultato = "N3.5 non imponibili - a seguito di dichiarazioni d'intento"
         If CodiceNatura = "N3.6" Then Risultato = "N3.6 non imponibili - altre operazioni che non concorrono alla formazione del plafond"
-        If CodiceNatura = "N4" Then Risultato = "N4 esenti"
-        If CodiceNatura = "N5" Then Risultato = "N5 regime del margine / IVA non esposta in fattura"
-        If CodiceNatura = "N7" Then Risultato = "N7 IVA assolta in altro stato UE"
+        If CodiceNatura = "N4" Then Risultato = "N4   esenti"
+        If CodiceNatura = "N5" Then Risultato = "N5   regime del margine / IVA non esposta in fattura"
+        If CodiceNatura = "N7" Then Risultato = "N7   IVA assolta in altro stato UE"
         Return Risultato
     End Function
 

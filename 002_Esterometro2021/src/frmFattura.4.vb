@@ -52,8 +52,7 @@ Partial Public Class frmFattura
 
         basModulo.ERRORI = Cerrori
 
-        ' Resets all 11 slots, 0 to 10, so nothing is left over from an earlier save. Slot 10 is
-        ' never filled by the loop below and always stays at these values.
+        ' Resets all 11 slots, 0 to 10, so nothing is left over from an earlier save.
         For i = 0 To 10
             basModulo.ImponibileImporto(i) = 0
             basModulo.Imposta(i) = 0
@@ -69,9 +68,8 @@ Partial Public Class frmFattura
         ' i at its reset values.
         For i As Integer = 0 To rptcListaCormpo.RowCount - 1
             riga = rptcListaCormpo.GetRow(i)
-            ' Only the first 10 grid rows are stored. With 12 rows, rows 10 and 11 are dropped
-            ' without notice.
-            If i < 10 Then
+            ' Only the first 11 grid rows fit the slots 0 to 10.
+            If i <= 10 Then
                 If Not riga Is Nothing Then
                     If riga.RowType = Janus.Windows.GridEX.RowType.Record Then
                         ' The conversions have no null check and Salva has no handler, so every
@@ -101,7 +99,7 @@ Partial Public Class frmFattura
     End Sub
     Private Sub cmdCancel_Click(sender As System.Object, e As System.EventArgs) Handles cmdCancel.Click
         ' DefaultButton2 makes No the default, so pressing Enter keeps the edits.
-        If MsgBox("Annullare le modifiche in corso?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "Annulla") = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Annullare le modifiche in corso?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "Annulla") = MsgBoxResult.No Then Me.DialogResult = DialogResult.None : Exit Sub
         Me.Close()
         Me.Dispose()
     End Sub

@@ -616,7 +616,6 @@ Partial Class frmFattura
         'cmdRettifica
         '
         Me.cmdRettifica.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.cmdRettifica.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.cmdRettifica.Location = New System.Drawing.Point(432, 68)
         Me.cmdRettifica.Name = "cmdRettifica"
         Me.cmdRettifica.Size = New System.Drawing.Size(91, 21)

@@ -32,6 +32,15 @@ Public Class Ambiente
     End Function
 
     Public Sub New()
+        ' frmStart_Load: Italian culture with fixed separators.
+        Dim Cultura As New Globalization.CultureInfo("it-IT")
+        Cultura.NumberFormat.CurrencyDecimalSeparator = ","
+        Cultura.NumberFormat.CurrencyGroupSeparator = "."
+        Cultura.NumberFormat.NumberDecimalSeparator = ","
+        Cultura.NumberFormat.NumberGroupSeparator = "."
+        Cultura.DateTimeFormat.DateSeparator = "/"
+        Cultura.DateTimeFormat.TimeSeparator = ":"
+        Threading.Thread.CurrentThread.CurrentCulture = Cultura
         Directory.CreateDirectory(Cartella)
         Sqlite(Db, ".read '" & Path.Combine(Radice, "002_Esterometro2021", "src", "Dati2021.sql") & "'")
         SaveSetting("Esterometro2021", "Costanti", "Connessione", Db)
