@@ -605,6 +605,22 @@ errori:
     End Sub
 
     ''' <summary>
+    ''' Contatore degli invii del trasmittente CF (0 se non ne ha ancora uno): le importazioni delle
+    ''' aziende lo ripassano a SalvaAZIENDE, che altrimenti lo riporterebbe a 0.
+    ''' </summary>
+    Public Function ProgressivoInvioTrasmittente(ByVal CF As String) As Long
+        Dim Cmd As New ADODB.Command
+        Cmd.ActiveConnection = Base
+        Cmd.CommandType = ADODB.CommandTypeEnum.adCmdText
+        Cmd.CommandText = "SELECT NRPROGRESSIVOINVIO FROM PROGRESSIVOINVIO WHERE CODICEFISCALE=?"
+        Cmd.Parameters.Append(Cmd.CreateParameter("CF", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(CF)), CF & ""))
+        Dim Rs As New ADODB.Recordset
+        Rs.Open(Cmd, , ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
+        If Not Rs.EOF Then ProgressivoInvioTrasmittente = Val(Rs.Fields(0).Value & "")
+        Rs.Close()
+    End Function
+
+    ''' <summary>
     ''' Picks the next free company code, starting from the current row count of AZIENDE. Example:
     ''' three rows coded 1, 2 and 3 give the candidate "3". That code is taken, so the next try is 3
     ''' + 1 = "4". An empty table yields "0".

@@ -68,8 +68,7 @@ Public Class frmImportAziendaAbaco
 
     Private Sub Importa()
 
-        ' If GestioneERRORE returns N, the failing statement is skipped and the loop goes on;
-        ' otherwise the remaining rows are not imported.
+        ' Unless GestioneERRORE returns "N", the failing statement is skipped and the loop goes on.
         On Error GoTo errori
 
         Dim RsImportAziende As New ADODB.Recordset
@@ -123,7 +122,7 @@ Public Class frmImportAziendaAbaco
                     End If
 
 
-                    SalvaAZIENDE(CodFis, "IT", Piva, RagSoc, "", "", Indirizzo, Cilico, CAP, Comune, Prov, "IT", "", "", "", "", "", "", "", "", "", "", "", True, False, False, riga.Cells(3).Value, CodFis, 0L)
+                    SalvaAZIENDE(CodFis, "IT", Piva, RagSoc, "", "", Indirizzo, Cilico, CAP, Comune, Prov, "IT", "", "", "", "", "", "", "", "", "", "", "", True, False, False, riga.Cells(3).Value, CodFis, ProgressivoInvioTrasmittente(CodFis))
 
                     RsImportAziende.Close()
 
@@ -136,7 +135,7 @@ Public Class frmImportAziendaAbaco
         Exit Sub
 
 errori:
-        If GestioneERRORE(Err.Number, Err.Description, Me.Text & " Importa", False) = "N" Then
+        If GestioneERRORE(Err.Number, Err.Description, Me.Text & " Importa", False) <> "N" Then
             Resume Next
         Else
             Exit Sub

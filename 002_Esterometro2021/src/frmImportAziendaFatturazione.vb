@@ -146,7 +146,7 @@ Public Class frmImportAziendaFatturazione
                         Provincia = RSRIGHE.Fields("Provincia").Value
                     End If
 
-                    SalvaAZIENDE(CodiceFiscale, "IT", PartitaIVA, RagioneSociale, "", "", Indirizzo, Civico, CAP, Comune, Provincia, "IT", "", "", "", "", "", "", "", "", "", "", "", False, True, False, irow.Cells(3).Value, CodiceFiscale, 0)
+                    SalvaAZIENDE(CodiceFiscale, "IT", PartitaIVA, RagioneSociale, "", "", Indirizzo, Civico, CAP, Comune, Provincia, "IT", "", "", "", "", "", "", "", "", "", "", "", False, True, False, irow.Cells(3).Value, CodiceFiscale, ProgressivoInvioTrasmittente(CodiceFiscale))
 
                     ' RSRIGHE is reused for every imported row, so it must be closed here before
                     ' the next Open.

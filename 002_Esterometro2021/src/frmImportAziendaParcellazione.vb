@@ -99,7 +99,7 @@ Public Class frmImportAziendaParcellazione
                             provincia = rsElencoAziende.Fields("Provincia").Value
                         End If
 
-                        Call SalvaAZIENDE((CodiceFisc), "IT", PartitaIVA, (strRagioneSociale), "", "", indirizzo, numerocivico, cap, comune, provincia, ("IT"), "", "", "", "", "", "", "", "", "", "", "", False, False, True, objRow.Cells(3).Value, (CodiceFisc), 0)
+                        Call SalvaAZIENDE((CodiceFisc), "IT", PartitaIVA, (strRagioneSociale), "", "", indirizzo, numerocivico, cap, comune, provincia, ("IT"), "", "", "", "", "", "", "", "", "", "", "", False, False, True, objRow.Cells(3).Value, (CodiceFisc), ProgressivoInvioTrasmittente(CodiceFisc))
                         ' The same recordset is opened again for the next ticked row, so it must
                         ' be closed here first.
                         rsElencoAziende.Close()

@@ -2,10 +2,11 @@ Imports System.Globalization
 Imports System.IO
 
 ''' <summary>
-''' Importa un file CSV (Excel, separatore ;) nell'elenco delle fatture emesse o ricevute della
-''' comunicazione aperta. Una riga per riga IVA; le righe consecutive con la stessa controparte,
-''' tipo, data e numero formano un documento (al massimo 11 righe IVA). La prima riga, se inizia
-''' con IdPaese, è l'intestazione. Un file con una riga non valida non si importa.
+''' Importa un file CSV (Excel: separatore ;, testo ANSI o UTF-8 con BOM) nell'elenco delle
+''' fatture emesse o ricevute della comunicazione aperta. Una riga per riga IVA; le righe
+''' consecutive con la stessa controparte, tipo, data e numero formano un documento (al massimo
+''' 11 righe IVA). La prima riga, se inizia con IdPaese, è l'intestazione. Un file con una riga
+''' non valida non si importa.
 ''' </summary>
 Public Class frmImportaCSV
 
@@ -64,7 +65,7 @@ Public Class frmImportaCSV
     Private Function LeggiCSV(ByVal NomeFile As String, ByRef Errore As String) As List(Of String())
         Dim Righe As New List(Of String())
         Dim NColonne As Integer = Split(Colonne, ";").Length
-        Using Lettore As New FileIO.TextFieldParser(NomeFile, System.Text.Encoding.UTF8)
+        Using Lettore As New FileIO.TextFieldParser(NomeFile, System.Text.Encoding.GetEncoding(1252), True)
             Lettore.SetDelimiters(";")
             Lettore.HasFieldsEnclosedInQuotes = True
             Lettore.TrimWhiteSpace = True
