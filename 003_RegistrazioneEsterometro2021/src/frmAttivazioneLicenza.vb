@@ -176,7 +176,7 @@ Public Class frmAttivazioneLicenza
 #Region "Apertura in modalita windows del link proveniente da internet"
     ''' <summary>
     ''' The URL is opened with the shell. If that throws, the Windows "Open with" dialog is shown
-    ''' for it instead (xdg-open on Linux, where Mono's shell start of a URL fails).
+    ''' for it instead.
     ''' </summary>
     Public Sub ApriLink(ByVal ILink As String)
         Dim proc = New Process()
@@ -190,8 +190,8 @@ Public Class frmAttivazioneLicenza
 
         Catch ex As Exception
 
-            proc.StartInfo.FileName = If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "rundll32.exe")
-            proc.StartInfo.Arguments = If(Environment.OSVersion.Platform = PlatformID.Unix, "", "shell32.dll,OpenAs_RunDLL ") & ILink
+            proc.StartInfo.FileName = "rundll32.exe"
+            proc.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
             proc.Start()
         End Try
     End Sub

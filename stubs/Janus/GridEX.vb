@@ -118,9 +118,9 @@ Namespace Janus.Windows.GridEX
         End Property
         Public WriteOnly Property CurrentColumn As GridEXColumn
             Set(ByVal value As GridEXColumn)
-                Dim i As Integer = _root.Columns.IndexOf(value)
-                If i < 0 OrElse _corrente < 0 Then Return
                 Aggiorna()
+                Dim i As Integer = IndiceVista(value)
+                If i < 0 OrElse _corrente < 0 Then Return
                 Try
                     If Columns(i).Visible Then CurrentCell = Rows(_corrente).Cells(i)
                 Catch
@@ -335,8 +335,23 @@ Namespace Janus.Windows.GridEX
             MostraSelezione()
         End Sub
 
+        ' The DataGridView column showing a grid column (its Tag), -1 when none; the row check box column has no Tag.
+        Private Function IndiceVista(ByVal c As GridEXColumn) As Integer
+            For i As Integer = 0 To Columns.Count - 1
+                If Columns(i).Tag Is c Then Return i
+            Next
+            Return -1
+        End Function
+
         Private Sub CostruisciColonne()
             Columns.Clear()
+            If _root.RowCheck Then
+                Dim sel As New DataGridViewCheckBoxColumn()
+                sel.Name = "__check"
+                sel.HeaderText = ""
+                sel.Width = 24
+                Columns.Add(sel)
+            End If
             For Each c As GridEXColumn In _root.Columns
                 Dim dc As DataGridViewColumn
                 Select Case c.Kind
@@ -370,14 +385,6 @@ Namespace Janus.Windows.GridEX
                 If c.Kind = "number" Then dc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                 Columns.Add(dc)
             Next
-            If _root.RowCheck Then
-                Dim sel As New DataGridViewCheckBoxColumn()
-                sel.Name = "__check"
-                sel.HeaderText = ""
-                sel.Width = 24
-                Columns.Add(sel)
-                sel.DisplayIndex = 0
-            End If
             CostruisciFiltri()
         End Sub
 
@@ -404,7 +411,7 @@ Namespace Janus.Windows.GridEX
                             If Convert.ToString(dd.ValoreDi(dr)) = testo Then testo = dd.TestoDi(dr) : Exit For
                         Next
                     End If
-                    Dim cb As DataGridViewComboBoxColumn = TryCast(Columns(_root.Columns.IndexOf(c)), DataGridViewComboBoxColumn)
+                    Dim cb As DataGridViewComboBoxColumn = TryCast(Columns(IndiceVista(c)), DataGridViewComboBoxColumn)
                     If cb IsNot Nothing AndAlso Not cb.Items.Contains(testo) Then cb.Items.Add(testo)
                     Return testo
             End Select
@@ -415,15 +422,14 @@ Namespace Janus.Windows.GridEX
             If _strutturaCambiata Then Return
             _sync += 1
             Try
-                Dim n As Integer = _root.Columns.Count
                 Dim valori(Columns.Count - 1) As Object
-                For i As Integer = 0 To Math.Min(n, Columns.Count) - 1
-                    valori(i) = ValoreVista(r, _root.Columns(i))
+                For i As Integer = 0 To Columns.Count - 1
+                    Dim c As GridEXColumn = TryCast(Columns(i).Tag, GridEXColumn)
+                    valori(i) = If(c Is Nothing, CObj(r.IsChecked), ValoreVista(r, c))
                 Next
-                If _root.RowCheck AndAlso Columns.Count > n Then valori(n) = r.IsChecked
                 Dim idx As Integer = Rows.Add(valori)
-                ApplicaStili(r, idx)
                 RaiseEvent FormattingRow(Me, New RowLoadEventArgs(r))
+                ApplicaStili(r, idx)
             Finally
                 _sync -= 1
             End Try
@@ -431,8 +437,8 @@ Namespace Janus.Windows.GridEX
 
         Private Sub ApplicaStili(ByVal r As GridEXRow, ByVal idx As Integer)
             For Each kv As KeyValuePair(Of GridEXColumn, GridEXFormatStyle) In r.Stili
-                Dim i As Integer = _root.Columns.IndexOf(kv.Key)
-                If i < 0 OrElse i >= Columns.Count OrElse kv.Value Is Nothing Then Continue For
+                Dim i As Integer = IndiceVista(kv.Key)
+                If i < 0 OrElse kv.Value Is Nothing Then Continue For
                 Dim st As DataGridViewCellStyle = Rows(idx).Cells(i).Style
                 st.ForeColor = kv.Value.ForeColor
                 If kv.Value.BackColor <> Color.Empty Then st.BackColor = kv.Value.BackColor
@@ -444,9 +450,11 @@ Namespace Janus.Windows.GridEX
         Friend Sub AggiornaCellaVista(ByVal r As GridEXRow, ByVal c As GridEXColumn)
             If _sync > 0 Then Return
             If _strutturaCambiata OrElse _vistaCambiata Then Invalidate() : Return
-            Dim i As Integer = _root.Columns.IndexOf(c)
-            If i < 0 Then Return
-            If i >= Columns.Count Then StrutturaCambiata() : Return
+            Dim i As Integer = IndiceVista(c)
+            If i < 0 Then
+                If _root.Columns.IndexOf(c) >= 0 Then StrutturaCambiata()
+                Return
+            End If
             If r.ViewIndex < 0 OrElse r.ViewIndex >= Rows.Count Then Return
             _sync += 1
             Try
@@ -459,14 +467,18 @@ Namespace Janus.Windows.GridEX
         Friend Sub RigaCambiata(ByVal r As GridEXRow)
             If _sync > 0 OrElse _strutturaCambiata OrElse _vistaCambiata Then Return
             If _root.FilterCondition IsNot Nothing OrElse _filtriRiga.Count > 0 Then VistaCambiata() : Return
-            If _root.RowCheck AndAlso r.ViewIndex >= 0 AndAlso r.ViewIndex < Rows.Count AndAlso Columns.Count > _root.Columns.Count Then
+            If _root.RowCheck AndAlso r.ViewIndex >= 0 AndAlso r.ViewIndex < Rows.Count AndAlso Columns.Count > 0 AndAlso Columns(0).Tag Is Nothing Then
                 _sync += 1
-                Rows(r.ViewIndex).Cells(_root.Columns.Count).Value = r.IsChecked
+                Rows(r.ViewIndex).Cells(0).Value = r.IsChecked
                 _sync -= 1
             End If
             For Each c As GridEXColumn In _root.Columns
                 If c.Kind = "selector" Then AggiornaCellaVista(r, c)
             Next
+            If r.ViewIndex >= 0 AndAlso r.ViewIndex < Rows.Count Then
+                RaiseEvent FormattingRow(Me, New RowLoadEventArgs(r))
+                ApplicaStili(r, r.ViewIndex)
+            End If
         End Sub
 
         Friend Sub MostraSelezione()
@@ -497,13 +509,38 @@ Namespace Janus.Windows.GridEX
             Aggiorna()
         End Sub
 
+        ' The current row and the selection follow the DataGridView only when the user moves them (mouse or keys);
+        ' the DataGridView's own resets (when shown, focused) are undone.
+        Private _utente As Boolean
+        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+            _utente = True
+            Try
+                MyBase.OnMouseDown(e)
+            Finally
+                _utente = False
+            End Try
+        End Sub
+        Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
+            _utente = True
+            Try
+                Return MyBase.ProcessDataGridViewKey(e)
+            Finally
+                _utente = False
+            End Try
+        End Function
+        Private Sub Ripristina()
+            If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf MostraSelezione))
+        End Sub
         Protected Overrides Sub OnCurrentCellChanged(ByVal e As EventArgs)
             MyBase.OnCurrentCellChanged(e)
-            If _sync = 0 AndAlso CurrentCell IsNot Nothing Then _corrente = CurrentCell.RowIndex
+            If _sync > 0 Then Return
+            If Not _utente Then Ripristina() : Return
+            If CurrentCell IsNot Nothing Then _corrente = CurrentCell.RowIndex
         End Sub
         Protected Overrides Sub OnSelectionChanged(ByVal e As EventArgs)
             MyBase.OnSelectionChanged(e)
             If _sync > 0 Then Return
+            If Not _utente Then Ripristina() : Return
             SelectedItems.Posizioni.Clear()
             For Each dr As DataGridViewRow In SelectedRows
                 SelectedItems.Posizioni.Add(dr.Index)
@@ -515,9 +552,9 @@ Namespace Janus.Windows.GridEX
         End Sub
         Protected Overrides Sub OnCellContentClick(ByVal e As DataGridViewCellEventArgs)
             MyBase.OnCellContentClick(e)
-            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse e.ColumnIndex >= _root.Columns.Count Then Return
-            Dim c As GridEXColumn = _root.Columns(e.ColumnIndex)
-            If c.Kind = "link" Then
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+            Dim c As GridEXColumn = TryCast(Columns(e.ColumnIndex).Tag, GridEXColumn)
+            If c IsNot Nothing AndAlso c.Kind = "link" Then
                 _corrente = e.RowIndex
                 RaiseEvent LinkClicked(Me, New ColumnActionEventArgs(c))
             End If
@@ -534,13 +571,13 @@ Namespace Janus.Windows.GridEX
             If _sync > 0 OrElse e.RowIndex < 0 OrElse e.RowIndex >= _vista.Count OrElse e.ColumnIndex < 0 Then Return
             Dim r As GridEXRow = _vista(e.RowIndex)
             Dim v As Object = Rows(e.RowIndex).Cells(e.ColumnIndex).Value
-            If e.ColumnIndex >= _root.Columns.Count Then
+            Dim c As GridEXColumn = TryCast(Columns(e.ColumnIndex).Tag, GridEXColumn)
+            If c Is Nothing Then
                 _sync += 1
                 r.IsChecked = CBool(If(v, False))
                 _sync -= 1
                 Return
             End If
-            Dim c As GridEXColumn = _root.Columns(e.ColumnIndex)
             _sync += 1
             Try
                 If c.Kind = "dropdown" Then
@@ -580,10 +617,11 @@ Namespace Janus.Windows.GridEX
                 Return
             End If
             ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
-            ColumnHeadersHeight = 44
-            ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
-            For i As Integer = 0 To Math.Min(Columns.Count, _root.Columns.Count) - 1
-                Dim c As GridEXColumn = _root.Columns(i)
+            ColumnHeadersHeight = 46
+
+            For i As Integer = 0 To Columns.Count - 1
+                Dim c As GridEXColumn = TryCast(Columns(i).Tag, GridEXColumn)
+                If c Is Nothing Then Continue For
                 Dim t As New TextBox()
                 t.Tag = c
                 t.BorderStyle = BorderStyle.FixedSingle
@@ -604,10 +642,20 @@ Namespace Janus.Windows.GridEX
         Private Sub PosizionaFiltri()
             For i As Integer = 0 To _caselleFiltro.Count - 1
                 Dim t As TextBox = _caselleFiltro(i)
-                Dim rett As Rectangle = GetColumnDisplayRectangle(i, False)
-                t.Visible = Columns(i).Visible AndAlso rett.Width > 0
+                Dim j As Integer = IndiceVista(CType(t.Tag, GridEXColumn))
+                Dim rett As Rectangle = GetColumnDisplayRectangle(j, False)
+                t.Visible = Columns(j).Visible AndAlso rett.Width > 0
                 If t.Visible Then t.SetBounds(rett.X + 1, ColumnHeadersHeight - 22, rett.Width - 2, 20)
             Next
+        End Sub
+        ' With the filter row the header text goes in the upper half, above the boxes.
+        Protected Overrides Sub OnCellPainting(ByVal e As DataGridViewCellPaintingEventArgs)
+            MyBase.OnCellPainting(e)
+            If e.RowIndex <> -1 OrElse e.ColumnIndex < 0 OrElse _filterMode = FilterMode.None OrElse e.Handled Then Return
+            e.PaintBackground(e.ClipBounds, False)
+            Dim r As Rectangle = e.CellBounds
+            TextRenderer.DrawText(e.Graphics, Convert.ToString(e.FormattedValue), If(e.CellStyle.Font, Font), New Rectangle(r.X + 2, r.Y + 2, r.Width - 4, r.Height - 24), If(e.CellStyle.ForeColor.IsEmpty, SystemColors.ControlText, e.CellStyle.ForeColor), TextFormatFlags.Left Or TextFormatFlags.Top Or TextFormatFlags.EndEllipsis)
+            e.Handled = True
         End Sub
         Protected Overrides Sub OnColumnWidthChanged(ByVal e As DataGridViewColumnEventArgs)
             MyBase.OnColumnWidthChanged(e)

@@ -30,6 +30,10 @@ Namespace Janus.Windows.GridEX
             _pagina += 1
             Dim m As Rectangle = e.MarginBounds
             Dim g As Graphics = e.Graphics
+            ' Keeps to the page actually drawn on (a preview may give a portrait page for a landscape setting).
+            Dim vis As RectangleF = g.VisibleClipBounds
+            If vis.Width > 0 AndAlso m.Right > vis.Right Then m.Width = Math.Max(100, CInt(vis.Right) - 2 * m.Left)
+            If vis.Height > 0 AndAlso m.Bottom > vis.Bottom Then m.Height = Math.Max(100, CInt(vis.Bottom) - 2 * m.Top)
             Using f As New Font("Arial", 8), fb As New Font("Arial", 8, FontStyle.Bold), ft As New Font("Arial", 11, FontStyle.Bold)
                 Dim centro As New StringFormat() With {.Alignment = StringAlignment.Center}
                 Dim y As Single = m.Top
@@ -69,7 +73,7 @@ Namespace Janus.Windows.GridEX
                         Using b As New SolidBrush(If(st IsNot Nothing AndAlso st.ForeColor <> Color.Empty, st.ForeColor, Color.Black))
                             Dim testo As String = cella.Text
                             If c.Kind = "check" OrElse c.Kind = "selector" Then testo = If(testo.ToLowerInvariant = "true" OrElse testo = "1", "X", "")
-                            g.DrawString(testo, f, b, New RectangleF(x + 2, y + 2, w - 4, alt - 2))
+                            g.DrawString(testo, f, b, New RectangleF(x + 2, y + 2, w - 4, alt - 2), If(c.Kind = "number", New StringFormat() With {.Alignment = StringAlignment.Far}, StringFormat.GenericDefault))
                         End Using
                         x += w
                     Next

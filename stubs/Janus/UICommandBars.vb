@@ -185,6 +185,7 @@ Namespace Janus.Windows.UI.CommandBars
                     voce = mi
                 End If
                 voce.Tag = c
+                voce.AutoToolTip = False
                 voce.ToolTipText = If(c.ToolTipText <> "", c.ToolTipText, mc.ToolTipText)
                 Dim idx As Integer = If(c.ImageIndex >= 0, c.ImageIndex, mc.ImageIndex)
                 If idx >= 0 AndAlso m IsNot Nothing AndAlso m.ImageList IsNot Nothing AndAlso idx < m.ImageList.Images.Count Then voce.Image = m.ImageList.Images(idx)

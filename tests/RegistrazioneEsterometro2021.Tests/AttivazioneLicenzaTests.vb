@@ -156,10 +156,16 @@ Public Class AttivazioneLicenzaTests
 
     <Fact>
     Public Sub AcquistaApreIlListinoEFinisceSenzaLicenza()
-        ' xdg-open (generic, no desktop) hands the URL to $BROWSER: here a script that writes it down.
+        ' Mono's shell start of a URL fails, so ApriLink's fallback runs rundll32 (the stand-in in stubs/rundll32, on PATH),
+        ' whose xdg-open (generic, no desktop) hands the URL to $BROWSER: here a script that writes it down.
         Dim Browser As String = Path.Combine(Cartella, "browser.sh"), Url As String = Path.Combine(Cartella, "url.txt")
         File.WriteAllText(Browser, "#!/bin/sh" & vbLf & "echo ""$1"" > """ & Url & """" & vbLf)
         Process.Start("chmod", "+x """ & Browser & """").WaitForExit()
+        Dim Radice As String = AppDomain.CurrentDomain.BaseDirectory, PathPrima As String = Environ("PATH")
+        While Not Directory.Exists(Path.Combine(Radice, "stubs", "rundll32"))
+            Radice = Path.GetDirectoryName(Radice.TrimEnd("/"c))
+        End While
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(Radice, "stubs", "rundll32") & ":" & PathPrima)
         Environment.SetEnvironmentVariable("BROWSER", Browser)
         Try
             Dim cReg = Avvia()
@@ -173,6 +179,7 @@ Public Class AttivazioneLicenzaTests
             Assert.Equal("https://www.shop.example/prodotti/esterometro/listino.aspx", File.ReadAllText(Url).Trim())
         Finally
             Environment.SetEnvironmentVariable("BROWSER", Nothing)
+            Environment.SetEnvironmentVariable("PATH", PathPrima)
         End Try
     End Sub
 End Class
