@@ -404,8 +404,8 @@ Partial Module basModulo
                     Dim Stream33 As StreamWriter
                     Dim Stringa As String
 
-                    ' CreateText overwrites the batch file, so every call runs a freshly written
-                    ' command.
+                    ' CreateText overwrites the batch file on every call; the command it holds is
+                    ' run directly (Mono cannot run a .bat), as in the branches below.
                     Stream33 = File.CreateText(PathAllegati & "\LAruba.bat")
                     Stringa = sPathAruba & " " & Chr(34) & NOMEFILZIP & Chr(34)
                     Stream33.WriteLine("@ECHO OFF")

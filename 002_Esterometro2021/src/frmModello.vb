@@ -78,7 +78,8 @@ Partial Public Class frmModello
     Dim Elenco As String
     ''' <summary>
     ''' The adapters and datasets are Public, so code outside the form can read or replace them.
-    ''' Each one is Nothing until assigned, and using it earlier throws a NullReferenceException.
+    ''' The adapters are Nothing until assigned (the datasets start empty and are filled by
+    ''' RiempiDaRecordset).
     ''' They are declared as adapter and dataset pairs with matching suffixes; keep each adapter
     ''' with the dataset of the same suffix when filling or updating.
     ''' </summary>
@@ -89,7 +90,7 @@ Partial Public Class frmModello
 
     ''' <summary>
     ''' This is the second set of adapter and dataset pairs, with the same Public visibility and the
-    ''' same Nothing starting value as the set above.
+    ''' same starting values as the set above.
     ''' </summary>
     Public daAT As OleDb.OleDbDataAdapter
     Public dsAT As New DataSet

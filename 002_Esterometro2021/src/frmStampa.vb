@@ -41,7 +41,7 @@ Public Class frmStampa
             Dim rors As New Recordset
             rors.Open("SELECT VENDITE_TESTATA.*, VENDITE_CORPO.* FROM VENDITE_TESTATA INNER JOIN VENDITE_CORPO ON (VENDITE_TESTATA.IDTESTATA = VENDITE_CORPO.IDTESTATA) AND (VENDITE_TESTATA.IDCOMUNICAZIONE = VENDITE_CORPO.IDCOMUNICAZIONE) " & Where & ";", basModulo.Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             ' ADO raises an error on MoveLast when the recordset is empty. On a filled keyset
-            ' cursor the move fetches every row before the adapter copies them.
+            ' cursor the move fetches every row before RiempiDaRecordset copies them.
             If Not rors.EOF Then rors.MoveLast() : rors.MoveFirst()
             ' The joined header and line columns all go into one table named after the header
             ' table, and the grid binds to that name.

@@ -2696,8 +2696,6 @@ namespace Janus.Windows.CalendarCombo
 				return true;
 			if (c == "m")
 				return true;
-			if (c == "s")
-				return true;
 			if (c == "t")
 				return true;
 			return false;

@@ -4,7 +4,7 @@ Namespace ADODB
     Public Class Command
         Public Property ActiveConnection As Connection
         Public Property CommandText As String = ""
-        Public Property CommandType As CommandTypeEnum = CommandTypeEnum.adCmdUnspecified
+        Public Property CommandType As CommandTypeEnum = CType(-1, CommandTypeEnum)
         Public ReadOnly Property Parameters As New Parameters
 
         Public Function CreateParameter(Optional Name As String = "", Optional Type As DataTypeEnum = DataTypeEnum.adVarWChar, Optional Direction As ParameterDirectionEnum = ParameterDirectionEnum.adParamInput, Optional Size As Integer = 0, Optional Value As Object = Nothing) As Parameter

@@ -2,7 +2,6 @@
 Namespace ADODB
 
     Public Enum CommandTypeEnum
-        adCmdUnspecified = -1
         adCmdText = 1
     End Enum
 
@@ -12,7 +11,6 @@ Namespace ADODB
     End Enum
 
     Public Enum CursorTypeEnum
-        adOpenUnspecified = -1
         adOpenForwardOnly = 0
         adOpenKeyset = 1
         adOpenDynamic = 2
@@ -25,7 +23,6 @@ Namespace ADODB
     End Enum
 
     Public Enum LockTypeEnum
-        adLockUnspecified = -1
         adLockReadOnly = 1
         adLockOptimistic = 3
     End Enum

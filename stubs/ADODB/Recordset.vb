@@ -64,7 +64,7 @@ Namespace ADODB
             End Get
         End Property
 
-        Public Sub Open(Source As Object, Optional ActiveConnection As Object = Nothing, Optional CursorType As CursorTypeEnum = CursorTypeEnum.adOpenUnspecified, Optional LockType As LockTypeEnum = LockTypeEnum.adLockUnspecified, Optional Options As Integer = -1)
+        Public Sub Open(Source As Object, Optional ActiveConnection As Object = Nothing, Optional CursorType As CursorTypeEnum = CType(-1, CursorTypeEnum), Optional LockType As LockTypeEnum = CType(-1, LockTypeEnum), Optional Options As Integer = -1)
             If mAperto Then Throw New InvalidOperationException("Operation is not allowed when the object is open.")
             Dim parametri As Parameters = Nothing
             Dim sql As String
@@ -77,8 +77,8 @@ Namespace ADODB
                 sql = CStr(Source)
             End If
             mConn = DirectCast(ActiveConnection, Connection)
-            mCursore = If(CursorType = CursorTypeEnum.adOpenUnspecified, CursorTypeEnum.adOpenForwardOnly, CursorType)
-            mBlocco = If(LockType = LockTypeEnum.adLockUnspecified, LockTypeEnum.adLockReadOnly, LockType)
+            mCursore = If(CursorType = CType(-1, CursorTypeEnum), CursorTypeEnum.adOpenForwardOnly, CursorType)
+            mBlocco = If(LockType = CType(-1, LockTypeEnum), LockTypeEnum.adLockReadOnly, LockType)
             mServer = mConn.CursorLocation <> CursorLocationEnum.adUseClient
             ' A bare (bracketed) table name opens the whole table.
             Dim m As Match = Regex.Match(sql, "^\s*\[?([\w ]+?)\]?\s*$")

@@ -6,7 +6,7 @@ Namespace Chilkat
     Public Class Csv
         Public Property HasColumnNames As Boolean
         Public Property Delimiter As String = ","
-        Public Property LastErrorText As String = ""
+        Public ReadOnly Property LastErrorText As String = ""
 
         Private Righe As New List(Of String())
 
@@ -19,10 +19,10 @@ Namespace Chilkat
                 For Each Linea In Linee
                     Righe.Add(Linea.Split(New String() {Delimiter}, StringSplitOptions.None))
                 Next
-                LastErrorText = ""
+                _LastErrorText = ""
                 Return True
             Catch ex As Exception
-                LastErrorText = "LoadFile: " & path & ": " & ex.Message
+                _LastErrorText = "LoadFile: " & path & ": " & ex.Message
                 Return False
             End Try
         End Function

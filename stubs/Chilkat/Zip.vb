@@ -6,7 +6,7 @@ Namespace Chilkat
 
     Public Class PercentDoneEventArgs
         Inherits EventArgs
-        Public ReadOnly PercentDone As Integer
+        Friend ReadOnly PercentDone As Integer
         Public Sub New(ByVal Percento As Integer)
             PercentDone = Percento
         End Sub

@@ -22,6 +22,7 @@ Public Class Ambiente
     Private WithEvents Orologio As New Timer With {.Interval = 50, .Enabled = True}
 
     Public Shared ReadOnly Radice As String = TrovaRadice()
+    Private ReadOnly ConnessionePrima As String
 
     Private Shared Function TrovaRadice() As String
         Dim r As String = AppDomain.CurrentDomain.BaseDirectory
@@ -43,6 +44,7 @@ Public Class Ambiente
         Threading.Thread.CurrentThread.CurrentCulture = Cultura
         Directory.CreateDirectory(Cartella)
         Sqlite(Db, ".read '" & Path.Combine(Radice, "002_Esterometro2021", "src", "Dati2021.sql") & "'")
+        ConnessionePrima = GetSetting("Esterometro2021", "Costanti", "Connessione", "")
         SaveSetting("Esterometro2021", "Costanti", "Connessione", Db)
         ' frmStart.EseguiProgramma from the connection string on, past PrimoControlloLicenza.
         ChiudiBase()
@@ -110,6 +112,7 @@ Public Class Ambiente
             F.Dispose()
         Next
         ChiudiBase()
+        SaveSetting("Esterometro2021", "Costanti", "Connessione", ConnessionePrima)
         Try
             Directory.Delete(Cartella, True)
         Catch
