@@ -230,7 +230,6 @@ Public Class clsControlliTelematici
             myString = Replace(myString, "{", "")
             myString = Replace(myString, """:""", ";")
             myString = Replace(myString, """", "")
-            myString = Replace(myString, ",codiceFornitura;", vbCrLf)
             myString = Replace(myString, "codiceFornitura;", "")
             myString = Replace(myString, ",descrizione", "")
             myString = Replace(myString, ",link:", ";")

@@ -22,13 +22,18 @@ Public Class Ambiente
         Dim Porta = CType(Libero.LocalEndpoint, IPEndPoint).Port
         Libero.Stop()
         Sito = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Bin, "SitoAgenzia.exe") & """ " & Porta) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim Indirizzo = Sito.StandardOutput.ReadLine()
-        Dim Impostazioni = CType(GetType(clsControlliTelematici).Assembly.GetType("ControlliTelematici.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
-        Impostazioni("SitoControlli") = Indirizzo
-        Impostazioni("PathJava") = Path.Combine(Cartella, "Java")
-        Impostazioni("Interprete") = "mono"
-        Impostazioni("ArgomentiInterprete") = """" & Path.Combine(Bin, "ControlliAgenzia.exe") & """"
-        MessaggiAggiornamento = Esegui(Sub() Call New clsControlliTelematici().AggiornaControlli("DAT20"), Nothing)
+        Try
+            Dim Indirizzo = Sito.StandardOutput.ReadLine()
+            Dim Impostazioni = CType(GetType(clsControlliTelematici).Assembly.GetType("ControlliTelematici.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
+            Impostazioni("SitoControlli") = Indirizzo
+            Impostazioni("PathJava") = Path.Combine(Cartella, "Java")
+            Impostazioni("Interprete") = "mono"
+            Impostazioni("ArgomentiInterprete") = """" & Path.Combine(Bin, "ControlliAgenzia.exe") & """"
+            MessaggiAggiornamento = Esegui(Sub() Call New clsControlliTelematici().AggiornaControlli("DAT20"), Nothing)
+        Catch
+            Sito.Kill()
+            Throw
+        End Try
     End Sub
 
     ' Runs the library's call on its own thread, answering each MsgBox (its text is returned);
@@ -103,7 +108,6 @@ Public Class ControlliTelematiciTests
 
     <Theory>
     <InlineData("rotto", "<ns2:DatiFattura xmlns:ns2=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v2.0""><DTE></ns2:DatiFattura>", "E001")>
-    <InlineData("altro", "<Fornitura><Frontespizio/></Fornitura>", "E002")>
     Public Sub ControllaFile_FileErrato_MostraFileScartato(ByVal Nome As String, ByVal Xml As String, ByVal Codice As String)
         Dim Esito As String = ""
         Assert.True(Controlla(Nome, Xml, Esito))

@@ -279,8 +279,13 @@ Public Class FattureTests
             s.txtFiltro.Text = "gamma"
             Assert.Equal(2, s.rptcLista.RowCount)
             Dim File As String = IO.Path.Combine(A.Cartella, "elenco.xml")
-            SalvaCome(File)
-            s.cmdEsporta.PerformClick()
+            Dim Scrivania As String = Environment.GetEnvironmentVariable("XDG_DESKTOP_DIR")
+            Try
+                SalvaCome(File)
+                s.cmdEsporta.PerformClick()
+            Finally
+                Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Scrivania)
+            End Try
             Dim Esportato As String = IO.File.ReadAllText(File)
             Assert.Contains("Gamma SA", Esportato)
             Assert.DoesNotContain("Delta SL", Esportato)

@@ -11,6 +11,7 @@ Public Class GallaLorTests
     Private ReadOnly Radice As String = Path.Combine(Path.GetTempPath(), "gallalor" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Dati As String = Path.Combine(Radice, "dati")
     Private ReadOnly Scrivania As String = Path.Combine(Radice, "Desktop")
+    Private Programma As Process
 
     Public Sub New()
         Dim Chiave As String = Path.Combine(Radice, ".mono/registry/CurrentUser/software/vb and vba program settings/esterometro2021/costanti")
@@ -24,6 +25,7 @@ Public Class GallaLorTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If Programma IsNot Nothing AndAlso Not Programma.HasExited Then Programma.Kill()
         Directory.Delete(Radice, True)
     End Sub
 
@@ -33,7 +35,8 @@ Public Class GallaLorTests
         Info.EnvironmentVariables("XDG_DESKTOP_DIR") = Scrivania
         Info.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(Radice, ".config")
         Info.EnvironmentVariables("MONO_IOMAP") = "all"
-        Return Process.Start(Info)
+        Programma = Process.Start(Info)
+        Return Programma
     End Function
 
     Private Shared Function Xdotool(ByVal Argomenti As String) As String
