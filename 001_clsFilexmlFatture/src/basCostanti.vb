@@ -80,7 +80,6 @@ Module basCostanti
 
     ''' <summary> Prossimo IDCOMUNICAZIONE dal contatore CONTATOREFRONTESPIZIO. </summary>
     Public Function TrovaIDContatore() As Long
-        TrovaIDContatore = 1
         Dim Rs As New ADODB.Recordset
         Rs.Open("SELECT * FROM CONTATOREFRONTESPIZIO", Base, 1, 3)
         If Rs.EOF Then
@@ -111,13 +110,7 @@ Module basCostanti
                             ByVal PARCELLAZIONE As Boolean, ByVal CodiceAnaABACO_GEST_PARC As String, ByVal CFTrasmittente As String,
                             ByVal ProgressivoInvio As Long, ByVal CodiceAZ As String) As String
 
-        If CodiceAZ = "" Then
-            If ABACO Or GESTIONALE Or PARCELLAZIONE Then
-                CodiceAZ = CodiceAnaABACO_GEST_PARC
-            Else
-                CodiceAZ = CreaCodiceAzienda()
-            End If
-        End If
+        If CodiceAZ = "" Then CodiceAZ = CreaCodiceAzienda()
 
         Dim RSAzi As ADODB.Recordset = ApriConValore("SELECT * FROM AZIENDE WHERE CodiceAz=?", CodiceAZ, ADODB.LockTypeEnum.adLockOptimistic)
         If RSAzi.EOF = True Then

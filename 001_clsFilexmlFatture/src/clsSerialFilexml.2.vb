@@ -13,23 +13,16 @@ Partial Public Class DatiFatturaType
 	<System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)>
 	Public Property DatiFatturaHeader As DatiFatturaHeaderType
 
-	''' <summary> DTE, DTR o ANN: resta Object perché il chiamante lo legge senza tipo. </summary>
-	<System.Xml.Serialization.XmlElementAttribute("ANN", GetType(RettificaType), Form:=System.Xml.Schema.XmlSchemaForm.Unqualified),
-	 System.Xml.Serialization.XmlElementAttribute("DTE", GetType(DTEType), Form:=System.Xml.Schema.XmlSchemaForm.Unqualified),
+	''' <summary> DTE o DTR: resta Object perché il chiamante lo legge senza tipo. </summary>
+	<System.Xml.Serialization.XmlElementAttribute("DTE", GetType(DTEType), Form:=System.Xml.Schema.XmlSchemaForm.Unqualified),
 	 System.Xml.Serialization.XmlElementAttribute("DTR", GetType(DTRType), Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)>
 	Public Property Item As Object
-
-	<System.Xml.Serialization.XmlAttributeAttribute()>
-	Public Property versione As String
 End Class
 
 <System.Serializable(),
  System.ComponentModel.DesignerCategoryAttribute("code"),
  System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v2.0")>
 Partial Public Class DatiFatturaHeaderType
-
-	<System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, DataType:="normalizedString")>
-	Public Property ProgressivoInvio As String
 
 	<System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)>
 	Public Property Dichiarante As DichiaranteType
@@ -57,9 +50,6 @@ Partial Public Class DTEType
 
 	<System.Xml.Serialization.XmlElementAttribute("CessionarioCommittenteDTE", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)>
 	Public Property CessionarioCommittenteDTE As CessionarioCommittenteDTEType()
-
-	<System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)>
-	Public Property Rettifica As RettificaType
 End Class
 
 <System.Serializable(),

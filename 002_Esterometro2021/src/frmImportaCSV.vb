@@ -11,11 +11,9 @@ Imports System.IO
 Public Class frmImportaCSV
 
     Private Const Colonne As String = "IdPaese;IdCodice;CodiceFiscale;Denominazione;Nome;Cognome;Indirizzo;NumeroCivico;CAP;Comune;Provincia;Nazione;TipoDocumento;Data;Numero;DataRegistrazione;Imponibile;Imposta;Aliquota;Natura;Detraibile;Deducibile;EsigibilitaIVA"
-    Private IDComunicazione As Long
     Private ElencoCSV As String = "V"
 
     Public Sub PrendiIDComunicazioneEdElenco(ByVal ID As Long, ByVal Elenco As String)
-        IDComunicazione = ID
         ElencoCSV = Elenco
         lblElenco.Text = IIf(Elenco = "V", "Fatture emesse", "Fatture ricevute")
     End Sub
@@ -130,31 +128,21 @@ Public Class frmImportaCSV
     ''' comunicazione aperta con AggiungiRiga, come le altre importazioni.
     ''' </summary>
     Private Sub Importa(ByVal Righe As List(Of String()))
-        Dim Modello As frmModello = TryCast(Me.Owner, frmModello)
-        If Modello Is Nothing Then Modello = frmModello
+        Dim Modello As frmModello = CType(Me.Owner, frmModello)
         Dim Vendite As Boolean = (ElencoCSV = "V")
         Dim CreaLog As Boolean = True
         Dim r As Integer = 0
         Do While r < Righe.Count
             Dim c() As String = Righe(r)
+            Modello.SvuotaDati()
             CF_IdFiscaleIVA_IdPaese = UCase(c(0)) : CF_IdFiscaleIVA_IdCodice = c(1) : CF_CodiceFiscale = UCase(c(2))
             CF_Denominazione = c(3) : CF_Nome = c(4) : CF_Cognome = c(5)
             CF_Sede_Indirizzo = c(6) : CF_Sede_NumeroCivico = c(7) : CF_Sede_CAP = c(8)
             CF_Sede_Comune = c(9) : CF_Sede_Provincia = UCase(c(10)) : CF_Sede_Nazione = UCase(c(11))
-            CF_StabileOrganizzazione_Indirizzo = "" : CF_StabileOrganizzazione_NumeroCivico = "" : CF_StabileOrganizzazione_CAP = ""
-            CF_StabileOrganizzazione_Comune = "" : CF_StabileOrganizzazione_Provincia = "" : CF_StabileOrganizzazione_Nazione = ""
-            CF_RappresentanteFiscale_IdPaese = "" : CF_RappresentanteFiscale_IdCodice = "" : CF_RappresentanteFiscale_Denominazione = ""
-            CF_RappresentanteFiscale_Nome = "" : CF_RappresentanteFiscale_Cognome = ""
             TipoDocumento = UCase(c(12))
             Data = LeggiData(c(13))
             Numero = c(14)
             DataRegistrazione = IIf(c(15) = "", Data, LeggiData(c(15)))
-            Rettifica_IdFile = ""
-            Rettifica_Posizione = 0
-            For i As Integer = 0 To 10
-                ImponibileImporto(i) = 0 : Imposta(i) = 0 : Aliquota(i) = 0 : Natura(i) = ""
-                Detraibile(i) = 0 : Deducibile(i) = False : EsigibilitaIVA(i) = ""
-            Next
 
             Dim Chiave As String = ChiaveDocumento(c)
             Dim n As Integer = 0

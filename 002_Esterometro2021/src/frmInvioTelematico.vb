@@ -176,17 +176,9 @@ Public Class frmInvioTelematico
             For Each c As Comunicazione In Lista
                 CodiceAz = c.CodiceAz
                 ' Progressivo d'invio del trasmittente: il successivo a quello registrato.
-                Dim Progressivo As Long = 1
-                Dim rs As New ADODB.Recordset
-                rs.Open(NuovoComando("SELECT NRPROGRESSIVOINVIO FROM PROGRESSIVOINVIO WHERE CODICEFISCALE=?", CF), , ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
-                Dim Esiste As Boolean = Not rs.EOF
-                If Esiste AndAlso Not IsDBNull(rs.Fields(0).Value) Then Progressivo = rs.Fields(0).Value + 1
-                rs.Close()
-                If Esiste Then
-                    NuovoComando("UPDATE PROGRESSIVOINVIO SET NRPROGRESSIVOINVIO=? WHERE CODICEFISCALE=?", Progressivo, CF).Execute()
-                Else
-                    NuovoComando("INSERT INTO PROGRESSIVOINVIO (CODICEFISCALE, NRPROGRESSIVOINVIO) VALUES (?, ?)", CF, Progressivo).Execute()
-                End If
+                Dim Progressivo As Long = ProgressivoInvioTrasmittente(CF) + 1
+                NuovoComando("DELETE FROM PROGRESSIVOINVIO WHERE CODICEFISCALE=?", CF).Execute()
+                NuovoComando("INSERT INTO PROGRESSIVOINVIO (CODICEFISCALE, NRPROGRESSIVOINVIO) VALUES (?, ?)", CF, Progressivo).Execute()
 
                 Dim NomeFile As String = PathAllegati & "\Filexml\IT" & CF & "_DF_" & Format(Progressivo, "00000") & ".xml"
                 If File.Exists(NomeFile) Then File.Delete(NomeFile)

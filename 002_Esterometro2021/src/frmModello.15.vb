@@ -10,15 +10,13 @@ Partial Public Class frmModello
     Private Sub AccendiLBLAnomalie()
         Dim Anomalie As Boolean = ErroriFRONTESPIZIO
         For Each ds As DataSet In New DataSet() {dsVT, dsAT}
-            If ds IsNot Nothing Then
-                For Each Tabella As DataTable In ds.Tables
-                    If Tabella.Columns.Contains("errori") Then
-                        For Each Riga As DataRow In Tabella.Rows
-                            If Riga.RowState <> DataRowState.Deleted AndAlso Not IsDBNull(Riga("errori")) AndAlso CBool(Riga("errori")) Then Anomalie = True
-                        Next
-                    End If
-                Next
-            End If
+            For Each Tabella As DataTable In ds.Tables
+                If Tabella.Columns.Contains("errori") Then
+                    For Each Riga As DataRow In Tabella.Rows
+                        If Riga.RowState <> DataRowState.Deleted AndAlso Not IsDBNull(Riga("errori")) AndAlso CBool(Riga("errori")) Then Anomalie = True
+                    Next
+                End If
+            Next
         Next
         stbModello.Panels("lblPresenzaDiErrori").Visible = Anomalie
     End Sub

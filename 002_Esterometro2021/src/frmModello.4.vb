@@ -207,7 +207,7 @@ ERRORE:
     ''' Resets the shared invoice-entry values in basModulo so the next invoice starts empty. The
     ''' date is the exception and is set to today's short date, not left blank.
     ''' </summary>
-    Private Sub SvuotaDati()
+    Friend Sub SvuotaDati()
         basModulo.CF_IdFiscaleIVA_IdPaese = ""
         basModulo.CF_IdFiscaleIVA_IdCodice = ""
         basModulo.CF_CodiceFiscale = ""

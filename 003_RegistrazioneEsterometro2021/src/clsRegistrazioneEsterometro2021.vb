@@ -24,7 +24,7 @@ Public Class clsRegistrazioneEsterometro2021
     End Sub
 
     Public Function FinitoAttivazione() As Boolean
-        Return Uscita OrElse FormAttivazione Is Nothing OrElse FormAttivazione.IsDisposed
+        Return Uscita OrElse FormAttivazione.IsDisposed
     End Function
 
     ''' <summary>

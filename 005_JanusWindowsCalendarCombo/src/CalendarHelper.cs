@@ -26,8 +26,6 @@ namespace Janus.Windows.CalendarCombo
 			bool bNull = b == null || b == DBNull.Value;
 			if (aNull || bNull)
 				return aNull == bNull ? 0 : (aNull ? -1 : 1);
-			if (comparer != null)
-				return comparer.Compare(a, b);
 			if (a.GetType() == b.GetType() && a is IComparable)
 				return ((IComparable)a).CompareTo(b);
 			return string.Compare(Convert.ToString(a, culture), Convert.ToString(b, culture), false, culture);

@@ -12,23 +12,15 @@ namespace Janus.Windows.CalendarCombo
 	{
 		public override License GetLicense(LicenseContext context, Type type, object instance, bool allowExceptions)
 		{
-			string key = context != null ? context.GetSavedLicenseKey(type, null) : null;
-			return new UnvalidatedLicense(key ?? "");
+			return new UnvalidatedLicense();
 		}
 
 		/// <summary>The licence given when no valid key is present.</summary>
 		private class UnvalidatedLicense : License
 		{
-			private readonly string key;
-
-			public UnvalidatedLicense(string key)
-			{
-				this.key = key;
-			}
-
 			public override string LicenseKey
 			{
-				get { return this.key; }
+				get { return ""; }
 			}
 
 			public override void Dispose()

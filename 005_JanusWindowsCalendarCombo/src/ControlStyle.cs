@@ -31,20 +31,6 @@ namespace Janus.Windows.CalendarCombo
 			}
 		}
 
-		public bool ShouldSerializeBackColor()
-		{
-			return !this.backColor.IsEmpty;
-		}
-
-		public void ResetBackColor()
-		{
-			this.BackColor = Color.Empty;
-		}
-
-		public override string ToString()
-		{
-			return "";
-		}
 	}
 
 	/// <summary>The style of the buttons of the CalendarCombo and of its drop-down Calendar.</summary>
@@ -55,7 +41,6 @@ namespace Janus.Windows.CalendarCombo
 		private readonly FormatStyle hotFormatStyle;
 		private readonly FormatStyle pressedFormatStyle;
 		private bool showHotButtons = true;
-		private VisualStyle visualStyle = VisualStyle.Standard;
 		private Janus.Windows.Common.JanusColorScheme themedColors;
 		private Color flatBorderColor = Color.Empty;
 		private Pen borderPen;
@@ -130,11 +115,6 @@ namespace Janus.Windows.CalendarCombo
 			}
 		}
 
-		internal VisualStyle VisualStyle
-		{
-			get { return this.visualStyle; }
-		}
-
 		/// <summary>The pen of the border of a focused or open flat control.</summary>
 		internal Pen GetBorderPen()
 		{
@@ -160,7 +140,6 @@ namespace Janus.Windows.CalendarCombo
 
 		internal void SetVisualStyle(VisualStyle style)
 		{
-			this.visualStyle = style;
 			this.StyleChanged();
 		}
 
@@ -176,11 +155,6 @@ namespace Janus.Windows.CalendarCombo
 			this.ReleaseResources();
 			if (this.owner != null)
 				this.owner.OnControlStyleChanged();
-		}
-
-		public override string ToString()
-		{
-			return "";
 		}
 	}
 

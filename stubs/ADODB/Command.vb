@@ -8,7 +8,7 @@ Namespace ADODB
         Public ReadOnly Property Parameters As New Parameters
 
         Public Function CreateParameter(Optional Name As String = "", Optional Type As DataTypeEnum = DataTypeEnum.adVarWChar, Optional Direction As ParameterDirectionEnum = ParameterDirectionEnum.adParamInput, Optional Size As Integer = 0, Optional Value As Object = Nothing) As Parameter
-            Return New Parameter With {.Name = Name, .Type = Type, .Size = Size, .Value = Value}
+            Return New Parameter With {.Value = Value}
         End Function
 
         Public Sub Execute()
@@ -19,9 +19,6 @@ Namespace ADODB
     End Class
 
     Public Class Parameter
-        Friend Name As String
-        Friend Type As DataTypeEnum
-        Friend Size As Integer
         Friend Value As Object
     End Class
 

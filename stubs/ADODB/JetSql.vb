@@ -12,10 +12,7 @@ Namespace ADODB
             Altro
             Testo
             Intero
-            Corto
-            UnByte
             Doppio
-            Singolo
             Valuta
             Data
             SiNo
@@ -87,24 +84,14 @@ Namespace ADODB
             End If
             ' DELETE * FROM, DELETE t.* FROM
             s = Regex.Replace(s, "^DELETE\s+(\[?\w+\]?\.)?\*\s*FROM\b", "DELETE FROM", Opz)
-            ' SELECT [DISTINCT] TOP n ... -> SELECT ... LIMIT n
-            m = Regex.Match(s, "^SELECT\s+(DISTINCT\s+)?TOP\s+(\d+)\s+", Opz)
-            If m.Success Then s = "SELECT " & m.Groups(1).Value & s.Substring(m.Length) & " LIMIT " & m.Groups(2).Value
-            ' Functions
+            ' SELECT TOP n ... -> SELECT ... LIMIT n
+            m = Regex.Match(s, "^SELECT\s+TOP\s+(\d+)\s+", Opz)
+            If m.Success Then s = "SELECT " & s.Substring(m.Length) & " LIMIT " & m.Groups(1).Value
             s = Regex.Replace(s, "\bLEN\s*\(", "LENGTH(", RegexOptions.IgnoreCase)
-            s = Regex.Replace(s, "\bUCASE\s*\(", "UPPER(", RegexOptions.IgnoreCase)
-            s = Regex.Replace(s, "\bLCASE\s*\(", "LOWER(", RegexOptions.IgnoreCase)
-            s = Regex.Replace(s, "\bMID\s*\(", "SUBSTR(", RegexOptions.IgnoreCase)
-            ' True/False are -1/0 in Jet
-            s = Regex.Replace(s, "(?<![\w.\[])TRUE(?![\w\]])", "-1", RegexOptions.IgnoreCase)
-            s = Regex.Replace(s, "(?<![\w.\[])FALSE(?![\w\]])", "0", RegexOptions.IgnoreCase)
             ' column + column
             s = Regex.Replace(s, "(?<![\w.])([A-Za-z_]\w*(?:\.[A-Za-z_]\w*)?)\s*\+\s*([A-Za-z_]\w*(?:\.[A-Za-z_]\w*)?)(?![\w.(])", "JETPLUS($1, $2)")
-            ' CREATE TABLE: autonumber, and text compared without case as in Jet
-            If Regex.IsMatch(s, "^CREATE\s+TABLE\b", Opz) Then
-                s = Regex.Replace(s, "\b(COUNTER|AUTOINCREMENT)\b(\s*\(\s*\d+\s*,\s*\d+\s*\))?", "INTEGER PRIMARY KEY AUTOINCREMENT", RegexOptions.IgnoreCase)
-                s = Regex.Replace(s, "\b(TEXT|MEMO|CHAR|VARCHAR|LONGTEXT)\b(\s*\(\s*\d+\s*\))?", "$0 COLLATE NOCASE", RegexOptions.IgnoreCase)
-            End If
+            ' CREATE TABLE: text compared without case as in Jet
+            If Regex.IsMatch(s, "^CREATE\s+TABLE\b", Opz) Then s = Regex.Replace(s, "\bTEXT\b(\s*\(\s*\d+\s*\))?", "$0 COLLATE NOCASE", RegexOptions.IgnoreCase)
             Return Regex.Replace(s, ChrW(1) & "(\d+)" & ChrW(2), Function(x) letterali(CInt(x.Groups(1).Value)))
         End Function
 
@@ -117,14 +104,11 @@ Namespace ADODB
             Dim t As String = Regex.Replace(If(dichiarato, ""), "\s*\(.*$", "").Trim().ToUpperInvariant()
             Select Case t
                 Case "" : Return TipoCampo.Altro
-                Case "INTEGER", "INT", "LONG", "COUNTER", "AUTOINCREMENT" : Return TipoCampo.Intero
-                Case "SMALLINT", "SHORT", "INTEGER2" : Return TipoCampo.Corto
-                Case "BYTE", "TINYINT" : Return TipoCampo.UnByte
-                Case "DOUBLE", "FLOAT", "NUMBER", "FLOAT8" : Return TipoCampo.Doppio
-                Case "REAL", "SINGLE", "FLOAT4" : Return TipoCampo.Singolo
-                Case "CURRENCY", "MONEY", "DECIMAL", "NUMERIC" : Return TipoCampo.Valuta
-                Case "DATETIME", "DATE", "TIME", "TIMESTAMP" : Return TipoCampo.Data
-                Case "YESNO", "BIT", "BOOLEAN", "LOGICAL" : Return TipoCampo.SiNo
+                Case "INTEGER" : Return TipoCampo.Intero
+                Case "DOUBLE" : Return TipoCampo.Doppio
+                Case "CURRENCY" : Return TipoCampo.Valuta
+                Case "DATETIME" : Return TipoCampo.Data
+                Case "YESNO" : Return TipoCampo.SiNo
                 Case Else : Return TipoCampo.Testo
             End Select
         End Function
@@ -134,8 +118,7 @@ Namespace ADODB
             If m.Success Then Return CInt(m.Groups(1).Value)
             Select Case TipoDa(dichiarato)
                 Case TipoCampo.Testo : Return 255
-                Case TipoCampo.Corto : Return 2
-                Case TipoCampo.UnByte, TipoCampo.SiNo : Return 1
+                Case TipoCampo.SiNo : Return 1
                 Case TipoCampo.Doppio, TipoCampo.Valuta, TipoCampo.Data : Return 8
                 Case Else : Return 4
             End Select
@@ -165,10 +148,7 @@ Namespace ADODB
             Select Case tipo
                 Case TipoCampo.Testo : Return CStr(v)
                 Case TipoCampo.Intero : Return CInt(v)
-                Case TipoCampo.Corto : Return CShort(v)
-                Case TipoCampo.UnByte : Return CByte(v)
                 Case TipoCampo.Doppio : Return CDbl(v)
-                Case TipoCampo.Singolo : Return CSng(v)
                 Case TipoCampo.Valuta : Return CDec(v)
                 Case TipoCampo.Data : Return CDate(v)
                 Case TipoCampo.SiNo : Return CBool(v)

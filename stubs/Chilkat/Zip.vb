@@ -6,10 +6,6 @@ Namespace Chilkat
 
     Public Class PercentDoneEventArgs
         Inherits EventArgs
-        Friend ReadOnly PercentDone As Integer
-        Public Sub New(ByVal Percento As Integer)
-            PercentDone = Percento
-        End Sub
     End Class
 
     Public Class Zip
@@ -139,7 +135,7 @@ Namespace Chilkat
             If Not EnableEvents Then Exit Sub
             Dim Prima As Integer = Fatti * 100 \ Totale
             For p As Integer = Prima + 1 To (Fatti + 1) * 100 \ Totale
-                RaiseEvent OnPercentDone(Me, New PercentDoneEventArgs(p))
+                RaiseEvent OnPercentDone(Me, New PercentDoneEventArgs)
             Next
         End Sub
     End Class

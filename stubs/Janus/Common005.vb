@@ -107,9 +107,6 @@ Namespace Janus.Windows.Common
     Public Class VisualStyleManager
         Inherits Component
 
-        Private Shared ReadOnly listeners As New List(Of IVisualStyleManagerListener)
-        Private Shared compatibleText As Boolean
-        Private Shared win7Renderer As Boolean = True
         Private ReadOnly schemes As ColorSchemeCollection
 
         Public Event ColorSchemeChanged As ColorSchemeChangedEventHandler
@@ -128,46 +125,17 @@ Namespace Janus.Windows.Common
             RaiseEvent ColorSchemeChanged(Me, New ColorSchemeChangedEventArgs(scheme))
         End Sub
 
+        ' The default settings below never change in this build, so no listener is ever told of a change.
         Public Shared Sub AddListener(listener As IVisualStyleManagerListener)
-            SyncLock listeners
-                If Not listeners.Contains(listener) Then listeners.Add(listener)
-            End SyncLock
         End Sub
 
         Public Shared Sub RemoveListener(listener As IVisualStyleManagerListener)
-            SyncLock listeners
-                listeners.Remove(listener)
-            End SyncLock
         End Sub
 
         ''' <summary>Text rendering (GDI+ when True) of the controls that don't set their own.</summary>
-        Public Shared Property DefaultUseCompatibleTextRendering As Boolean
-            Get
-                Return compatibleText
-            End Get
-            Set(value As Boolean)
-                If value <> compatibleText Then compatibleText = value : NotifyListeners()
-            End Set
-        End Property
+        Public Shared ReadOnly Property DefaultUseCompatibleTextRendering As Boolean = False
 
-        Public Shared Property Windows7RendererEnabled As Boolean
-            Get
-                Return win7Renderer
-            End Get
-            Set(value As Boolean)
-                If value <> win7Renderer Then win7Renderer = value : NotifyListeners()
-            End Set
-        End Property
-
-        Private Shared Sub NotifyListeners()
-            Dim copy As IVisualStyleManagerListener()
-            SyncLock listeners
-                copy = listeners.ToArray()
-            End SyncLock
-            For Each l In copy
-                l.OnDefaultSettingsChanged()
-            Next
-        End Sub
+        Public Shared ReadOnly Property Windows7RendererEnabled As Boolean = True
     End Class
 
     ''' <summary>Paints the parts of an edit control (border, buttons, arrows, check box) in one palette.</summary>

@@ -4,55 +4,35 @@ Imports System.ComponentModel
 Namespace Janus.Windows.EditControls
 
     Public Enum ComboStyle
-        Combo = 0
         DropDownList = 1
     End Enum
     Public Enum ImageHorizontalAlignment
-        Near = 0
-        Center = 1
         Far = 2
     End Enum
     Public Enum TextAlignment
-        Center = 0
         Near = 1
-        Far = 2
     End Enum
 
     Public Class UIButton
         Inherits Button
 
         Private Shared ReadOnly _tip As New ToolTip()
-        Private _tipText As String = ""
-        Private _imgAlign As ImageHorizontalAlignment
-        Private _textAlign As TextAlignment
 
         Public Property VisualStyle As Janus.Windows.UI.VisualStyle
         Public Property ImageSize As Size
-        Public Property ToolTipText As String
-            Get
-                Return _tipText
-            End Get
+        Public WriteOnly Property ToolTipText As String
             Set(ByVal value As String)
-                _tipText = value
                 _tip.SetToolTip(Me, value)
             End Set
         End Property
-        Public Property ImageHorizontalAlignment As ImageHorizontalAlignment
-            Get
-                Return _imgAlign
-            End Get
+        Public WriteOnly Property ImageHorizontalAlignment As ImageHorizontalAlignment
             Set(ByVal value As ImageHorizontalAlignment)
-                _imgAlign = value
-                ImageAlign = If(value = ImageHorizontalAlignment.Far, ContentAlignment.MiddleRight, If(value = ImageHorizontalAlignment.Near, ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter))
+                ImageAlign = If(value = EditControls.ImageHorizontalAlignment.Far, ContentAlignment.MiddleRight, ContentAlignment.MiddleCenter)
             End Set
         End Property
-        Public Property TextHorizontalAlignment As TextAlignment
-            Get
-                Return _textAlign
-            End Get
+        Public WriteOnly Property TextHorizontalAlignment As TextAlignment
             Set(ByVal value As TextAlignment)
-                _textAlign = value
-                TextAlign = If(value = TextAlignment.Far, ContentAlignment.MiddleRight, If(value = TextAlignment.Near, ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter))
+                TextAlign = If(value = TextAlignment.Near, ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter)
             End Set
         End Property
     End Class
@@ -82,7 +62,7 @@ Namespace Janus.Windows.EditControls
     End Class
 
     ' An item of a UIComboBox: shows its text, SelectedValue gives its value.
-    Public Class UIComboBoxItem
+    Friend Class UIComboBoxItem
         Public ReadOnly Property Text As String
         Public ReadOnly Property Value As Object
         Public Sub New(ByVal text As Object, ByVal value As Object)
@@ -99,11 +79,9 @@ Namespace Janus.Windows.EditControls
         Friend Sub New(ByVal cb As UIComboBox)
             _cb = cb
         End Sub
-        Public Function Add(ByVal text As Object, ByVal value As Object) As UIComboBoxItem
-            Dim i As New UIComboBoxItem(text, value)
-            _cb.Voci.Add(i)
-            Return i
-        End Function
+        Public Sub Add(ByVal text As Object, ByVal value As Object)
+            _cb.Voci.Add(New UIComboBoxItem(text, value))
+        End Sub
         Public Sub Clear()
             _cb.Voci.Clear()
         End Sub
@@ -117,7 +95,6 @@ Namespace Janus.Windows.EditControls
     Public Class UIComboBox
         Inherits ComboBox
 
-        Private _style As ComboStyle
         Public Property VisualStyle As Janus.Windows.UI.VisualStyle
         Public Shadows ReadOnly Property Items As UIComboBoxItemCollection
 
@@ -129,13 +106,9 @@ Namespace Janus.Windows.EditControls
                 Return MyBase.Items
             End Get
         End Property
-        Public Property ComboStyle As ComboStyle
-            Get
-                Return _style
-            End Get
+        Public WriteOnly Property ComboStyle As ComboStyle
             Set(ByVal value As ComboStyle)
-                _style = value
-                DropDownStyle = If(value = ComboStyle.DropDownList, ComboBoxStyle.DropDownList, ComboBoxStyle.DropDown)
+                DropDownStyle = If(value = EditControls.ComboStyle.DropDownList, ComboBoxStyle.DropDownList, ComboBoxStyle.DropDown)
             End Set
         End Property
         ' The value given with the selected item; setting it selects the item holding that value.

@@ -306,10 +306,7 @@ Namespace Janus.Windows.GridEX
             _filtra = True
             Invalidate()
         End Sub
-        Friend Sub FiltroCambiato()
-            VistaCambiata()
-        End Sub
-        Private Sub VistaCambiata()
+        Friend Sub VistaCambiata()
             _vistaCambiata = True
             _filtra = True
             Invalidate()
@@ -438,11 +435,7 @@ Namespace Janus.Windows.GridEX
         Private Sub ApplicaStili(ByVal r As GridEXRow, ByVal idx As Integer)
             For Each kv As KeyValuePair(Of GridEXColumn, GridEXFormatStyle) In r.Stili
                 Dim i As Integer = IndiceVista(kv.Key)
-                If i < 0 OrElse kv.Value Is Nothing Then Continue For
-                Dim st As DataGridViewCellStyle = Rows(idx).Cells(i).Style
-                st.ForeColor = kv.Value.ForeColor
-                If kv.Value.BackColor <> Color.Empty Then st.BackColor = kv.Value.BackColor
-                If kv.Value.FontBold = TriState.True Then st.Font = New Font(Font, FontStyle.Bold)
+                If i >= 0 AndAlso kv.Value IsNot Nothing Then Rows(idx).Cells(i).Style.ForeColor = kv.Value.ForeColor
             Next
         End Sub
 

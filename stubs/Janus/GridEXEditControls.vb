@@ -3,17 +3,12 @@
 Namespace Janus.Windows.GridEX.EditControls
 
     Public Enum EditButtonStyle
-        NoButton = 0
         Ellipsis = 1
     End Enum
 
     Friend Module Allinea
         Friend Function HA(ByVal a As Janus.Windows.GridEX.TextAlignment) As HorizontalAlignment
-            Select Case a
-                Case Janus.Windows.GridEX.TextAlignment.Far : Return HorizontalAlignment.Right
-                Case Janus.Windows.GridEX.TextAlignment.Center : Return HorizontalAlignment.Center
-                Case Else : Return HorizontalAlignment.Left
-            End Select
+            Return If(a = Janus.Windows.GridEX.TextAlignment.Far, HorizontalAlignment.Right, HorizontalAlignment.Left)
         End Function
     End Module
 
@@ -22,28 +17,18 @@ Namespace Janus.Windows.GridEX.EditControls
         Inherits TextBox
 
         Private _bottone As Button
-        Private _buttonStyle As EditButtonStyle
-        Private _align As Janus.Windows.GridEX.TextAlignment
 
         Public Event ButtonClick(ByVal sender As Object, ByVal e As EventArgs)
         Public Property VisualStyle As Janus.Windows.GridEX.VisualStyle
 
-        Public Property TextAlignment As Janus.Windows.GridEX.TextAlignment
-            Get
-                Return _align
-            End Get
+        Public WriteOnly Property TextAlignment As Janus.Windows.GridEX.TextAlignment
             Set(ByVal value As Janus.Windows.GridEX.TextAlignment)
-                _align = value
                 TextAlign = HA(value)
             End Set
         End Property
 
-        Public Property ButtonStyle As EditButtonStyle
-            Get
-                Return _buttonStyle
-            End Get
+        Public WriteOnly Property ButtonStyle As EditButtonStyle
             Set(ByVal value As EditButtonStyle)
-                _buttonStyle = value
                 If value = EditButtonStyle.Ellipsis AndAlso _bottone Is Nothing Then
                     _bottone = New Button()
                     _bottone.Text = "..."
@@ -53,10 +38,6 @@ Namespace Janus.Windows.GridEX.EditControls
                     _bottone.TabStop = False
                     AddHandler _bottone.Click, Sub(s, e) RaiseEvent ButtonClick(Me, EventArgs.Empty)
                     Controls.Add(_bottone)
-                ElseIf value = EditButtonStyle.NoButton AndAlso _bottone IsNot Nothing Then
-                    Controls.Remove(_bottone)
-                    _bottone.Dispose()
-                    _bottone = Nothing
                 End If
             End Set
         End Property
@@ -71,15 +52,10 @@ Namespace Janus.Windows.GridEX.EditControls
     Public Class MaskedEditBox
         Inherits MaskedTextBox
 
-        Private _align As Janus.Windows.GridEX.TextAlignment
         Public Property Numeric As Boolean
         Public Property VisualStyle As Janus.Windows.GridEX.VisualStyle
-        Public Property TextAlignment As Janus.Windows.GridEX.TextAlignment
-            Get
-                Return _align
-            End Get
+        Public WriteOnly Property TextAlignment As Janus.Windows.GridEX.TextAlignment
             Set(ByVal value As Janus.Windows.GridEX.TextAlignment)
-                _align = value
                 TextAlign = HA(value)
             End Set
         End Property
@@ -89,16 +65,11 @@ Namespace Janus.Windows.GridEX.EditControls
     Public Class NumericEditBox
         Inherits TextBox
 
-        Private _align As Janus.Windows.GridEX.TextAlignment
         Public Property ValueType As Janus.Windows.GridEX.NumericEditValueType = Janus.Windows.GridEX.NumericEditValueType.Decimal
         Public Property DecimalDigits As Integer = 2
         Public Property VisualStyle As Janus.Windows.GridEX.VisualStyle
-        Public Property TextAlignment As Janus.Windows.GridEX.TextAlignment
-            Get
-                Return _align
-            End Get
+        Public WriteOnly Property TextAlignment As Janus.Windows.GridEX.TextAlignment
             Set(ByVal value As Janus.Windows.GridEX.TextAlignment)
-                _align = value
                 TextAlign = HA(value)
             End Set
         End Property
@@ -107,19 +78,15 @@ Namespace Janus.Windows.GridEX.EditControls
             Get
                 Dim d As Decimal
                 If Not Decimal.TryParse(Text, d) Then d = 0
-                Select Case ValueType
-                    Case Janus.Windows.GridEX.NumericEditValueType.Int32 : Return CInt(d)
-                    Case Janus.Windows.GridEX.NumericEditValueType.Int64 : Return CLng(d)
-                    Case Janus.Windows.GridEX.NumericEditValueType.Double : Return CDbl(d)
-                    Case Else : Return d
-                End Select
+                If ValueType = Janus.Windows.GridEX.NumericEditValueType.Int32 Then Return CInt(d)
+                Return d
             End Get
             Set(ByVal v As Object)
                 If v Is Nothing OrElse IsDBNull(v) Then
                     Text = ""
                 Else
                     Dim d As Decimal = CDec(v)
-                    Text = If(ValueType = Janus.Windows.GridEX.NumericEditValueType.Int32 OrElse ValueType = Janus.Windows.GridEX.NumericEditValueType.Int64, CLng(d).ToString(), d.ToString("F" & DecimalDigits))
+                    Text = If(ValueType = Janus.Windows.GridEX.NumericEditValueType.Int32, CLng(d).ToString(), d.ToString("F" & DecimalDigits))
                 End If
             End Set
         End Property

@@ -3,10 +3,10 @@
 ' Layout text (the resx string <grid>_DesignTimeLayout.LayoutString), one item per line, fields split by "|",
 ' fields trimmed, empty lines and lines starting with "#" skipped, keys matched case-insensitively:
 '   table|<key>[|<name>=<value>]...                 optional first line; setting: rowcheck=True (a row check box
-'                                                   without a selector column)
+'                                                   without a selector column); the key is not read
 '   column|<key>|<caption>|<datamember>|<kind>|<width>|<visible>[|<format>[|noedit]]
-'   childtable|<key>|<datamember>                   next column lines belong to this child table (hierarchical grid;
-'                                                   a further childtable line is a child of the previous one)
+'   childtable|<key>|<datamember>                   next column lines belong to a child table, not shown (the code
+'                                                   adds no child rows)
 '   dropdown|<key>|<valuemember>|<displaymember>    a drop-down list: GridEX.DropDowns("<key>") or by index in order
 '   ddcolumn|<key>|<caption>|<datamember>|<kind>|<width>|<visible>   a column of the last dropdown
 ' <kind>: text | check | selector (check box that is the row's IsChecked) | link (raises LinkClicked) | date |
@@ -26,7 +26,6 @@ Namespace Janus.Windows.GridEX
             Dim tbl As GridEXTable = grid.RootTable
             Dim dd As GridEXDropDown = Nothing
             tbl.Columns.ClearSilently()
-            tbl.ChildTables.Clear()
             grid.DropDowns.Clear()
             For Each riga As String In (If(LayoutString, "")).Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                 If riga.Trim = "" OrElse riga.Trim.StartsWith("#") Then Continue For
@@ -36,7 +35,6 @@ Namespace Janus.Windows.GridEX
                 Next
                 Select Case f(0).ToLowerInvariant
                     Case "table"
-                        If f.Length > 1 Then tbl.Key = f(1)
                         For i As Integer = 2 To f.Length - 1
                             Dim kv() As String = f(i).Split("="c)
                             If kv.Length = 2 AndAlso kv(0).Trim.ToLowerInvariant = "rowcheck" Then tbl.RowCheck = (kv(1).Trim.ToLowerInvariant = "true")
@@ -44,12 +42,7 @@ Namespace Janus.Windows.GridEX
                     Case "column"
                         tbl.Columns.AddColumn(LeggiColonna(f))
                     Case "childtable"
-                        Dim figlia As New GridEXTable(grid)
-                        figlia.Key = Campo(f, 1)
-                        figlia.DataMember = Campo(f, 2)
-                        figlia.ParentTable = tbl
-                        tbl.ChildTables.Add(figlia)
-                        tbl = figlia
+                        tbl = New GridEXTable(Nothing)
                     Case "dropdown"
                         dd = New GridEXDropDown(Campo(f, 1))
                         dd.ValueMember = Campo(f, 2)

@@ -8,19 +8,15 @@ Namespace Janus.Windows.GridEX
         Unbound = 1
     End Enum
     Public Enum ConditionOperator
-        Equal = 0
-        NotEqual = 1
         BeginsWith = 6
         Contains = 8
     End Enum
     Public Enum EditType
         [Default] = 0
         NoEdit = 1
-        TextBox = 2
     End Enum
     Public Enum EnterKeyBehavior
         None = 0
-        NextCell = 1
         ExitCell = 2
         MoveToNewRow = 3
         AddNewLine = 4
@@ -30,7 +26,6 @@ Namespace Janus.Windows.GridEX
     End Enum
     Public Enum FilterMode
         None = 0
-        Manual = 1
         Automatic = 2
     End Enum
     Public Enum FilterRowButtonStyle
@@ -41,7 +36,6 @@ Namespace Janus.Windows.GridEX
     End Enum
     Public Enum FilterRowUpdateMode
         WhenValueChanges = 0
-        WhenLeaveCell = 1
     End Enum
     Public Enum FitColumnsMode
         NoFit = 0
@@ -49,14 +43,10 @@ Namespace Janus.Windows.GridEX
         FitWithRowPreview = 2
     End Enum
     Public Enum GroupTotals
-        [Default] = 0
-        Never = 1
         Always = 2
     End Enum
     Public Enum HideSelection
-        [Default] = 0
         Highlight = 1
-        HighlightInactive = 2
     End Enum
     Public Enum InheritableBoolean
         [Default] = 0
@@ -69,10 +59,8 @@ Namespace Janus.Windows.GridEX
     End Enum
     Public Enum NumericEditValueType
         [Decimal] = 0
-        [Double] = 1
         Int32 = 2
         [Integer] = 2
-        Int64 = 3
     End Enum
     Public Enum RowCheckState
         Unchecked = 0
@@ -80,25 +68,18 @@ Namespace Janus.Windows.GridEX
     End Enum
     Public Enum RowType
         Record = 0
-        GroupHeader = 1
-        TotalRow = 2
     End Enum
     Public Enum TextAlignment
-        Near = 0
-        Center = 1
         Far = 2
     End Enum
     Public Enum TotalRowPosition
-        BottomScrollable = 0
         BottomFixed = 1
     End Enum
     Public Enum TriState
         [Default] = 0
         [True] = 1
-        [False] = 2
     End Enum
     Public Enum UpdateMode
-        RowUpdate = 0
         CellUpdate = 1
     End Enum
     Public Enum VisualStyle
@@ -110,24 +91,20 @@ Namespace Janus.Windows.GridEX
 
     Public Class GridEXFormatStyle
         Public Property ForeColor As Color = Color.Empty
-        Public Property BackColor As Color = Color.Empty
-        Public Property FontBold As TriState = TriState.Default
+        Public Property FontBold As TriState
         Public Sub New()
         End Sub
         Public Sub New(ByVal stile As GridEXFormatStyle)
-            If stile Is Nothing Then Return
-            ForeColor = stile.ForeColor
-            BackColor = stile.BackColor
-            FontBold = stile.FontBold
+            If stile IsNot Nothing Then ForeColor = stile.ForeColor
         End Sub
     End Class
 
     Public Class GridEXColumn
         Public Property Key As String
-        Public Property Caption As String
+        Friend Property Caption As String
         Public Property DataMember As String = ""
-        Public Property Width As Integer = 100
-        Public Property FormatString As String = ""
+        Friend Property Width As Integer = 100
+        Friend Property FormatString As String = ""
         Friend Kind As String = "text"
         Friend DropDownKey As String = ""
         Friend Table As GridEXTable
@@ -221,11 +198,7 @@ Namespace Janus.Windows.GridEX
 
     Public Class GridEXTable
         Friend ReadOnly Grid As GridEX
-        Friend Key As String = ""
-        Friend DataMember As String = ""
         Friend RowCheck As Boolean
-        Friend ParentTable As GridEXTable
-        Friend ReadOnly ChildTables As New List(Of GridEXTable)
         Private _filter As GridEXFilterCondition
         Public ReadOnly Property Columns As GridEXColumnCollection
         Public Property HeaderLines As Integer = 1
@@ -240,7 +213,7 @@ Namespace Janus.Windows.GridEX
             End Get
             Set(ByVal value As GridEXFilterCondition)
                 _filter = value
-                If Grid IsNot Nothing Then Grid.FiltroCambiato()
+                If Grid IsNot Nothing Then Grid.VistaCambiata()
             End Set
         End Property
         ' The column of a key; an unknown key gets a new plain column (unbound feeding through Cells("key")).
@@ -317,8 +290,6 @@ Namespace Janus.Windows.GridEX
         Friend ReadOnly DataRow As DataRow
         Friend ReadOnly Valori As New Dictionary(Of GridEXColumn, Object)
         Friend ReadOnly Stili As New Dictionary(Of GridEXColumn, GridEXFormatStyle)
-        Friend ReadOnly Figli As New List(Of GridEXRow)
-        Friend Padre As GridEXRow
         Friend Owner As Object            ' the GridEX or the GridEXDropDown holding the row
         Friend ViewIndex As Integer = -1  ' index in the grid's visible rows, -1 when filtered out
         Private _checked As Boolean
@@ -367,13 +338,14 @@ Namespace Janus.Windows.GridEX
                 Return ViewIndex
             End Get
         End Property
+        ' The code adds no child rows to its unbound hierarchical grid.
         Public ReadOnly Property Parent As GridEXRow
             Get
-                Return Padre
+                Return Nothing
             End Get
         End Property
         Public Function GetChildRows() As GridEXRow()
-            Return Figli.ToArray()
+            Return New GridEXRow() {}
         End Function
         Public Sub Delete()
             If Grid IsNot Nothing Then
@@ -411,18 +383,17 @@ Namespace Janus.Windows.GridEX
 
     Public Class GridEXSelectedItem
         Private ReadOnly _grid As GridEX
-        Public ReadOnly Property Position As Integer
+        Private ReadOnly _pos As Integer
         Friend Sub New(ByVal g As GridEX, ByVal pos As Integer)
             _grid = g
-            Position = pos
+            _pos = pos
         End Sub
         Public Function GetRow() As GridEXRow
-            Return _grid.GetRow(Position)
+            Return _grid.GetRow(_pos)
         End Function
     End Class
 
     Public Class GridEXSelectedItemCollection
-        Implements IEnumerable
         Private ReadOnly _grid As GridEX
         Friend ReadOnly Posizioni As New List(Of Integer)
         Friend Sub New(ByVal g As GridEX)
@@ -433,11 +404,6 @@ Namespace Janus.Windows.GridEX
                 Return New GridEXSelectedItem(_grid, Posizioni(index))
             End Get
         End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Posizioni.Count
-            End Get
-        End Property
         Public Sub Add(ByVal position As Integer)
             If Not Posizioni.Contains(position) Then Posizioni.Add(position)
             If _grid IsNot Nothing Then _grid.MostraSelezione()
@@ -446,18 +412,11 @@ Namespace Janus.Windows.GridEX
             Posizioni.Clear()
             If _grid IsNot Nothing Then _grid.MostraSelezione()
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Dim l As New List(Of GridEXSelectedItem)
-            For Each p As Integer In Posizioni
-                l.Add(New GridEXSelectedItem(_grid, p))
-            Next
-            Return l.GetEnumerator()
-        End Function
     End Class
 
     ' A drop-down list of a grid column (layout lines "dropdown" and "ddcolumn"); its rows are fed by AddItem.
     Public Class GridEXDropDown
-        Public ReadOnly Property Key As String
+        Friend ReadOnly Key As String
         Friend ValueMember As String = ""
         Friend DisplayMember As String = ""
         Friend ReadOnly Table As New GridEXTable(Nothing)
@@ -573,12 +532,7 @@ Namespace Janus.Windows.GridEX
             Dim esito As Boolean = True
             If _col IsNot Nothing Then
                 Dim t As String = New GridEXCell(r, _col).Text
-                Select Case _op
-                    Case ConditionOperator.BeginsWith : esito = t.StartsWith(_val, StringComparison.CurrentCultureIgnoreCase)
-                    Case ConditionOperator.Contains : esito = t.IndexOf(_val, StringComparison.CurrentCultureIgnoreCase) >= 0
-                    Case ConditionOperator.NotEqual : esito = Not String.Equals(t, _val, StringComparison.CurrentCultureIgnoreCase)
-                    Case Else : esito = String.Equals(t, _val, StringComparison.CurrentCultureIgnoreCase)
-                End Select
+                If _op = ConditionOperator.BeginsWith Then esito = t.StartsWith(_val, StringComparison.CurrentCultureIgnoreCase) Else esito = t.IndexOf(_val, StringComparison.CurrentCultureIgnoreCase) >= 0
             End If
             For i As Integer = 0 To _figlie.Count - 1
                 Dim v As Boolean = _figlie(i).Value.Valuta(r)

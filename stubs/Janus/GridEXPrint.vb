@@ -64,11 +64,6 @@ Namespace Janus.Windows.GridEX
                         Dim w As Single = Math.Max(c.Width, 1) * scala
                         Dim cella As GridEXCell = righe(_prossima).Cells(GridEX.RootTable.Columns.IndexOf(c))
                         Dim st As GridEXFormatStyle = cella.FormatStyle
-                        If PrintCellBackground AndAlso st IsNot Nothing AndAlso st.BackColor <> Color.Empty Then
-                            Using b As New SolidBrush(st.BackColor)
-                                g.FillRectangle(b, x, y, w, alt)
-                            End Using
-                        End If
                         g.DrawRectangle(Pens.LightGray, x, y, w, alt)
                         Using b As New SolidBrush(If(st IsNot Nothing AndAlso st.ForeColor <> Color.Empty, st.ForeColor, Color.Black))
                             Dim testo As String = cella.Text
@@ -96,8 +91,6 @@ Namespace Janus.Windows.GridEX.Export
 
         Public Property GridEX As Janus.Windows.GridEX.GridEX
 
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal container As IContainer)
             If container IsNot Nothing Then container.Add(Me)
         End Sub

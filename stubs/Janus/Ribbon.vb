@@ -7,8 +7,6 @@ Namespace Janus.Windows.Ribbon
         Inherits Component
         Implements ISupportInitialize
         Public Property Form As Form
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal container As IContainer)
             If container IsNot Nothing Then container.Add(Me)
         End Sub

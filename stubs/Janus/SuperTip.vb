@@ -14,13 +14,10 @@ Namespace Janus.Windows.Common
         Inherits ToolTip
         Public Property ImageList As ImageList
         Public Property BodyWidth As Integer
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal container As IContainer)
             MyBase.New(container)
         End Sub
         Public Sub SetSuperTip(ByVal control As Control, ByVal settings As SuperTipSettings)
-            If settings Is Nothing Then SetToolTip(control, Nothing) : Return
             ToolTipTitle = settings.HeaderText
             SetToolTip(control, settings.Text)
         End Sub

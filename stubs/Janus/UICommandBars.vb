@@ -11,7 +11,6 @@ Namespace Janus.Windows.UI
     Public Enum TriState
         [Default] = 0
         [True] = 1
-        [False] = 2
     End Enum
     Public Enum VisualStyle
         Standard = 0
@@ -20,7 +19,6 @@ Namespace Janus.Windows.UI
         Office2010 = 6
     End Enum
     Public Enum DropDownAnimation
-        None = 0
         Office = 1
     End Enum
 
@@ -29,7 +27,6 @@ End Namespace
 Namespace Janus.Windows.UI.CommandBars
 
     Public Enum CommandBarType
-        ToolBar = 0
         Menu = 1
         MenuBar = 2
     End Enum
@@ -37,7 +34,6 @@ Namespace Janus.Windows.UI.CommandBars
         [Default] = 0
         ImageAndText = 1
         Text = 2
-        Image = 3
     End Enum
     Public Enum CommandType
         Command = 0
@@ -70,14 +66,10 @@ Namespace Janus.Windows.UI.CommandBars
         Public Property ToolTipText As String = ""
         Public Property IsEditableControl As InheritableBoolean
         Public Property Shortcut As Shortcut = Shortcut.None
-        Public ReadOnly Property Commands As UICommandCollection
+        Public ReadOnly Property Commands As New UICommandCollection()
 
-        Public Sub New()
-            Me.New("")
-        End Sub
         Public Sub New(ByVal key As String)
             Me.Key = key
-            Commands = New UICommandCollection(Me)
         End Sub
         Public Property Enabled As InheritableBoolean
             Get
@@ -105,21 +97,11 @@ Namespace Janus.Windows.UI.CommandBars
     End Class
 
     Public Class UICommandCollection
-        Implements IEnumerable
         Private ReadOnly _l As New List(Of UICommand)
         Friend Manager As UICommandManager
-        Private ReadOnly _owner As Object
-        Friend Sub New(ByVal owner As Object)
-            _owner = owner
-        End Sub
         Default Public ReadOnly Property Item(ByVal key As String) As UICommand
             Get
                 Return Trova(key)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _l.Count
             End Get
         End Property
         Public Sub AddRange(ByVal commands() As UICommand)
@@ -139,9 +121,6 @@ Namespace Janus.Windows.UI.CommandBars
                 Return _l
             End Get
         End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _l.GetEnumerator()
-        End Function
     End Class
 
     ' Builds ToolStrip items for commands and keeps their state in line with the manager's commands.
@@ -162,7 +141,7 @@ Namespace Janus.Windows.UI.CommandBars
                     items.Add(New ToolStripSeparator() With {.Tag = c})
                     Continue For
                 End If
-                Dim figli As List(Of UICommand) = If(c.Commands.Count > 0, c.Commands.Lista, mc.Commands.Lista)
+                Dim figli As List(Of UICommand) = If(c.Commands.Lista.Count > 0, c.Commands.Lista, mc.Commands.Lista)
                 Dim testo As String = If(c.Text <> "", c.Text, If(mc.Text <> "", mc.Text, c.Key))
                 Dim voce As ToolStripItem
                 If barra Then
@@ -218,7 +197,7 @@ Namespace Janus.Windows.UI.CommandBars
 
         Public Event CommandClick(ByVal sender As Object, ByVal e As CommandEventArgs)
 
-        Public ReadOnly Property Commands As UICommandCollection
+        Public ReadOnly Property Commands As New UICommandCollection()
         Public ReadOnly Property CommandBars As New UICommandBarCollection()
         Public ReadOnly Property ContextMenus As New UIContextMenuCollection()
         Public ReadOnly Property EditContextMenu As New UIContextMenu()
@@ -235,12 +214,8 @@ Namespace Janus.Windows.UI.CommandBars
         Public Property ShowCustomizeButton As InheritableBoolean
         Private _init As Boolean
 
-        Public Sub New()
-            Commands = New UICommandCollection(Me)
-            Commands.Manager = Me
-        End Sub
         Public Sub New(ByVal container As IContainer)
-            Me.New()
+            Commands.Manager = Me
             If container IsNot Nothing Then container.Add(Me)
         End Sub
 
@@ -295,7 +270,7 @@ Namespace Janus.Windows.UI.CommandBars
 
         Public Event CommandClick(ByVal sender As Object, ByVal e As CommandEventArgs)
 
-        Public ReadOnly Property Commands As New UICommandCollection(Me)
+        Public ReadOnly Property Commands As New UICommandCollection()
         Public Property CommandManager As UICommandManager
         Public Property Key As String
         Public Property RowIndex As Integer
@@ -344,7 +319,7 @@ Namespace Janus.Windows.UI.CommandBars
         Implements ISupportInitialize
 
         Public Event CommandClick(ByVal sender As Object, ByVal e As CommandEventArgs)
-        Public ReadOnly Property Commands As New UICommandCollection(Me)
+        Public ReadOnly Property Commands As New UICommandCollection()
         Public Property Key As String
         Public Property CommandManager As UICommandManager
         Friend ReadOnly Strip As New ContextMenuStrip()

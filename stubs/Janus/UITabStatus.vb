@@ -3,7 +3,6 @@ Imports System.ComponentModel
 
 Namespace Janus.Windows.UI.Dock
     Public Enum PanelVisualStyle
-        Standard = 0
         Office2003 = 2
         Office2007 = 5
         Office2010 = 6
@@ -13,17 +12,12 @@ End Namespace
 Namespace Janus.Windows.UI.Tab
 
     Public Enum TabVisualStyle
-        Standard = 0
         Office2003 = 2
         Office2007 = 5
     End Enum
 
     Public Class TabEventArgs
         Inherits EventArgs
-        Public ReadOnly Property Page As UITabPage
-        Public Sub New(ByVal p As UITabPage)
-            Page = p
-        End Sub
     End Class
 
     Public Class UITabPage
@@ -54,7 +48,6 @@ Namespace Janus.Windows.UI.Tab
     End Class
 
     Public Class UITabPageCollection
-        Implements IEnumerable
         Private ReadOnly _tab As UITab
         Friend ReadOnly Lista As New List(Of UITabPage)
         Friend Sub New(ByVal t As UITab)
@@ -76,11 +69,6 @@ Namespace Janus.Windows.UI.Tab
                 Return Lista(index)
             End Get
         End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Lista.Count
-            End Get
-        End Property
         Public Sub AddRange(ByVal pages() As UITabPage)
             For Each p As UITabPage In pages
                 p.Owner = _tab
@@ -88,9 +76,6 @@ Namespace Janus.Windows.UI.Tab
             Next
             _tab.MostraPagine()
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Lista.GetEnumerator()
-        End Function
     End Class
 
     Public Class UITab
@@ -123,7 +108,7 @@ Namespace Janus.Windows.UI.Tab
 
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
             MyBase.OnSelectedIndexChanged(e)
-            RaiseEvent SelectedTabChanged(Me, New TabEventArgs(TryCast(SelectedTab, UITabPage)))
+            RaiseEvent SelectedTabChanged(Me, New TabEventArgs())
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -137,7 +122,6 @@ End Namespace
 Namespace Janus.Windows.UI.StatusBar
 
     Public Enum StatusBarPanelType
-        Text = 0
         ProgressBar = 1
     End Enum
 
@@ -245,11 +229,6 @@ Namespace Janus.Windows.UI.StatusBar
                     If String.Equals(p.Key, key, StringComparison.OrdinalIgnoreCase) Then Return p
                 Next
                 Return Nothing
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(ByVal index As Integer) As UIStatusBarPanel
-            Get
-                Return _l(index)
             End Get
         End Property
         Public Sub AddRange(ByVal panels() As UIStatusBarPanel)

@@ -105,7 +105,7 @@ Namespace LiveUpdate
 
         ' Runs "SELECT * FROM Release [WHERE <condition>] [ORDER BY <columns>]" on the Release table; the condition
         ' is read as an ADO.NET expression (strings in '', dates in #MM/dd/yyyy#, AND/OR, comparisons).
-        Public Function RestituisciDataset(ByVal Qry As String, ByVal Tabella As String) As DataSet
+        Private Function RestituisciDataset(ByVal Qry As String, ByVal Tabella As String) As DataSet
             Dim m As Match = Regex.Match(Qry, "^\s*SELECT\s+\*\s+FROM\s+(\w+)(?:\s+WHERE\s+(.*?))?(?:\s+ORDER\s+BY\s+(.*?))?\s*;?\s*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             If Not m.Success Then Throw New ArgumentException("Query non gestita: " & Qry)
             If Not String.Equals(m.Groups(1).Value, _release.TableName, StringComparison.OrdinalIgnoreCase) Then Throw New ArgumentException("Tabella sconosciuta: " & m.Groups(1).Value)

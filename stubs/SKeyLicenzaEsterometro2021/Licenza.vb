@@ -6,17 +6,12 @@ Namespace SKeyLicenzaEsterometro2021
 
     Public Class Licenza
         Private Const Sezione As String = "SKeyLicenzaEsterometro2021"
-        Private FlagLicenza As Boolean, Flag15GG As Boolean, FlagMultiAzienda As Boolean
-        Private DataAttivazione As Date
 
         Public Property NLicenza As String = ""
 
-        ' A licence of the full product: set by ControlloLicenza.
+        ' The key format of the real library is not known, so no number is recognised: not as a
+        ' licence, not as a trial, not as multi-company.
         Public ReadOnly Property mLicenza As Boolean
-            Get
-                Return FlagLicenza
-            End Get
-        End Property
 
         ' This machine's code: 16 uppercase hex digits taken from the machine name.
         Public Function CodiceMacchinaRilevato() As String
@@ -41,13 +36,7 @@ Namespace SKeyLicenzaEsterometro2021
             Return GetSetting(Sezione, "Licenza", "GUID", "")
         End Function
 
-        ' The key format of the real library is not known, so no number is recognised: not as a
-        ' licence, not as a trial, not as multi-company.
         Public Sub ControlloLicenza()
-            FlagLicenza = VerificaNumeroLicenza()
-            Flag15GG = False
-            FlagMultiAzienda = False
-            DataAttivazione = Date.MinValue
         End Sub
 
         Public Function VerificaNumeroLicenza() As Boolean
@@ -55,15 +44,15 @@ Namespace SKeyLicenzaEsterometro2021
         End Function
 
         Public Function RestuisciM15GG() As Boolean
-            Return Flag15GG
+            Return False
         End Function
 
         Public Function RestituiscimDataAttivazione() As Date
-            Return DataAttivazione
+            Return Date.MinValue
         End Function
 
         Public Function RestuisciMultiAzienda() As Boolean
-            Return FlagMultiAzienda
+            Return False
         End Function
     End Class
 

@@ -106,13 +106,12 @@ Public Class ControlliTelematiciTests
         Assert.True(File.Exists(Path.Combine(A.Cartella, "Ricevute", "buono.dcm")))
     End Sub
 
-    <Theory>
-    <InlineData("rotto", "<ns2:DatiFattura xmlns:ns2=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v2.0""><DTE></ns2:DatiFattura>", "E001")>
-    Public Sub ControllaFile_FileErrato_MostraFileScartato(ByVal Nome As String, ByVal Xml As String, ByVal Codice As String)
+    <Fact>
+    Public Sub ControllaFile_FileErrato_MostraFileScartato()
         Dim Esito As String = ""
-        Assert.True(Controlla(Nome, Xml, Esito))
+        Assert.True(Controlla("rotto", "<ns2:DatiFattura xmlns:ns2=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v2.0""><DTE></ns2:DatiFattura>", Esito))
         Assert.Contains("File scartato", Esito)
-        Assert.Contains(Codice & " ", Esito)
-        Assert.False(File.Exists(Path.Combine(A.Cartella, "Ricevute", Nome & ".dcm")))
+        Assert.Contains("E001 ", Esito)
+        Assert.False(File.Exists(Path.Combine(A.Cartella, "Ricevute", "rotto.dcm")))
     End Sub
 End Class

@@ -88,6 +88,56 @@ Public Class Ambiente
         Return CType(Modulo.Controls.Find(Nome, True)(0), T)
     End Function
 
+    ''' <summary>The program's default form instances (My.Forms).</summary>
+    Friend Shared ReadOnly Property F As Global.Esterometro2021.My.MyProject.MyForms
+        Get
+            Return Global.Esterometro2021.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>Calls a (private) method of the object, as its event does.</summary>
+    Public Shared Function Invoca(ByVal Oggetto As Object, ByVal Metodo As String, ParamArray Argomenti() As Object) As Object
+        Return Oggetto.GetType().GetMethod(Metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Oggetto, Argomenti)
+    End Function
+
+    ''' <summary>Runs the action on the window of type T once it is shown (the caller then opens it modally).</summary>
+    Public Shared Sub QuandoAperto(Of T As Form)(ByVal Azione As Action(Of T), Optional ByVal Quale As Func(Of T, Boolean) = Nothing)
+        Dim Orologio As New Timer With {.Interval = 50}
+        AddHandler Orologio.Tick, Sub()
+                                      Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (Quale Is Nothing OrElse Quale(x)))
+                                      If f Is Nothing Then Return
+                                      Orologio.Dispose()
+                                      Azione(f)
+                                  End Sub
+        Orologio.Start()
+    End Sub
+
+    ' Mono's file dialog: gets the file and is confirmed.
+    Public Shared Function Scegli(ByVal File As String) As Action(Of Form)
+        Return Sub(Fm)
+                   Dim Dlg As Object = Campo(Fm, "owner")
+                   CType(Campo(Dlg, "fileNameComboBox"), ComboBox).Text = File
+                   CType(Campo(Dlg, "openSaveButton"), Button).PerformClick()
+               End Sub
+    End Function
+
+    Private Shared Function Campo(ByVal O As Object, ByVal Nome As String) As Object
+        Dim T As Type = O.GetType()
+        While T.GetField(Nome, BindingFlags.NonPublic Or BindingFlags.Instance) Is Nothing
+            T = T.BaseType
+        End While
+        Return T.GetField(Nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(O)
+    End Function
+
+    ' The pages the form's print document makes (what its print preview shows).
+    Public Shared Function Pagine(ByVal f As Form) As Integer
+        Dim Documento = CType(f.GetType().GetProperty("printDocument", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Drawing.Printing.PrintDocument)
+        Dim Anteprima As New Drawing.Printing.PreviewPrintController
+        Documento.PrintController = Anteprima
+        Documento.Print()
+        Return Anteprima.GetPreviewPageInfo().Length
+    End Function
+
     Private Sub Orologio_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Orologio.Tick
         For Each F As Form In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
             Messaggi.Add(F.Text & ": " & CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))

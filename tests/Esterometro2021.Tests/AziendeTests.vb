@@ -1,15 +1,10 @@
 Imports System.Windows.Forms
 Imports Xunit
 Imports Esterometro2021.basCheckCFPIVA
+Imports Esterometro2021.Tests.Ambiente
 
 ''' <summary>The company list (frmInputAzienda) and the company data (frmGestioneModello).</summary>
 Public Class AziendeTests
-
-    Private Shared ReadOnly Property F As Global.Esterometro2021.My.MyProject.MyForms
-        Get
-            Return Global.Esterometro2021.My.MyProject.Forms
-        End Get
-    End Property
 
     Private Shared Function Azienda(ByVal Codice As String, ByVal Piva As String, ByVal Denominazione As String, ByVal Cognome As String, ByVal Abaco As Integer) As String
         Return "INSERT INTO AZIENDE (CodiceAz, CodiceFiscale, IdFiscaleIVA_IdPaese, IdFiscaleIVA_IdCodice, Denominazione, Nome, Cognome, ABACO, GESTIONALE, PARCELLAZIONE, CFTRASMITTENTE) VALUES ('" &
@@ -27,6 +22,7 @@ Public Class AziendeTests
     Public Sub LElencoMostraLeAziendeDellArchivio()
         Using A As New Ambiente
             A.Sql(Azienda("1", "12345678903", "'Beta Srl'", "NULL", -1) & Azienda("2", "00743110157", "NULL", "'Rossi'", 0))
+            Assert.Equal("2021", A.Sql("SELECT ANNO FROM _COSTANTI"))
             Dim L = Elenco()
             Dim Righe = L.rptcLista.GetRows()
             ' By country and VAT number; a person's name when there is no Denominazione; sources as "X".
@@ -49,13 +45,8 @@ Public Class AziendeTests
             G.txtDenominazione.Text = "Nuova Srl"
             G.txtSede_Comune.Text = "Roma"
             ' "Nuova comunicazione" saves the company first; the period is then cancelled.
-            Dim T As New Timer With {.Interval = 50, .Enabled = True}
-            AddHandler T.Tick, Sub()
-                                   Dim P = Application.OpenForms.OfType(Of Esterometro2021.frmPeriodo)().FirstOrDefault()
-                                   If P IsNot Nothing AndAlso P.Visible Then T.Stop() : P.DialogResult = DialogResult.Cancel
-                               End Sub
+            QuandoAperto(Of Esterometro2021.frmPeriodo)(Sub(P) P.DialogResult = DialogResult.Cancel)
             G.cmdNuovo.PerformClick()
-            T.Dispose()
             Assert.Empty(A.Messaggi)
             Assert.Equal("0|RSSMRA80A01H501U|IT|12345678903|Nuova Srl|Roma|RSSMRA80A01H501U", A.Sql("SELECT CodiceAz, CodiceFiscale, IdFiscaleIVA_IdPaese, IdFiscaleIVA_IdCodice, Denominazione, Sede_Comune, CFTRASMITTENTE FROM AZIENDE"))
             ' Back to the list: the new company is there.

@@ -1,17 +1,11 @@
-Imports System.Drawing.Printing
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Janus.Windows.GridEX
 Imports Xunit
+Imports Esterometro2021.Tests.Ambiente
 
 ''' <summary>Communications of a company (frmGestioneModello) and the communication window frmModello.</summary>
 Public Class ComunicazioniTests
-
-    Private Shared ReadOnly Property F As Global.Esterometro2021.My.MyProject.MyForms
-        Get
-            Return Global.Esterometro2021.My.MyProject.Forms
-        End Get
-    End Property
 
     Private Const Azienda As String = "INSERT INTO AZIENDE (CodiceAz, CodiceFiscale, IdFiscaleIVA_IdPaese, IdFiscaleIVA_IdCodice, Denominazione, Sede_Indirizzo, Sede_NumeroCivico, Sede_CAP, Sede_Comune, Sede_Provincia, Sede_Nazione, CFTRASMITTENTE) VALUES ('1','00743110157','IT','00743110157','Alfa Srl','Via Roma','1','20100','Milano','MI','IT','00743110157');"
 
@@ -30,10 +24,6 @@ Public Class ComunicazioniTests
         Return "INSERT INTO " & T & "_TESTATA (IDCOMUNICAZIONE, CodiceAZ, IDTESTATA, CF_IdFiscaleIVA_IdPaese, CF_IdFiscaleIVA_IdCodice, CF_Denominazione, CF_Sede_Comune, CF_Sede_Nazione, TipoDocumento, Data, Numero, Rettifica_Posizione, errori" & If(T = "ACQUISTI", ", DataRegistrazione", "") & ", " & String.Join(", ", Vuote) & ") VALUES (" &
             Id & ",'1'," & IdTestata & ",'" & Paese & "','" & Codice & "','" & Denominazione & "','" & Comune & "','" & Paese & "','TD01','" & Data & " 00:00:00','" & Numero & "',0,0" & If(T = "ACQUISTI", ",'" & Data & " 00:00:00'", "") & String.Concat(Enumerable.Repeat(",''", Vuote.Length)) & ");"
     End Function
-
-    Private Shared Sub Invoca(ByVal Oggetto As Object, ByVal Metodo As String, ParamArray Argomenti() As Object)
-        Oggetto.GetType().GetMethod(Metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Oggetto, Argomenti)
-    End Sub
 
     ' A click on a command of frmModello's bars (the handler of its UICommandManager).
     Private Shared Sub Comando(ByVal M As Esterometro2021.frmModello, ByVal Chiave As String)
@@ -65,17 +55,12 @@ Public Class ComunicazioniTests
             A.Sql(Azienda)
             Dim G = ApriAzienda()
             ' frmPeriodo (modal) answered as a user: second quarter, received invoices, OK.
-            Dim T As New Timer With {.Interval = 50, .Enabled = True}
-            AddHandler T.Tick, Sub()
-                                   Dim P = Application.OpenForms.OfType(Of Esterometro2021.frmPeriodo)().FirstOrDefault()
-                                   If P Is Nothing OrElse Not P.Visible Then Return
-                                   T.Stop()
-                                   P.cmbPeriodo.SelectedIndex = 1
-                                   P.optRicevute.Checked = True
-                                   P.cmdOk.PerformClick()
-                               End Sub
+            QuandoAperto(Of Esterometro2021.frmPeriodo)(Sub(P)
+                                                            P.cmbPeriodo.SelectedIndex = 1
+                                                            P.optRicevute.Checked = True
+                                                            P.cmdOk.PerformClick()
+                                                        End Sub)
             Invoca(G, "cmdNuovo_Click", G.cmdNuovo, EventArgs.Empty)
-            T.Dispose()
             Dim M = F.frmModello
             Ambiente.Attendi(Function() M.Visible)
             Assert.Equal("II trimestre", M.lblPeriodo.Text)
@@ -97,9 +82,7 @@ Public Class ComunicazioniTests
             Assert.Equal("DTR|II trimestre|1|1", A.Sql("SELECT TIPO, periodo, (SELECT COUNT(*) FROM ACQUISTI_TESTATA), (SELECT COUNT(*) FROM ACQUISTI_CORPO) FROM FRONTESPIZIO"))
             A.Risposte.Enqueue(DialogResult.No)
             Comando(M, "cmdCambiaModello")
-            G = F.frmGestioneModello
-            Ambiente.Attendi(Function() G.Visible)
-            Invoca(G, "frmGestioneModello_Activated", G, EventArgs.Empty)
+            G = ApriAzienda()
             Assert.Equal("II trimestre|1", G.rptcListaComunicazione.GetRow(0).Cells("PERIODO").Text & "|" & G.rptcListaComunicazione.GetRow(0).Cells("RICEVUTE").Text)
             Assert.Equal({"Esterometro 2021: Salvo le modifiche?"}, A.Messaggi)
         End Using
@@ -120,9 +103,7 @@ Public Class ComunicazioniTests
             ' Closed (no further save) and reopened from the list.
             A.Risposte.Enqueue(DialogResult.No)
             Comando(M, "cmdCambiaModello")
-            Dim G = F.frmGestioneModello
-            Ambiente.Attendi(Function() G.Visible)
-            Invoca(G, "frmGestioneModello_Activated", G, EventArgs.Empty)
+            Dim G = ApriAzienda()
             M = ApriComunicazione(G, 5)
             Assert.Equal(2, M.rptcListaVendite.RecordCount)
             Assert.Equal(3, M.dsVC.Tables("VENDITE_CORPO").Rows.Count)
@@ -141,9 +122,7 @@ Public Class ComunicazioniTests
             Comando(M, "cmdElimina")
             Assert.True(M.IsDisposed)
             Assert.Equal("0|0|0", A.Sql("SELECT (SELECT COUNT(*) FROM FRONTESPIZIO) || '|' || (SELECT COUNT(*) FROM VENDITE_TESTATA) || '|' || (SELECT COUNT(*) FROM VENDITE_CORPO)"))
-            Dim G = F.frmGestioneModello
-            Ambiente.Attendi(Function() G.Visible)
-            Invoca(G, "frmGestioneModello_Activated", G, EventArgs.Empty)
+            Dim G = ApriAzienda()
             Assert.Equal(0, G.rptcListaComunicazione.RowCount)
             Assert.Equal({"Esterometro 2021: Confermi eliminazione dichiarazione corrente?"}, A.Messaggi)
         End Using
@@ -198,10 +177,7 @@ Public Class ComunicazioniTests
             Dim Doc = CType(M.GetType().GetProperty("printDocument", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(M), GridEXPrintDocument)
             Assert.Same(M.rptcListaVendite, Doc.GridEX)
             Assert.Equal("Alfa Srl - Fatture emesse", Doc.DocumentName)
-            Dim Anteprima As New PreviewPrintController
-            Doc.PrintController = Anteprima
-            Doc.Print()
-            Assert.Equal(1, Anteprima.GetPreviewPageInfo().Length)
+            Assert.Equal(1, Pagine(M))
             Assert.Empty(A.Messaggi)
         End Using
     End Sub
@@ -221,9 +197,7 @@ Public Class ComunicazioniTests
             Assert.True(M.uiCommandManagerStandard.Commands("cmdModificaFattura").IsEnabled)
             Comando(M, "cmdCambiaModello")
             ' The correction opens to be changed and saved, with no invoice added or deleted.
-            G = F.frmGestioneModello
-            Ambiente.Attendi(Function() G.Visible)
-            Invoca(G, "frmGestioneModello_Activated", G, EventArgs.Empty)
+            G = ApriAzienda()
             M = ApriComunicazione(G, 6)
             M.tabModello.SelectedIndex = 1
             Assert.True(M.uiCommandManagerStandard.Commands("cmdSalva").IsEnabled)

@@ -1,22 +1,12 @@
-Imports System.Globalization
 Imports System.Windows.Forms
 Imports Janus.Windows.GridEX
 Imports Xunit
 Imports Esterometro2021
 Imports Esterometro2021.basModulo
+Imports Esterometro2021.Tests.Ambiente
 
 ''' <summary>Invoices of a communication (frmFattura through frmModello), look-ups, frmStampa, foreign states.</summary>
 Public Class FattureTests
-    Implements IDisposable
-
-    ' The culture frmStart sets (dates and amounts are read with it); given back after each test.
-    Private ReadOnly Cultura As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-    Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("it-IT")
-    End Sub
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Threading.Thread.CurrentThread.CurrentCulture = Cultura
-    End Sub
 
     ' A company, selected as frmGestioneModello leaves it.
     Private Shared Function Avvia() As Ambiente
@@ -29,7 +19,7 @@ Public Class FattureTests
 
     ' The company window's new communication (id 0) or a saved one (read-only once its file is made), in frmModello.
     Private Shared Function Modello(ByVal Id As Long, Optional ByVal SolaLettura As Boolean = False) As frmModello
-        Dim m = Global.Esterometro2021.My.MyProject.Forms.frmModello
+        Dim m = F.frmModello
         m.RichiamaModelloEsistente(Id, "I trimestre", "V", SolaLettura, False)
         m.Show()
         m.tabModello.SelectedIndex = 1
@@ -56,18 +46,6 @@ Public Class FattureTests
         Next
         Return l
     End Function
-
-    ' Runs the action on the dialog of type T once it is shown (the caller then opens it modally).
-    Private Shared Sub QuandoAperto(Of T As Form)(ByVal Azione As Action(Of T), Optional ByVal Quale As Func(Of T, Boolean) = Nothing)
-        Dim Orologio As New Timer With {.Interval = 50}
-        AddHandler Orologio.Tick, Sub()
-                                      Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (Quale Is Nothing OrElse Quale(x)))
-                                      If f Is Nothing Then Return
-                                      Orologio.Dispose()
-                                      Azione(f)
-                                  End Sub
-        Orologio.Start()
-    End Sub
 
     ' Types a VAT line in the grid row, as the user does in its cells.
     Private Shared Sub Rigo(ByVal f As frmFattura, ByVal i As Integer, ByVal Imponibile As String, ByVal Aliquota As String, ByVal Imposta As String, Optional ByVal Natura As String = "", Optional ByVal Esigibilita As String = "")
@@ -257,15 +235,6 @@ Public Class FattureTests
                                   f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
                               End Sub, Function(f) f.Text = "Save As")
     End Sub
-
-    ' The pages the form's print document makes (what its print preview shows).
-    Private Shared Function Pagine(ByVal f As Form) As Integer
-        Dim Documento = CType(f.GetType().GetProperty("printDocument", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Drawing.Printing.PrintDocument)
-        Dim Anteprima As New Drawing.Printing.PreviewPrintController
-        Documento.PrintController = Anteprima
-        Documento.Print()
-        Return Anteprima.GetPreviewPageInfo().Length
-    End Function
 
     <Fact>
     Public Sub StampaConImportiFiltraStampaEdEsporta()

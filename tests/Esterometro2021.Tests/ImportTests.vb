@@ -1,25 +1,14 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Janus.Windows.GridEX
 Imports Xunit
+Imports Esterometro2021.Tests.Ambiente
 
 ''' <summary>
 ''' Imports: companies and invoices from the maker's other programs (stand-in databases built from
 ''' stubs/Databases), a CSV file, a communication from XML/ZIP (001), the conversion from Esterometro2020.
 ''' </summary>
 Public Class ImportTests
-
-    ' What frmStart sets first: the Italian culture.
-    Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
-    End Sub
-
-    Private Shared ReadOnly Property F As Global.Esterometro2021.My.MyProject.MyForms
-        Get
-            Return Global.Esterometro2021.My.MyProject.Forms
-        End Get
-    End Property
 
     ' Settings (SaveSetting) of a test, put back as they were when it ends.
     Private Class Impostazioni
@@ -42,30 +31,6 @@ Public Class ImportTests
         End Sub
     End Class
 
-    ' Does Azione on the window of that type name that the code shows (modal ones included), again
-    ' while it stays open.
-    Private Class Dialogo
-        Implements IDisposable
-        Private WithEvents Orologio As New Timer With {.Interval = 100, .Enabled = True}
-        Private ReadOnly Nome As String
-        Private ReadOnly Azione As Action(Of Form)
-        Private Occupato As Boolean
-        Public Sub New(ByVal Nome As String, ByVal Azione As Action(Of Form))
-            Me.Nome = Nome
-            Me.Azione = Azione
-        End Sub
-        Private Sub Orologio_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Orologio.Tick
-            Dim Fm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = Nome AndAlso x.Visible)
-            If Occupato OrElse Fm Is Nothing Then Return
-            Occupato = True
-            Azione(Fm)
-            Occupato = False
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Orologio.Dispose()
-        End Sub
-    End Class
-
     ' An import window of companies: ticks those with these codes and confirms.
     Private Shared Function Spunta(ParamArray Codici() As String) As Action(Of Form)
         Return Sub(Fm)
@@ -75,27 +40,6 @@ Public Class ImportTests
                    Ambiente.Controllo(Of Button)(Fm, "cmdCreaNuova").PerformClick()
                End Sub
     End Function
-
-    ' Mono's file dialog: gets the file and is confirmed.
-    Private Shared Function Scegli(ByVal File As String) As Action(Of Form)
-        Return Sub(Fm)
-                   Dim Dlg As Object = Campo(Fm, "owner")
-                   CType(Campo(Dlg, "fileNameComboBox"), ComboBox).Text = File
-                   CType(Campo(Dlg, "openSaveButton"), Button).PerformClick()
-               End Sub
-    End Function
-
-    Private Shared Function Campo(ByVal O As Object, ByVal Nome As String) As Object
-        Dim T As Type = O.GetType()
-        While T.GetField(Nome, BindingFlags.NonPublic Or BindingFlags.Instance) Is Nothing
-            T = T.BaseType
-        End While
-        Return T.GetField(Nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(O)
-    End Function
-
-    Private Shared Sub Invoca(ByVal Oggetto As Object, ByVal Metodo As String, ParamArray Argomenti() As Object)
-        Oggetto.GetType().GetMethod(Metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Oggetto, Argomenti)
-    End Sub
 
     ' The stand-in databases of the other programs (stubs/Databases, schema and sample rows) in Cartella,
     ' and the settings by which the program finds them.
@@ -132,9 +76,10 @@ Public Class ImportTests
             For i As Integer = 1 To 3
                 A.Risposte.Enqueue(DialogResult.Yes)
             Next
-            Using D1 As New Dialogo("frmImportAziendaAbaco", Spunta("000001")), D2 As New Dialogo("frmImportAziendaFatturazione", Spunta("1")), D3 As New Dialogo("frmImportAziendaParcellazione", Spunta("7"))
-                F.frmInputAzienda.Show()
-            End Using
+            QuandoAperto(Of Esterometro2021.frmImportAziendaAbaco)(Spunta("000001"))
+            QuandoAperto(Of Esterometro2021.frmImportAziendaFatturazione)(Spunta("1"))
+            QuandoAperto(Of Esterometro2021.frmImportAziendaParcellazione)(Spunta("7"))
+            F.frmInputAzienda.Show()
             Chiudi()
             Assert.Equal(3, A.Messaggi.Count)
             Assert.Equal(3, Ambiente.Controllo(Of GridEX)(F.frmInputAzienda, "rptcLista").RecordCount)
@@ -150,7 +95,8 @@ Public Class ImportTests
             Fonti(S, A.Cartella, "Abaco")
             For Each Codici As String() In {New String() {}, New String() {"000001", "000002"}}
                 If Codici.Length > 0 Then Ambiente.Sqlite(Path.Combine(A.Cartella, "Abaco.mdb"), "UPDATE Anagrafiche SET RagioneSociale=NULL WHERE CodiceAna='000001'")
-                Using D As New Dialogo("frmImportAziendaAbaco", Spunta(Codici)), G As New Esterometro2021.frmImportGenerale
+                QuandoAperto(Of Esterometro2021.frmImportAziendaAbaco)(Spunta(Codici))
+                Using G As New Esterometro2021.frmImportGenerale
                     G.Show()
                     Assert.True(G.cmdImportaAbaco.Enabled)
                     G.cmdImportaAbaco.PerformClick()
@@ -209,14 +155,12 @@ Public Class ImportTests
                 "DE;123456789;;Muller GmbH;;;Hauptstrasse;8;10115;Berlin;;DE;TD01;10/02/2021;8;;500;110;22;;;;" & vbCrLf, Text.Encoding.GetEncoding(1252))
             File.WriteAllText(Errato, Testa & "DE;123456789;;Muller GmbH;;;Hauptstrasse;8;10115;Berlin;;DE;TD01;10/02/2021;9;;cinquecento;0;0;N3.2;;;" & vbCrLf)
             For Each Csv As String In {Errato, Buono}
-                Using D As New Dialogo("frmImportaCSV", Sub(Fm)
-                                                            Dim C = CType(Fm, Esterometro2021.frmImportaCSV)
-                                                            C.txtFile.Text = Csv
-                                                            C.cmdImporta.PerformClick()
-                                                            If Csv = Errato Then C.cmdAnnulla.PerformClick()
-                                                        End Sub)
-                    Invoca(M, "uiCommandManagerStandard_CommandClick", M.uiCommandManagerStandard, New Janus.Windows.UI.CommandBars.CommandEventArgs(M.uiCommandManagerStandard.Commands("Importa da file CSV (Excel)")))
-                End Using
+                QuandoAperto(Of Esterometro2021.frmImportaCSV)(Sub(C)
+                                                                   C.txtFile.Text = Csv
+                                                                   C.cmdImporta.PerformClick()
+                                                                   If Csv = Errato Then C.cmdAnnulla.PerformClick()
+                                                               End Sub)
+                Invoca(M, "uiCommandManagerStandard_CommandClick", M.uiCommandManagerStandard, New Janus.Windows.UI.CommandBars.CommandEventArgs(M.uiCommandManagerStandard.Commands("Importa da file CSV (Excel)")))
                 If Csv = Errato Then
                     Assert.Equal("Controllo:: Riga 2 non valida: importo 'cinquecento' non numerico." & vbCrLf & "Il file non è stato importato.", Assert.Single(A.Messaggi))
                     Assert.Equal(0, M.dsVT.Tables("VENDITE_TESTATA").Rows.Count)
@@ -250,7 +194,8 @@ Public Class ImportTests
             Assert.True(Z.UnlockComponent("") AndAlso Z.NewZip(Zip) AndAlso Z.AppendFiles(Xml, False) AndAlso Z.WriteZipAndClose())
             A.Sql("DELETE FROM FRONTESPIZIO; DELETE FROM VENDITE_TESTATA; DELETE FROM VENDITE_CORPO")
             For Each Scelto As String In {Xml, Zip}
-                Using D As New Dialogo("DialogForm", Scegli(Scelto)), G As New Esterometro2021.frmImportGenerale
+                QuandoAperto(Of Form)(Scegli(Scelto), Function(Fm) Fm.GetType().Name = "DialogForm")
+                Using G As New Esterometro2021.frmImportGenerale
                     G.Show()
                     G.txtImportCEE.PerformClick()
                 End Using

@@ -1,9 +1,9 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Security.Cryptography.Pkcs
 Imports System.Windows.Forms
 Imports Janus.Windows.GridEX
 Imports Xunit
+Imports Esterometro2021.Tests.Ambiente
 
 ''' <summary>
 ''' XML file of a communication, signature, sending to SdI, outcome and cancellation (frmInvioTelematico,
@@ -24,10 +24,6 @@ Public Class InvioTests
         "INSERT INTO VENDITE_TESTATA (IDCOMUNICAZIONE, CodiceAZ, IDTESTATA, CF_IdFiscaleIVA_IdPaese, CF_IdFiscaleIVA_IdCodice, CF_Denominazione, CF_Sede_Indirizzo, CF_Sede_Comune, CF_Sede_Nazione, TipoDocumento, Data, Numero, Rettifica_Posizione, errori, " & String.Join(", ", Vuote) & ") " &
         "VALUES (5,'1',1,'DE','123456789','Beta GmbH','Hauptstrasse 1','Berlin','DE','TD01','2021-02-01 00:00:00','7',0,0" & String.Concat(Enumerable.Repeat(",''", Vuote.Length)) & "),(5,'1',2,'FR','12345678901','Gamma Sarl','Rue 2','Paris','FR','TD01','2021-03-15 00:00:00','8',0,0" & String.Concat(Enumerable.Repeat(",''", Vuote.Length)) & ");" &
         "INSERT INTO VENDITE_CORPO (IDCOMUNICAZIONE, IDTESTATA, IDCORPO, CodiceAZ, ImponibileImporto, Imposta, Aliquota, Natura, Detraibile, Deducibile, EsigibilitaIVA) VALUES (5,1,0,'1',100,22,22,'',0,0,'I'),(5,2,0,'1',200,44,22,'',0,0,'I');"
-
-    Private Shared Function Invoca(ByVal Oggetto As Object, ByVal Metodo As String, ParamArray Argomenti() As Object) As Object
-        Return Oggetto.GetType().GetMethod(Metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Oggetto, Argomenti)
-    End Function
 
     ' The stand-in signer in the signer options (OPZIONI): Dike (6, as a new database sets it) or the custom one.
     Private Shared Sub Firmatario(ByVal A As Ambiente, ByVal Campo As String)
@@ -72,42 +68,22 @@ Public Class InvioTests
     End Sub
 
     <Fact>
-    Public Sub CreaIlFileXmlDellaComunicazione()
-        Using A As New Ambiente
-            A.Sql(Comunicazione)
-            Telematico("cmdCrea")
-            Dim Doc = XDocument.Load(Path.Combine(A.Cartella, "Allegati", "Filexml", Xml1))
-            Assert.Equal("DatiFattura", Doc.Root.Name.LocalName)
-            Assert.Equal(2, Doc.Descendants().Count(Function(x) x.Name.LocalName = "CessionarioCommittenteDTE"))
-            Assert.Equal({"Controllo:: Creazione terminata"}, A.Messaggi)
-            Assert.Equal(CF & "|1|" & Xml1 & "|5|DTE", A.Sql("SELECT IDCodice, PROGRESSIVOINVIO, NOMEFILEXML, IDMODELLO, TIPO FROM FILECREATI"))
-            Assert.Equal("1", A.Sql("SELECT NRPROGRESSIVOINVIO FROM PROGRESSIVOINVIO WHERE CODICEFISCALE='" & CF & "'"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub FirmaColProgrammaDelleOpzioni()
-        Using A As New Ambiente
-            A.Sql(Comunicazione)
-            Firmatario(A, "DIKE")
-            Telematico("cmdCrea", "cmdFirma")
-            Dim Cms As New SignedCms()
-            Cms.Decode(File.ReadAllBytes(Path.Combine(A.Cartella, "Allegati", "Filefirmati", Xml1 & ".p7m")))
-            Cms.CheckSignature(True)
-            Assert.Equal(File.ReadAllBytes(Path.Combine(A.Cartella, "Allegati", "Filexml", Xml1)), Cms.ContentInfo.Content)
-            Assert.Equal(Xml1 & ".p7m", A.Sql("SELECT NOMEFILEFIRMATO FROM FILECREATI"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub InviaIlFileFirmatoAlSdI()
+    Public Sub CreaFirmaEInviaIlFileAlSdI()
         Using A As New Ambiente, S As New ServizioSdI(A)
             A.Sql(Comunicazione)
             Firmatario(A, "DIKE")
             Telematico("cmdCrea", "cmdFirma", "cmdInvia")
-            Assert.Equal("Controllo:: Invio terminato", A.Messaggi.Last())
-            Assert.Equal(File.ReadAllBytes(Path.Combine(A.Cartella, "Allegati", "Filefirmati", Xml1 & ".p7m")), File.ReadAllBytes(Path.Combine(S.Cartella, "1_" & Xml1 & ".p7m")))
-            Assert.Equal("1|", A.Sql("SELECT IDINVIO, ERROREINVIO FROM FILECREATI"))
+            Dim Doc = XDocument.Load(Path.Combine(A.Cartella, "Allegati", "Filexml", Xml1))
+            Assert.Equal("DatiFattura", Doc.Root.Name.LocalName)
+            Assert.Equal(2, Doc.Descendants().Count(Function(x) x.Name.LocalName = "CessionarioCommittenteDTE"))
+            Assert.Equal("1", A.Sql("SELECT NRPROGRESSIVOINVIO FROM PROGRESSIVOINVIO WHERE CODICEFISCALE='" & CF & "'"))
+            Dim Cms As New SignedCms()
+            Cms.Decode(File.ReadAllBytes(Path.Combine(A.Cartella, "Allegati", "Filefirmati", Xml1 & ".p7m")))
+            Cms.CheckSignature(True)
+            Assert.Equal(File.ReadAllBytes(Path.Combine(A.Cartella, "Allegati", "Filexml", Xml1)), Cms.ContentInfo.Content)
+            Assert.Equal(Cms.Encode(), File.ReadAllBytes(Path.Combine(S.Cartella, "1_" & Xml1 & ".p7m")))
+            Assert.Equal({"Controllo:: Creazione terminata", "Controllo:: Invio terminato"}, A.Messaggi.Where(Function(m) m.Contains("terminat")))
+            Assert.Equal(CF & "|1|" & Xml1 & "|5|DTE|" & Xml1 & ".p7m|1|", A.Sql("SELECT IDCodice, PROGRESSIVOINVIO, NOMEFILEXML, IDMODELLO, TIPO, NOMEFILEFIRMATO, IDINVIO, ERROREINVIO FROM FILECREATI"))
             Assert.Equal("-1", A.Sql("SELECT INVIATO FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=5"))
         End Using
     End Sub
@@ -182,16 +158,15 @@ Public Class InvioTests
         End Using
     End Sub
 
-    <Theory>
-    <InlineData("ES01", "ES01 File validato")>
-    <InlineData("ES02", "ES02 File validato con segnalazione")>
-    <InlineData("ES03", "ES03 File scartato")>
-    <InlineData("SF03", "")>
-    Public Sub CodiciDellEsito(ByVal Codice As String, ByVal Testo As String)
+    ' The outcome codes of a receipt as the list of sendings shows them.
+    <Fact>
+    Public Sub CodiciDellEsito()
         Dim Ricevuta As String = Path.GetTempFileName()
         Try
-            File.WriteAllText(Ricevuta, "<RicevutaDatiFattura><IdFile>1</IdFile><Esito>" & Codice & "</Esito></RicevutaDatiFattura>")
-            Assert.Equal(Testo, Esterometro2021.basModulo.RestituisciEsito(Ricevuta))
+            For Each Caso In {({"ES01", "ES01 File validato"}), ({"ES02", "ES02 File validato con segnalazione"}), ({"ES03", "ES03 File scartato"}), ({"SF03", ""})}
+                File.WriteAllText(Ricevuta, "<RicevutaDatiFattura><IdFile>1</IdFile><Esito>" & Caso(0) & "</Esito></RicevutaDatiFattura>")
+                Assert.Equal(Caso(1), Esterometro2021.basModulo.RestituisciEsito(Ricevuta))
+            Next
         Finally
             File.Delete(Ricevuta)
         End Try

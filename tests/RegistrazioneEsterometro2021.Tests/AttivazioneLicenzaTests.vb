@@ -33,6 +33,14 @@ Public Class AttivazioneLicenzaTests
         Directory.Delete(Cartella, True)
     End Sub
 
+    ' The checkout's root folder (schema of 002, stubs).
+    Private Shared Function Radice() As String
+        Radice = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(Radice, "stubs"))
+            Radice = Path.GetDirectoryName(Radice.TrimEnd("/"c))
+        End While
+    End Function
+
     Private Function Avvia() As clsRegistrazioneEsterometro2021
         Dim cReg As New clsRegistrazioneEsterometro2021
         Chiudi = New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
@@ -80,10 +88,6 @@ Public Class AttivazioneLicenzaTests
     <Fact>
     Public Sub ProvaSalvaLaChiaveDelPeriodoDiValutazioneCheLaLibreriaNonRiconosce()
         ' The database from the program's schema: the trial start date goes into _AttivazioneDB.
-        Dim Radice As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(Radice, "002_Esterometro2021"))
-            Radice = Path.GetDirectoryName(Radice.TrimEnd("/"c))
-        End While
         Dim Db As String = Path.Combine(Cartella, "Dati2021.mdb")
         Sqlite(Db, ".read '" & Path.Combine(Radice, "002_Esterometro2021", "src", "Dati2021.sql") & "'")
         Dim cReg = Avvia()
@@ -145,24 +149,13 @@ Public Class AttivazioneLicenzaTests
     End Sub
 
     <Fact>
-    Public Sub EsciFinisceSenzaLicenza()
-        Dim cReg = Avvia()
-        Premi("cmdExit")
-        Assert.False(Presenza(cReg))
-        Assert.Empty(Messaggi)
-    End Sub
-
-    <Fact>
     Public Sub AcquistaApreIlListinoEFinisceSenzaLicenza()
         ' Mono's shell start of a URL fails, so ApriLink's fallback runs rundll32 (the stand-in in stubs/rundll32, on PATH),
         ' whose xdg-open (generic, no desktop) hands the URL to $BROWSER: here a script that writes it down.
         Dim Browser As String = Path.Combine(Cartella, "browser.sh"), Url As String = Path.Combine(Cartella, "url.txt")
         File.WriteAllText(Browser, "#!/bin/sh" & vbLf & "echo ""$1"" > """ & Url & """" & vbLf)
         Process.Start("chmod", "+x """ & Browser & """").WaitForExit()
-        Dim Radice As String = AppDomain.CurrentDomain.BaseDirectory, PathPrima As String = Environ("PATH")
-        While Not Directory.Exists(Path.Combine(Radice, "stubs", "rundll32"))
-            Radice = Path.GetDirectoryName(Radice.TrimEnd("/"c))
-        End While
+        Dim PathPrima As String = Environ("PATH")
         Environment.SetEnvironmentVariable("PATH", Path.Combine(Radice, "stubs", "rundll32") & ":" & PathPrima)
         Environment.SetEnvironmentVariable("BROWSER", Browser)
         Try

@@ -1,5 +1,4 @@
 ' Proxy of the activation web service, in the form wsdl generates, with the operations the form calls.
-Imports System.ComponentModel
 Imports System.Web.Services
 Imports System.Web.Services.Description
 Imports System.Web.Services.Protocols
@@ -30,13 +29,9 @@ Namespace WebServiceServizioAttivazioni
         End Function
     End Class
 
-    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3761.0")>
+    ' Only named by the delegate in Reference.vb.
     Public Class VerificaLicenzaCompletedEventArgs
-        Inherits AsyncCompletedEventArgs
-
-        Friend Sub New(ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
-            MyBase.New(exception, cancelled, userState)
-        End Sub
+        Inherits EventArgs
     End Class
 
 End Namespace
