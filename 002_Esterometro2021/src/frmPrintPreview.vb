@@ -18,7 +18,13 @@ Public Class frmPrintPreview
                     Dim dlg As New PrintDialog
                     dlg.Document = .Document
                     dlg.UseEXDialog = True
-                    If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then .Document.Print()
+                    If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+                        ' The preview leaves its own controller on the document (Mono): the print goes through a plain one.
+                        Dim Anteprima As PrintController = .Document.PrintController
+                        .Document.PrintController = New StandardPrintController
+                        .Document.Print()
+                        .Document.PrintController = Anteprima
+                    End If
                 Case "tsbPrecedente"
                     If .StartPage > 0 Then .StartPage -= 1
                 Case "tsbSuccessiva"

@@ -278,6 +278,7 @@ Namespace Janus.Windows.GridEX
                 If _corrente >= _vista.Count Then _corrente = _vista.Count - 1
                 If _corrente < 0 AndAlso _vista.Count > 0 Then _corrente = 0
                 SelectedItems.Posizioni.RemoveAll(Function(p) p >= _vista.Count)
+                If SelectedItems.Posizioni.Count = 0 AndAlso _corrente >= 0 Then SelectedItems.Posizioni.Add(_corrente)
             End If
         End Sub
 
@@ -636,6 +637,7 @@ Namespace Janus.Windows.GridEX
             For i As Integer = 0 To _caselleFiltro.Count - 1
                 Dim t As TextBox = _caselleFiltro(i)
                 Dim j As Integer = IndiceVista(CType(t.Tag, GridEXColumn))
+                If j < 0 Then Continue For                     ' its column is being rebuilt
                 Dim rett As Rectangle = GetColumnDisplayRectangle(j, False)
                 t.Visible = Columns(j).Visible AndAlso rett.Width > 0
                 If t.Visible Then t.SetBounds(rett.X + 1, ColumnHeadersHeight - 22, rett.Width - 2, 20)

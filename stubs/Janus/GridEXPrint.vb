@@ -35,9 +35,8 @@ Namespace Janus.Windows.GridEX
             If vis.Width > 0 AndAlso m.Right > vis.Right Then m.Width = Math.Max(100, CInt(vis.Right) - 2 * m.Left)
             If vis.Height > 0 AndAlso m.Bottom > vis.Bottom Then m.Height = Math.Max(100, CInt(vis.Bottom) - 2 * m.Top)
             Using f As New Font("Arial", 8), fb As New Font("Arial", 8, FontStyle.Bold), ft As New Font("Arial", 11, FontStyle.Bold)
-                Dim centro As New StringFormat() With {.Alignment = StringAlignment.Center}
                 Dim y As Single = m.Top
-                g.DrawString(PageHeaderCenter, ft, Brushes.Black, New RectangleF(m.Left, y, m.Width, ft.Height + 2), centro)
+                Scrivi(g, PageHeaderCenter, ft, Brushes.Black, New RectangleF(m.Left, y, m.Width, ft.Height + 2), StringAlignment.Center)
                 y += ft.Height + 10
                 If GridEX Is Nothing Then e.HasMorePages = False : Return
 
@@ -53,7 +52,7 @@ Namespace Janus.Windows.GridEX
                 For Each c As GridEXColumn In cols
                     Dim w As Single = Math.Max(c.Width, 1) * scala
                     g.DrawRectangle(Pens.Gray, x, y, w, alt)
-                    g.DrawString(c.Caption, fb, Brushes.Black, New RectangleF(x + 2, y + 2, w - 4, alt - 2))
+                    Scrivi(g, c.Caption, fb, Brushes.Black, New RectangleF(x + 2, y + 2, w - 4, alt - 2))
                     x += w
                 Next
                 y += alt
@@ -68,16 +67,26 @@ Namespace Janus.Windows.GridEX
                         Using b As New SolidBrush(If(st IsNot Nothing AndAlso st.ForeColor <> Color.Empty, st.ForeColor, Color.Black))
                             Dim testo As String = cella.Text
                             If c.Kind = "check" OrElse c.Kind = "selector" Then testo = If(testo.ToLowerInvariant = "true" OrElse testo = "1", "X", "")
-                            g.DrawString(testo, f, b, New RectangleF(x + 2, y + 2, w - 4, alt - 2), If(c.Kind = "number", New StringFormat() With {.Alignment = StringAlignment.Far}, StringFormat.GenericDefault))
+                            Scrivi(g, testo, f, b, New RectangleF(x + 2, y + 2, w - 4, alt - 2), If(c.Kind = "number", StringAlignment.Far, StringAlignment.Near))
                         End Using
                         x += w
                     Next
                     y += alt
                     _prossima += 1
                 End While
-                g.DrawString(PageFooterCenter & "    " & _pagina, f, Brushes.Black, New RectangleF(m.Left, m.Bottom - f.Height, m.Width, f.Height + 2), centro)
+                Scrivi(g, PageFooterCenter & "    " & _pagina, f, Brushes.Black, New RectangleF(m.Left, m.Bottom - f.Height, m.Width, f.Height + 2), StringAlignment.Center)
                 e.HasMorePages = _prossima < righe.Length
             End Using
+        End Sub
+
+        ' Mono's printing drops text drawn in a layout rectangle: the text goes at a point, cut to the width and aligned in it.
+        Private Shared Sub Scrivi(ByVal g As Graphics, ByVal testo As String, ByVal f As Font, ByVal b As Brush, ByVal r As RectangleF, Optional ByVal allineamento As StringAlignment = StringAlignment.Near)
+            testo = If(testo, "")
+            While testo.Length > 0 AndAlso g.MeasureString(testo, f).Width > r.Width
+                testo = testo.Substring(0, testo.Length - 1)
+            End While
+            Dim x As Single = r.X + If(allineamento = StringAlignment.Center, r.Width / 2, If(allineamento = StringAlignment.Far, r.Width, 0))
+            g.DrawString(testo, f, b, New PointF(x, r.Y), New StringFormat() With {.Alignment = allineamento})
         End Sub
     End Class
 

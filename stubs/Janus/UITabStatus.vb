@@ -88,6 +88,23 @@ Namespace Janus.Windows.UI.Tab
         Public Sub New()
             TabPages = New UITabPageCollection(Me)
         End Sub
+        ' A page keeps its index in TabPages while hidden pages are out of the base control's strip.
+        Public Shadows Property SelectedIndex As Integer
+            Get
+                Return TabPages.Lista.IndexOf(SelectedTab)
+            End Get
+            Set(ByVal value As Integer)
+                If value >= 0 AndAlso value < TabPages.Lista.Count Then TabPages.Lista(value).Selected = True
+            End Set
+        End Property
+        Public Shadows Property SelectedTab As UITabPage
+            Get
+                Return TryCast(MyBase.SelectedTab, UITabPage)
+            End Get
+            Set(ByVal value As UITabPage)
+                MyBase.SelectedTab = value
+            End Set
+        End Property
 
         Friend Sub MostraPagine()
             Dim sel As TabPage = SelectedTab

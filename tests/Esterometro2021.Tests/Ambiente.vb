@@ -23,6 +23,9 @@ Public Class Ambiente
 
     Public Shared ReadOnly Radice As String = TrovaRadice()
     Private ReadOnly ConnessionePrima As String
+    ''' <summary>The windows QuandoAperto waited for in vain, and its waits.</summary>
+    Private Shared ReadOnly Scaduti As New List(Of String)
+    Private Shared ReadOnly Attese As New List(Of Timer)
 
     Private Shared Function TrovaRadice() As String
         Dim r As String = AppDomain.CurrentDomain.BaseDirectory
@@ -42,7 +45,10 @@ Public Class Ambiente
         Cultura.DateTimeFormat.DateSeparator = "/"
         Cultura.DateTimeFormat.TimeSeparator = ":"
         Threading.Thread.CurrentThread.CurrentCulture = Cultura
+        Scaduti.Clear()
         Directory.CreateDirectory(Cartella)
+        ' A user's desktop folder: Mono's file dialogs refuse any file while they show a missing folder (their last, Desktop).
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Sqlite(Db, ".read '" & Path.Combine(Radice, "002_Esterometro2021", "src", "Dati2021.sql") & "'")
         ConnessionePrima = GetSetting("Esterometro2021", "Costanti", "Connessione", "")
         SaveSetting("Esterometro2021", "Costanti", "Connessione", Db)
@@ -63,11 +69,7 @@ Public Class Ambiente
 
     ''' <summary>Runs a statement or query on the database with the sqlite3 tool; returns its output.</summary>
     Public Shared Function Sqlite(ByVal File As String, ByVal Comando As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("sqlite3", """" & File & """ """ & Comando.Replace("""", "\""") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim Testo As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return Testo.Trim()
-        End Using
+        Return Ambiente.Comando("sqlite3", """" & File & """ """ & Comando.Replace("""", "\""") & """")
     End Function
 
     Public Function Sql(ByVal Comando As String) As String
@@ -100,16 +102,42 @@ Public Class Ambiente
         Return Oggetto.GetType().GetMethod(Metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Oggetto, Argomenti)
     End Function
 
-    ''' <summary>Runs the action on the window of type T once it is shown (the caller then opens it modally).</summary>
+    ''' <summary>Runs the action on the window of type T once it is shown (the caller then opens it modally). A window
+    ''' not shown within 20 s, or still shown 20 s after the action, fails the test: the dialogs then open are closed so
+    ''' that the caller goes on, and Dispose reports it.</summary>
     Public Shared Sub QuandoAperto(Of T As Form)(ByVal Azione As Action(Of T), Optional ByVal Quale As Func(Of T, Boolean) = Nothing)
+        Dim Limite As Date = Now.AddSeconds(20)
+        Dim Aperto As T = Nothing
         Dim Orologio As New Timer With {.Interval = 50}
         AddHandler Orologio.Tick, Sub()
-                                      Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (Quale Is Nothing OrElse Quale(x)))
-                                      If f Is Nothing Then Return
-                                      Orologio.Dispose()
-                                      Azione(f)
+                                      If Aperto Is Nothing Then
+                                          Aperto = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (Quale Is Nothing OrElse Quale(x)))
+                                          If Aperto Is Nothing AndAlso Now < Limite Then Return
+                                          If Aperto Is Nothing Then Scaduti.Add(GetType(T).Name & " not shown") : ChiudiDialoghi(Orologio) : Return
+                                          Orologio.Stop()
+                                          Try
+                                              Azione(Aperto)
+                                          Finally
+                                              Limite = Now.AddSeconds(20)
+                                              Orologio.Start()
+                                          End Try
+                                      ElseIf Aperto.IsDisposed OrElse Not Aperto.Visible OrElse Not Aperto.Modal Then
+                                          Orologio.Dispose()
+                                      ElseIf Now > Limite Then
+                                          Scaduti.Add(Aperto.Text & " still open")
+                                          ChiudiDialoghi(Orologio)
+                                      End If
                                   End Sub
+        Attese.Add(Orologio)
         Orologio.Start()
+    End Sub
+
+    ' Ends the waiting: closes the dialogs open, so that their callers go on.
+    Private Shared Sub ChiudiDialoghi(ByVal Orologio As Timer)
+        Orologio.Dispose()
+        For Each D As Form In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.Modal).ToList()
+            D.Close()
+        Next
     End Sub
 
     ' Mono's file dialog: gets the file and is confirmed.
@@ -138,6 +166,31 @@ Public Class Ambiente
         Return Anteprima.GetPreviewPageInfo().Length
     End Function
 
+    ''' <summary>"Stampa" of the print preview, the printer dialog confirmed: the text of the PDF that the printer (CUPS-PDF,
+    ''' in the PDF folder of the user's home) makes of the job.</summary>
+    Public Shared Function Stampa(ByVal Anteprima As Form) As String
+        Dim Cartella As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(r) r.Split(":"c)).First(Function(c) c(0) = Environment.UserName)(5), "PDF")
+        Dim Prima As Date = Now.AddSeconds(-1)
+        Dim Pdf As String = Nothing
+        QuandoAperto(Of Form)(Sub(Fm) CType(Fm.AcceptButton, Button).PerformClick(), Function(Fm) Fm.GetType().Name = "DialogForm" AndAlso TypeOf Campo(Fm, "owner") Is PrintDialog)
+        Dim Barra = CType(Anteprima.Controls.Find("ToolStrip1", True)(0), ToolStrip)
+        Invoca(Anteprima, "ToolStrip1_ItemClicked", Barra, New ToolStripItemClickedEventArgs(Barra.Items("tsbStampa")))
+        Attendi(Function()
+                    Pdf = If(Directory.Exists(Cartella), Directory.GetFiles(Cartella, "*.pdf").FirstOrDefault(Function(x) File.GetLastWriteTime(x) >= Prima), Nothing)
+                    Return Pdf IsNot Nothing AndAlso Comando("lpstat", "-o") = ""
+                End Function)
+        Return Comando("pdftotext", "-layout """ & Pdf & """ -")
+    End Function
+
+    ''' <summary>Runs a program; returns its output.</summary>
+    Private Shared Function Comando(ByVal Programma As String, ByVal Argomenti As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo(Programma, Argomenti) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim Testo As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return Testo.Trim()
+        End Using
+    End Function
+
     Private Sub Orologio_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Orologio.Tick
         For Each F As Form In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
             Messaggi.Add(F.Text & ": " & CStr(F.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
@@ -158,6 +211,10 @@ Public Class Ambiente
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Orologio.Dispose()
+        For Each Attesa As Timer In Attese
+            Attesa.Dispose()
+        Next
+        Attese.Clear()
         For Each F As Form In Application.OpenForms.OfType(Of Form)().ToList()
             F.Dispose()
         Next
@@ -167,5 +224,6 @@ Public Class Ambiente
             Directory.Delete(Cartella, True)
         Catch
         End Try
+        Assert.True(Scaduti.Count = 0, String.Join(", ", Scaduti) & " (messages: " & String.Join(" | ", Messaggi) & ")")
     End Sub
 End Class

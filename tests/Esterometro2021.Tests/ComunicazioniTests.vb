@@ -161,6 +161,16 @@ Public Class ComunicazioniTests
                 L.Item3.Checked = False
                 Assert.Equal(FilterMode.None, L.Item1.FilterMode)
             Next
+            ' The filter row of the list shown (received invoices): a word in the Denominazione box, then the row turned off shows the whole list again.
+            M.tabModello.SelectedIndex = 2
+            M.chkAttivaFiltroAcquisti.Checked = True
+            Application.DoEvents()
+            M.rptcListaAcquisti.Controls.OfType(Of TextBox)().First(Function(t) CType(t.Tag, GridEXColumn).Key = "CF_Denominazione").Text = "beta"
+            Assert.Equal("Beta GmbH", M.rptcListaAcquisti.GetRows().Single().Cells("CF_Denominazione").Text)
+            M.chkAttivaFiltroAcquisti.Checked = False
+            Application.DoEvents()
+            Assert.False(M.IsDisposed)
+            Assert.Equal(2, M.rptcListaAcquisti.RowCount)
             Assert.Empty(A.Messaggi)
         End Using
     End Sub
@@ -178,6 +188,9 @@ Public Class ComunicazioniTests
             Assert.Same(M.rptcListaVendite, Doc.GridEX)
             Assert.Equal("Alfa Srl - Fatture emesse", Doc.DocumentName)
             Assert.Equal(1, Pagine(M))
+            Dim Stampato As String = Stampa(P)
+            Assert.Contains("Beta GmbH", Stampato)
+            Assert.Contains("Gamma Sarl", Stampato)
             Assert.Empty(A.Messaggi)
         End Using
     End Sub

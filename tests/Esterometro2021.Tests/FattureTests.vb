@@ -17,12 +17,13 @@ Public Class FattureTests
         Return A
     End Function
 
-    ' The company window's new communication (id 0) or a saved one (read-only once its file is made), in frmModello.
-    Private Shared Function Modello(ByVal Id As Long, Optional ByVal SolaLettura As Boolean = False) As frmModello
+    ' The company window's new communication (id 0) or a saved one (read-only once its file is made), in frmModello,
+    ' on the tab of its list (issued "V", received "A").
+    Private Shared Function Modello(ByVal Id As Long, Optional ByVal SolaLettura As Boolean = False, Optional ByVal Elenco As String = "V") As frmModello
         Dim m = F.frmModello
-        m.RichiamaModelloEsistente(Id, "I trimestre", "V", SolaLettura, False)
+        m.RichiamaModelloEsistente(Id, "I trimestre", Elenco, SolaLettura, False)
         m.Show()
-        m.tabModello.SelectedIndex = 1
+        m.tabModello.SelectedIndex = If(Elenco = "V", 1, 2)
         Application.DoEvents()
         Return m
     End Function
@@ -93,6 +94,17 @@ Public Class FattureTests
             Assert.Equal("DE|123456789|Beta GmbH|7|2021-02-10 00:00:00", A.Sql("SELECT CF_IdFiscaleIVA_IdPaese, CF_IdFiscaleIVA_IdCodice, CF_Denominazione, Numero, Data FROM VENDITE_TESTATA"))
             Assert.Equal("1000|220|22.0||" & vbLf & "500|0|0.0|N2.1|I" & vbLf & "300|0|0.0|N1|", A.Sql("SELECT ImponibileImporto, Imposta, Aliquota, Natura, EsigibilitaIVA FROM VENDITE_CORPO WHERE IDCORPO < 3 ORDER BY IDCORPO"))
             Assert.Equal("11|8", A.Sql("SELECT COUNT(*), SUM(Imposta = 2.2) FROM VENDITE_CORPO"))
+            ' A received invoice typed in a new communication of received invoices (the issued tab hidden).
+            m.Dispose()
+            m = Modello(0, Elenco:="A")
+            QuandoAperto(Of frmFattura)(Sub(f)
+                                            Testata(f, "FR", "12345678901", "Gamma Sarl", "9", #3/1/2021#)
+                                            Rigo(f, 0, "200", "22", "44")
+                                            f.cmdOK.PerformClick()
+                                        End Sub)
+            Comando(m, "cmdInserisciFattura")
+            Comando(m, "cmdSalva")
+            Assert.Equal("DTE|1|0" & vbLf & "DTR|0|1", A.Sql("SELECT TIPO, (SELECT COUNT(*) FROM VENDITE_TESTATA V WHERE V.IDCOMUNICAZIONE = F.IDCOMUNICAZIONE), (SELECT COUNT(*) FROM ACQUISTI_CORPO C WHERE C.IDCOMUNICAZIONE = F.IDCOMUNICAZIONE AND C.Imposta = 44) FROM FRONTESPIZIO F ORDER BY TIPO"))
         End Using
     End Sub
 
@@ -155,6 +167,8 @@ Public Class FattureTests
             Dim Letti As String = ""
             QuandoAperto(Of frmFattura)(Sub(f)
                                             QuandoAperto(Of frmRicerca)(Sub(r)
+                                                                            r.txtFiltro.Text = "zzz"
+                                                                            Assert.Equal(0, r.rptcListaCerca.RowCount)
                                                                             r.txtFiltro.Text = "gam"
                                                                             r.cmdOk.PerformClick()
                                                                         End Sub)
@@ -227,15 +241,6 @@ Public Class FattureTests
         End Using
     End Sub
 
-    ' Mono's file dialog, opened on the desktop folder (here the file's folder): types the name and presses Save.
-    Private Shared Sub SalvaCome(ByVal File As String)
-        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", IO.Path.GetDirectoryName(File))
-        QuandoAperto(Of Form)(Sub(f)
-                                  f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1).Text = IO.Path.GetFileName(File)
-                                  f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-                              End Sub, Function(f) f.Text = "Save As")
-    End Sub
-
     <Fact>
     Public Sub StampaConImportiFiltraStampaEdEsporta()
         Using A = Avvia()
@@ -248,18 +253,17 @@ Public Class FattureTests
             s.txtFiltro.Text = "gamma"
             Assert.Equal(2, s.rptcLista.RowCount)
             Dim File As String = IO.Path.Combine(A.Cartella, "elenco.xml")
-            Dim Scrivania As String = Environment.GetEnvironmentVariable("XDG_DESKTOP_DIR")
-            Try
-                SalvaCome(File)
-                s.cmdEsporta.PerformClick()
-            Finally
-                Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Scrivania)
-            End Try
+            QuandoAperto(Of Form)(Scegli(File), Function(Fm) Fm.GetType().Name = "DialogForm")
+            s.cmdEsporta.PerformClick()
             Dim Esportato As String = IO.File.ReadAllText(File)
             Assert.Contains("Gamma SA", Esportato)
             Assert.DoesNotContain("Delta SL", Esportato)
             s.cmdStampa.PerformClick()
             Assert.Equal(1, Pagine(s))
+            Dim Stampato As String = Stampa(Application.OpenForms.OfType(Of frmPrintPreview)().Single())
+            Assert.Contains("Gamma SA", Stampato)
+            Assert.Contains("1.000,00", Stampato)
+            Assert.DoesNotContain("Delta SL", Stampato)
             Assert.Equal("Controllo:: Esportazione terminata", String.Join(vbLf, A.Messaggi))
         End Using
     End Sub
@@ -291,6 +295,7 @@ Public Class FattureTests
             Assert.Equal(CInt(A.Sql("SELECT COUNT(*) FROM STATI_ESTERI")), s.rptcListaTabella.RowCount)
             Comando(s, "cmdStampa")
             Assert.True(Pagine(s) > 1)
+            Assert.Contains("Afghanistan", Stampa(Application.OpenForms.OfType(Of frmPrintPreview)().Single()))
             Assert.Equal({s.Text & ": Confermi eliminazione?"}, A.Messaggi)
         End Using
     End Sub

@@ -126,7 +126,9 @@ Public Class InvioTests
                 End Using
                 Anteprima.Dispose()
                 Invoca(G, "cmdStampa_Click", G, EventArgs.Empty)
-                Assert.Single(Application.OpenForms.OfType(Of Esterometro2021.frmPrintPreview)())
+                Dim Stampato As String = Stampa(Application.OpenForms.OfType(Of Esterometro2021.frmPrintPreview)().Single())
+                Assert.Contains("Alfa Srl", Stampato)
+                Assert.Contains("Elaborato", Stampato)
             End Using
         End Using
     End Sub
