@@ -883,8 +883,8 @@ namespace Janus.Windows.CalendarCombo
 					this.SetTextBoxValues();
 					this.Invalidate();
 					// edited is false while BindableValueChanged runs. A handler that reads Value
-					// triggers EndEdit, and this stops EndEdit from resetting the selected
-					// portion's edit buffer in the middle of the change.
+					// triggers EndEdit, and this stops EndEdit from committing and emptying the
+					// selected portion's edit buffer in the middle of the change.
 					this.edited = false;
 					this.OnBindableValueChanged(EventArgs.Empty);
 					this.edited = true;
@@ -933,15 +933,15 @@ namespace Janus.Windows.CalendarCombo
 			{
 				if (this.MaskedValidation == MaskedValidation.OnChange)
 				{
-					if (actualPortion != null)
+					// Nothing is committed while edited is false (see IsNullDate).
+					if (this.edited && actualPortion != null)
 					{
 						// With OnChange validation, typed digits live in the portion until this
 						// call merges them into the date.
 						this.Value = this.actualPortion.EndEdit(this.value);
 						// Resets the portion's edit buffer to the committed value and reselects
-						// it, so typing continues on the new date. This is skipped while edited is
-						// false (see IsNullDate).
-						if (this.edited && actualPortion != null)
+						// it, so typing continues on the new date.
+						if (actualPortion != null)
 						{
 							this.actualPortion.Selected = false;
 							this.actualPortion.ResetEdit(this.value);

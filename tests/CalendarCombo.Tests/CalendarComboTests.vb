@@ -59,6 +59,15 @@ Public Class CalendarComboTests
         Assert.Equal(#4/7/2021#, dtp.Value)
         Assert.Equal("07/04/2021", dtp.Text)
         Assert.True(dtp.Cambi > 0)
+        ' Emptied with Delete, under a BindableValueChanged handler that reads Value (as data binding does)
+        Dim letta As Date
+        AddHandler dtp.BindableValueChanged, Sub() letta = dtp.Value
+        dtp.Nullable = True
+        dtp.Entra()
+        dtp.Premi(Keys.Delete)
+        dtp.Digita("15032021")
+        Assert.Equal(#3/15/2021#, dtp.Value)
+        Assert.Equal("15/03/2021", dtp.Text)
     End Sub
 
     <Fact>
