@@ -165,8 +165,8 @@ Partial Module basModulo
 
                                 RTESTATADEST.AddNew()
                                 ' Field 0 is not copied, so the new header does not take it from
-                                ' the original.
-                                For J = 1 To RTESTATAORIGINE.Fields.Count - 1
+                                ' the original; nor is the last one, the computed CHIAVERAG.
+                                For J = 1 To RTESTATAORIGINE.Fields.Count - 2
 
                                     RTESTATADEST.Fields(RTESTATAORIGINE.Fields(J).Name).Value = RTESTATAORIGINE.Fields(J).Value
                                 Next
@@ -237,7 +237,7 @@ Partial Module basModulo
                         While RTESTATAORIGINE.EOF = False
 
                             RTESTATADEST.AddNew()
-                            For J = 1 To RTESTATAORIGINE.Fields.Count - 1
+                            For J = 1 To RTESTATAORIGINE.Fields.Count - 2
 
                                 RTESTATADEST.Fields(RTESTATAORIGINE.Fields(J).Name).Value = RTESTATAORIGINE.Fields(J).Value
                             Next

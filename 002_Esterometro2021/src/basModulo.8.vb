@@ -112,8 +112,8 @@ Partial Module basModulo
                             Do While Not RsT.EOF
                                 RsCorpoV.AddNew()
                                 ' Field 0 of the header is not copied, so that column of the new
-                                ' row is left to the database.
-                                For j = 1 To RsT.Fields.Count - 1
+                                ' row is left to the database; nor is the last one, the computed CHIAVERAG.
+                                For j = 1 To RsT.Fields.Count - 2
                                     RsCorpoV.Fields(RsT.Fields(j).Name).Value = RsT.Fields(j).Value
                                 Next
                                 RsCorpoV("IDCOMUNICAZIONE").Value = IDCOMUNICAZIONEN
@@ -173,7 +173,7 @@ Partial Module basModulo
                                     Base, adOpenStatic, adLockOptimistic)
                         Do While Not RsT.EOF
                             RsCorpoV.AddNew()
-                            For j = 1 To RsT.Fields.Count - 1
+                            For j = 1 To RsT.Fields.Count - 2
 
                                 RsCorpoV.Fields(RsT.Fields(j).Name).Value = RsT.Fields(j).Value
                             Next

@@ -131,7 +131,8 @@ Public Class InvioTests
         End Using
     End Sub
 
-    ' A sent file cancelled in frmAnnullamento (its one button: create, sign with the custom signer, send).
+    ' A sent file cancelled from "Esito invii": "Annulla invio" opens frmAnnullamento (its one button: create,
+    ' sign with the custom signer, send); when it ends, the list is reloaded with the cancellation.
     <Fact>
     Public Sub AnnullamentoDiUnFileInviato()
         Using A As New Ambiente, S As New ServizioSdI(A)
@@ -139,22 +140,53 @@ Public Class InvioTests
             Firmatario(A, "DIKE")
             Telematico("cmdCrea", "cmdFirma", "cmdInvia")
             Firmatario(A, "ALTRO")
-            Using W As New Esterometro2021.frmWizardAR
-                W.Show()
-                Invoca(W, "cmdAnnulla_Click", W, EventArgs.Empty)
+            Using G As New Esterometro2021.frmGestioneInvii
+                G.Show()
+                Dim Clic = Sub(Colonna As String) Invoca(G, "rptcListaModelli_LinkClicked", G.rptcListaModelli, New ColumnActionEventArgs(G.rptcListaModelli.RootTable.Columns(Colonna)))
+                Clic("Verifica")
+                QuandoAperto(Of Esterometro2021.frmAnnullamento)(Sub(N)
+                                                                     For i As Integer = 1 To 3
+                                                                         Invoca(N, "cmdInvia_Click", N, EventArgs.Empty)
+                                                                     Next
+                                                                 End Sub)
+                ' The dialog has a minute to end; past it, every window is closed and the test fails.
+                Dim Scaduto As Boolean = False
+                Using Limite As New Timer With {.Interval = 60000, .Enabled = True}
+                    AddHandler Limite.Tick, Sub()
+                                                Limite.Stop()
+                                                Scaduto = True
+                                                Application.ExitThread()
+                                            End Sub
+                    Clic("INVIAANNULLAMENTO")
+                End Using
+                Assert.False(Scaduto, "frmAnnullamento did not end")
+                Dim Xml2 As String = "IT00743110157_DF_00002.xml"
+                Dim Doc = XDocument.Load(Path.Combine(A.Cartella, "Allegati", "Filexml", Xml2))
+                Assert.Equal("1", Doc.Descendants().Single(Function(x) x.Name.LocalName = "IdFile").Value)
+                Assert.True(File.Exists(Path.Combine(S.Cartella, "2_" & Xml2 & ".p7m")))
+                Assert.Equal(CF & "|2|" & Xml2 & "|" & Xml2 & ".p7m|2|-1|0", A.Sql("SELECT IDCodice, PROGRESSIVOINVIO, NOMEFILEXML, NOMEFILEFIRMATO, IDINVIO, Annullamento, ProgressivoInvioAnnullato FROM FILECREATI WHERE TIPO='ANNULLAMENTO'"))
+                Assert.Equal({"Controllo:: Creazione terminata", "Controllo:: Invio terminato"}, A.Messaggi.Skip(A.Messaggi.Count - 2))
+                Assert.Equal({"1", "2"}, G.rptcListaModelli.GetRows().Select(Function(r) CStr(r.Cells("IdInvio").Value)))
             End Using
-            Dim N = Application.OpenForms.OfType(Of Esterometro2021.frmAnnullamento)().Single()
-            N.lblCF.Text = CF
-            N.RichiamaModelli(Xml1 & ".p7m", 1, "1", Now, "1", "RSSMRA80A01H501U", "10/04/2021", "Alfa Srl", "5")
-            For i As Integer = 1 To 3
-                Invoca(N, "cmdInvia_Click", N, EventArgs.Empty)
-            Next
-            Dim Xml2 As String = "IT00743110157_DF_00002.xml"
-            Dim Doc = XDocument.Load(Path.Combine(A.Cartella, "Allegati", "Filexml", Xml2))
-            Assert.Equal("1", Doc.Descendants().Single(Function(x) x.Name.LocalName = "IdFile").Value)
-            Assert.True(File.Exists(Path.Combine(S.Cartella, "2_" & Xml2 & ".p7m")))
-            Assert.Equal(CF & "|2|" & Xml2 & "|" & Xml2 & ".p7m|2|-1|1", A.Sql("SELECT IDCodice, PROGRESSIVOINVIO, NOMEFILEXML, NOMEFILEFIRMATO, IDINVIO, Annullamento, ProgressivoInvioAnnullato FROM FILECREATI WHERE TIPO='ANNULLAMENTO'"))
-            Assert.Equal({"Controllo:: Creazione terminata", "Controllo:: Invio terminato"}, A.Messaggi.Skip(A.Messaggi.Count - 2))
+        End Using
+    End Sub
+
+    ' A communication of 1001 counterparts (999 more invoices, one VAT line each): "Crea file XML" splits it when
+    ' answered Yes, and the next "Crea file XML" makes a file for each part, none with more than 1000 counterparts.
+    <Fact>
+    Public Sub ComunicazioneOltreMilleControparti()
+        Using A As New Ambiente
+            A.Sql(Comunicazione & "INSERT INTO CONTATOREFRONTESPIZIO (ID) VALUES (5);" &
+                  "WITH RECURSIVE n(i) AS (SELECT 3 UNION ALL SELECT i+1 FROM n WHERE i<1001) INSERT INTO VENDITE_TESTATA (IDCOMUNICAZIONE, CodiceAZ, IDTESTATA, CF_IdFiscaleIVA_IdPaese, CF_IdFiscaleIVA_IdCodice, CF_Denominazione, CF_Sede_Indirizzo, CF_Sede_Comune, CF_Sede_Nazione, TipoDocumento, Data, Numero, Rettifica_Posizione, errori, " & String.Join(", ", Vuote) & ") " &
+                  "SELECT 5,'1',i,'ES','B'||(10000000+i),'Cliente '||i,'Calle 1','Madrid','ES','TD01','2021-03-01 00:00:00',i,0,0" & String.Concat(Enumerable.Repeat(",''", Vuote.Length)) & " FROM n;" &
+                  "INSERT INTO VENDITE_CORPO (IDCOMUNICAZIONE, IDTESTATA, IDCORPO, CodiceAZ, ImponibileImporto, Imposta, Aliquota, Natura, Detraibile, Deducibile, EsigibilitaIVA) SELECT 5,IDTESTATA,0,'1',100,22,22,'',0,0,'I' FROM VENDITE_TESTATA WHERE IDTESTATA>2;")
+            A.Risposte.Enqueue(DialogResult.Yes)
+            Telematico("cmdCrea", "cmdCrea")
+            Assert.Contains("1000 cessionari", A.Messaggi(0))
+            Assert.Equal({"Controllo:: Creazione terminata", "Controllo:: Creazione terminata"}, A.Messaggi.Skip(1))
+            Assert.Equal("5|999|999" & vbLf & "6|2|2", A.Sql("SELECT IDCOMUNICAZIONE, (SELECT COUNT(*) FROM VENDITE_TESTATA T WHERE T.IDCOMUNICAZIONE=F.IDCOMUNICAZIONE), (SELECT COUNT(*) FROM VENDITE_CORPO C JOIN VENDITE_TESTATA T ON C.IDCOMUNICAZIONE=T.IDCOMUNICAZIONE AND C.IDTESTATA=T.IDTESTATA WHERE C.IDCOMUNICAZIONE=F.IDCOMUNICAZIONE) FROM FRONTESPIZIO F ORDER BY 1"))
+            Dim Controparti = A.Sql("SELECT NOMEFILEXML FROM FILECREATI ORDER BY IDMODELLO").Split(ControlChars.Lf).Select(Function(f) XDocument.Load(Path.Combine(A.Cartella, "Allegati", "Filexml", f)).Descendants().Count(Function(x) x.Name.LocalName = "CessionarioCommittenteDTE"))
+            Assert.Equal({999, 2}, Controparti)
         End Using
     End Sub
 
