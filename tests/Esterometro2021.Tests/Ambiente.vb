@@ -170,13 +170,13 @@ Public Class Ambiente
     ''' in the PDF folder of the user's home) makes of the job.</summary>
     Public Shared Function Stampa(ByVal Anteprima As Form) As String
         Dim Cartella As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(r) r.Split(":"c)).First(Function(c) c(0) = Environment.UserName)(5), "PDF")
-        Dim Prima As Date = Now.AddSeconds(-1)
+        Dim Prima As String() = If(Directory.Exists(Cartella), Directory.GetFiles(Cartella, "*.pdf"), {})
         Dim Pdf As String = Nothing
         QuandoAperto(Of Form)(Sub(Fm) CType(Fm.AcceptButton, Button).PerformClick(), Function(Fm) Fm.GetType().Name = "DialogForm" AndAlso TypeOf Campo(Fm, "owner") Is PrintDialog)
         Dim Barra = CType(Anteprima.Controls.Find("ToolStrip1", True)(0), ToolStrip)
         Invoca(Anteprima, "ToolStrip1_ItemClicked", Barra, New ToolStripItemClickedEventArgs(Barra.Items("tsbStampa")))
         Attendi(Function()
-                    Pdf = If(Directory.Exists(Cartella), Directory.GetFiles(Cartella, "*.pdf").FirstOrDefault(Function(x) File.GetLastWriteTime(x) >= Prima), Nothing)
+                    Pdf = If(Directory.Exists(Cartella), Directory.GetFiles(Cartella, "*.pdf").Except(Prima).FirstOrDefault(), Nothing)
                     Return Pdf IsNot Nothing AndAlso Comando("lpstat", "-o") = ""
                 End Function)
         Return Comando("pdftotext", "-layout """ & Pdf & """ -")
