@@ -151,17 +151,8 @@ Public Class InvioTests
                                                                          Invoca(N, "cmdInvia_Click", N, EventArgs.Empty)
                                                                      Next
                                                                  End Sub)
-                ' The dialog has a minute to end; past it, every window is closed and the test fails.
-                Dim Scaduto As Boolean = False
-                Using Limite As New Timer With {.Interval = 60000, .Enabled = True}
-                    AddHandler Limite.Tick, Sub()
-                                                Limite.Stop()
-                                                Scaduto = True
-                                                Application.ExitThread()
-                                            End Sub
-                    Clic("INVIAANNULLAMENTO")
-                End Using
-                Assert.False(Scaduto, "frmAnnullamento did not end")
+                ' Still open 20 s after the clicks, the dialog is closed and the test fails (QuandoAperto).
+                Clic("INVIAANNULLAMENTO")
                 Dim Xml2 As String = "IT00743110157_DF_00002.xml"
                 Dim Doc = XDocument.Load(Path.Combine(A.Cartella, "Allegati", "Filexml", Xml2))
                 Assert.Equal("1", Doc.Descendants().Single(Function(x) x.Name.LocalName = "IdFile").Value)
