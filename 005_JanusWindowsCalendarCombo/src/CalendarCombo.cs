@@ -933,15 +933,15 @@ namespace Janus.Windows.CalendarCombo
 			{
 				if (this.MaskedValidation == MaskedValidation.OnChange)
 				{
-					// Nothing is committed while edited is false (see IsNullDate).
 					if (this.edited && actualPortion != null)
 					{
 						// With OnChange validation, typed digits live in the portion until this
 						// call merges them into the date.
 						this.Value = this.actualPortion.EndEdit(this.value);
 						// Resets the portion's edit buffer to the committed value and reselects
-						// it, so typing continues on the new date.
-						if (actualPortion != null)
+						// it, so typing continues on the new date. This is skipped while edited is
+						// false (see IsNullDate).
+						if (this.edited && actualPortion != null)
 						{
 							this.actualPortion.Selected = false;
 							this.actualPortion.ResetEdit(this.value);

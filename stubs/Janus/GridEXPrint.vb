@@ -81,7 +81,6 @@ Namespace Janus.Windows.GridEX
 
         ' Mono's printing drops text drawn in a layout rectangle: the text goes at a point, cut to the width and aligned in it.
         Private Shared Sub Scrivi(ByVal g As Graphics, ByVal testo As String, ByVal f As Font, ByVal b As Brush, ByVal r As RectangleF, Optional ByVal allineamento As StringAlignment = StringAlignment.Near)
-            testo = If(testo, "")
             While testo.Length > 0 AndAlso g.MeasureString(testo, f).Width > r.Width
                 testo = testo.Substring(0, testo.Length - 1)
             End While

@@ -91,18 +91,10 @@ Namespace Janus.Windows.UI.Tab
         ' A page keeps its index in TabPages while hidden pages are out of the base control's strip.
         Public Shadows Property SelectedIndex As Integer
             Get
-                Return TabPages.Lista.IndexOf(SelectedTab)
+                Return TabPages.Lista.IndexOf(TryCast(SelectedTab, UITabPage))
             End Get
             Set(ByVal value As Integer)
                 If value >= 0 AndAlso value < TabPages.Lista.Count Then TabPages.Lista(value).Selected = True
-            End Set
-        End Property
-        Public Shadows Property SelectedTab As UITabPage
-            Get
-                Return TryCast(MyBase.SelectedTab, UITabPage)
-            End Get
-            Set(ByVal value As UITabPage)
-                MyBase.SelectedTab = value
             End Set
         End Property
 
