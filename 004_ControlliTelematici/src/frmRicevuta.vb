@@ -19,15 +19,20 @@ Public Class frmRicevuta
         Dim charactersOnPage As Integer = 0
         Dim linesPerPage As Integer = 0
 
+        ' The margins in points (from hundredths of an inch): Mono's printing places text as if its
+        ' coordinates were points.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        Dim printArea As New RectangleF(e.MarginBounds.X * 0.72F, e.MarginBounds.Y * 0.72F, e.MarginBounds.Width * 0.72F, e.MarginBounds.Height * 0.72F)
+
         ' Same font, bounds and format as DrawString, so charactersOnPage matches what this page
         ' draws.
         e.Graphics.MeasureString(strContent, printFont,
-            New SizeF(e.MarginBounds.Width, e.MarginBounds.Height),
+            New SizeF(printArea.Width, printArea.Height),
             StringFormat.GenericTypographic,
             charactersOnPage, linesPerPage)
 
         e.Graphics.DrawString(strContent, printFont, Brushes.Black,
-            e.MarginBounds, StringFormat.GenericTypographic)
+            printArea, StringFormat.GenericTypographic)
 
         strContent = strContent.Substring(charactersOnPage)
 

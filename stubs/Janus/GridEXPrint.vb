@@ -80,12 +80,20 @@ Namespace Janus.Windows.GridEX
         End Sub
 
         ' Mono's printing drops text drawn in a layout rectangle: the text goes at a point, cut to the width and aligned in it.
-        Private Shared Sub Scrivi(ByVal g As Graphics, ByVal testo As String, ByVal f As Font, ByVal b As Brush, ByVal r As RectangleF, Optional ByVal allineamento As StringAlignment = StringAlignment.Near)
+        ' On the printer it places text as if its coordinates were points: there the text goes in points (the page's
+        ' hundredths of an inch converted); the preview's page places it right as it is.
+        Private Sub Scrivi(ByVal g As Graphics, ByVal testo As String, ByVal f As Font, ByVal b As Brush, ByVal r As RectangleF, Optional ByVal allineamento As StringAlignment = StringAlignment.Near)
+            Dim unita As GraphicsUnit = g.PageUnit
+            If Not PrintController.IsPreview Then
+                g.PageUnit = GraphicsUnit.Point
+                r = New RectangleF(r.X * 0.72F, r.Y * 0.72F, r.Width * 0.72F, r.Height * 0.72F)
+            End If
             While testo.Length > 0 AndAlso g.MeasureString(testo, f).Width > r.Width
                 testo = testo.Substring(0, testo.Length - 1)
             End While
             Dim x As Single = r.X + If(allineamento = StringAlignment.Center, r.Width / 2, If(allineamento = StringAlignment.Far, r.Width, 0))
             g.DrawString(testo, f, b, New PointF(x, r.Y), New StringFormat() With {.Alignment = allineamento})
+            g.PageUnit = unita
         End Sub
     End Class
 

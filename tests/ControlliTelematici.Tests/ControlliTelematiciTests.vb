@@ -88,14 +88,38 @@ Public Class ControlliTelematiciTests
         Assert.True(File.Exists(Path.Combine(A.Cartella, "Java", "Controlli", "DAT20", "SuppTelem.jar")))
     End Sub
 
-    Private Function Controlla(ByVal Nome As String, ByVal Xml As String, ByRef Esito As String) As Boolean
+    ' Controls the file; Esito gets what its receipt form shows, Stampato (when asked) what the form's "Stampa" prints.
+    Private Function Controlla(ByVal Nome As String, ByVal Xml As String, ByRef Esito As String, Optional ByRef Stampato As String = Nothing) As Boolean
         Dim FileIn = Path.Combine(A.Cartella, Nome & ".xml"), Ricevute As New List(Of Form), Risultato As Boolean
         File.WriteAllText(FileIn, Xml)
         Assert.Empty(Ambiente.Esegui(Sub() Risultato = New clsControlliTelematici().ControllaFile(FileIn, Path.Combine(A.Cartella, "Ricevute"), "DAT20"), Ricevute))
         Dim Forma = Ricevute.Single(Function(f) f.Controls("lblFile").Text.EndsWith(Nome & ".wri"))
         Esito = Forma.Controls("txtEsito").Text
+        If Stampato IsNot Nothing Then Stampato = Stampa(Forma)
         Forma.Dispose()
         Return Risultato
+    End Function
+
+    ' The text of the PDF that the printer (CUPS-PDF, in the PDF folder of the user's home) makes of the receipt's "Stampa".
+    Private Shared Function Stampa(ByVal Ricevuta As Form) As String
+        Dim Cartella As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(r) r.Split(":"c)).First(Function(c) c(0) = Environment.UserName)(5), "PDF")
+        Dim Prima As String() = If(Directory.Exists(Cartella), Directory.GetFiles(Cartella, "*.pdf"), {})
+        CType(Ricevuta.Controls("cmdStampa"), Button).PerformClick()
+        Dim Pdf As String = Nothing, Limite = Now.AddSeconds(60)
+        Do Until Pdf IsNot Nothing AndAlso Comando("lpstat", "-o") = ""
+            Assert.True(Now < Limite, "nessun PDF in " & Cartella)
+            Thread.Sleep(200)
+            Pdf = If(Directory.Exists(Cartella), Directory.GetFiles(Cartella, "*.pdf").Except(Prima).FirstOrDefault(), Nothing)
+        Loop
+        Return Comando("pdftotext", """" & Pdf & """ -")
+    End Function
+
+    Private Shared Function Comando(ByVal Programma As String, ByVal Argomenti As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo(Programma, Argomenti) With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8})
+            Dim Testo As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return Testo.Trim()
+        End Using
     End Function
 
     <Fact>
@@ -108,10 +132,13 @@ Public Class ControlliTelematiciTests
 
     <Fact>
     Public Sub ControllaFile_FileErrato_MostraFileScartato()
-        Dim Esito As String = ""
-        Assert.True(Controlla("rotto", "<ns2:DatiFattura xmlns:ns2=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v2.0""><DTE></ns2:DatiFattura>", Esito))
+        Dim Esito As String = "", Stampato As String = ""
+        Assert.True(Controlla("rotto", "<ns2:DatiFattura xmlns:ns2=""http://ivaservizi.agenziaentrate.gov.it/docs/xsd/fatture/v2.0""><DTE></ns2:DatiFattura>", Esito, Stampato))
         Assert.Contains("File scartato", Esito)
         Assert.Contains("E001 ", Esito)
+        ' The long E001 line is printed whole, wrapped within the page (the PDF's "fi" ligature read as letters).
+        Dim Riga As String = Esito.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Single(Function(r) r.Contains("E001 "))
+        Assert.Contains(Riga.Trim(), Text.RegularExpressions.Regex.Replace(Stampato.Replace(ChrW(&HFB01), "fi"), "\s+", " "))
         Assert.False(File.Exists(Path.Combine(A.Cartella, "Ricevute", "rotto.dcm")))
     End Sub
 End Class

@@ -191,6 +191,7 @@ Public Class ComunicazioniTests
             Dim Stampato As String = Stampa(P)
             Assert.Contains("Beta GmbH", Stampato)
             Assert.Contains("Gamma Sarl", Stampato)
+            Assert.Matches("Gamma Sarl .* 15/03/2021 +8(\s|$)", Stampato)
             Assert.Empty(A.Messaggi)
         End Using
     End Sub

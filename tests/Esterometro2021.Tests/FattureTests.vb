@@ -262,7 +262,7 @@ Public Class FattureTests
             Assert.Equal(1, Pagine(s))
             Dim Stampato As String = Stampa(Application.OpenForms.OfType(Of frmPrintPreview)().Single())
             Assert.Contains("Gamma SA", Stampato)
-            Assert.Contains("1.000,00", Stampato)
+            Assert.Matches("Gamma SA .* 1\.000,00 +220,00", Stampato)
             Assert.DoesNotContain("Delta SL", Stampato)
             Assert.Equal("Controllo:: Esportazione terminata", String.Join(vbLf, A.Messaggi))
         End Using
