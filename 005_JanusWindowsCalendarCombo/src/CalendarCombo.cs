@@ -173,7 +173,7 @@ namespace Janus.Windows.CalendarCombo
 						{
 							edit.ContextMenu = null;
 						}
-						else
+						else if (useDefaultMenu)
 						{
 							edit.ContextMenu = DefaultContextMenu;
 						}
@@ -5252,7 +5252,7 @@ namespace Janus.Windows.CalendarCombo
 				{
 					this.edit.ContextMenu = null;
 				}
-				else
+				else if (this.useDefaultMenu)
 				{
 					this.edit.ContextMenu = this.DefaultContextMenu;
 				}
