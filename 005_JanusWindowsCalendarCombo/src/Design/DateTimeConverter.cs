@@ -20,7 +20,7 @@ namespace Janus.Windows.CalendarCombo.Design
             {
                 return true;
             }
-            return base.CanConvertTo(type);
+            return base.CanConvertTo(context, type);
         }
         /// <summary>
         /// DateTime values are shown with ToShortDateString, which uses the current culture rather
