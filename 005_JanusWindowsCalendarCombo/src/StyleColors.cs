@@ -392,7 +392,7 @@ namespace Janus.Windows.CalendarCombo
 				{
 					// The gradient rectangle starts one pixel above bounds, so the top edge line
 					// at bounds.Top lies inside the gradient range rather than on its boundary.
-					brush = new LinearGradientBrush(new Rectangle(bounds.X, bounds.Y - 1, bounds.Width, bounds.Height + 1), JNSH.a(LightColor, EdgeDarkShadowColor, 0.5f), JNSH.a(Color.Red, EdgeDarkShadowColor, 0.35f), 90);
+					brush = new LinearGradientBrush(new Rectangle(bounds.X, bounds.Y - 1, bounds.Width, bounds.Height + 1), JNSH.a(LightColor, EdgeDarkShadowColor, 0.5f), JNSH.a(FaceColor, EdgeDarkShadowColor, 0.35f), 90);
 					Pen pen = new Pen(brush);
 					graphics.DrawLine(pen, bounds.Left, bounds.Top, bounds.Right - 1, bounds.Top);
 					graphics.DrawLine(pen, bounds.Left, bounds.Bottom - 1, bounds.Left, bounds.Top);
