@@ -32,8 +32,8 @@ namespace Janus.Windows.CalendarCombo
 		private CalendarLicenseProvider.CalendarLicense license;
 		private bool useWindows7Renderer;
 		private bool actAsRibbonEditControl;
-		private ContextMenu element;
-		private ContextMenuStrip elementStrip;
+		private ContextMenu defaultContextMenu;
+		private ContextMenuStrip contextMenuStrip;
 		private static bool licenseValidated;
 		private object bindValue;
 		private bool isNullDate;
@@ -242,11 +242,11 @@ namespace Janus.Windows.CalendarCombo
 		{
 			get
 			{
-				if (element == null)
+				if (defaultContextMenu == null)
 				{
-					element = new ContextMenu();
+					defaultContextMenu = new ContextMenu();
 				}
-				return element;
+				return defaultContextMenu;
 			}
 		}
 
@@ -258,7 +258,7 @@ namespace Janus.Windows.CalendarCombo
 		{
 			// Initialize the inner calendar control
 			this.m_DropDownCalendar = new Calendar(this);
-			this.m_DropDownCalendar.EnabledChanged += new EventHandler(ufc_EnabledChanged);
+			this.m_DropDownCalendar.EnabledChanged += new EventHandler(m_DropDownCalendar_EnabledChanged);
 
 			this.timerClickOnScrollBar = new Timer();
 			this.timerClickOnScrollBar.Enabled = false;
@@ -522,12 +522,12 @@ namespace Janus.Windows.CalendarCombo
 		/// </summary>
 		public override ContextMenuStrip ContextMenuStrip
 		{
-			get { return elementStrip; }
+			get { return contextMenuStrip; }
 			set
 			{
-				if (elementStrip != value)
+				if (contextMenuStrip != value)
 				{
-					elementStrip = value;
+					contextMenuStrip = value;
 					if (this.TextBox != null)
 					{
 						// While the free-text box exists, the strip lives on the inner box and not
@@ -660,7 +660,7 @@ namespace Janus.Windows.CalendarCombo
 		protected override void Dispose(bool disposing)
 		{
 			// Proactively free all heavy-weight resources.
-			this.elementStrip = null;
+			this.contextMenuStrip = null;
 
 			if (this.visualStyleManager != null)
 			{
@@ -669,7 +669,7 @@ namespace Janus.Windows.CalendarCombo
 			}
 			// Unhooked on both dispose paths so the calendar holds no delegate back to this
 			// control.
-			m_DropDownCalendar.EnabledChanged -= new EventHandler(ufc_EnabledChanged);
+			m_DropDownCalendar.EnabledChanged -= new EventHandler(m_DropDownCalendar_EnabledChanged);
 
 			Janus.Windows.Common.VisualStyleManager.RemoveListener(this);
 
@@ -718,7 +718,7 @@ namespace Janus.Windows.CalendarCombo
 
 		#region Calendar Events
 
-		private void ufc_EnabledChanged(object sender, EventArgs e)
+		private void m_DropDownCalendar_EnabledChanged(object sender, EventArgs e)
 		{
 			// The combo draws as disabled whenever the drop-down calendar is disabled, even while
 			// the combo itself is enabled.
@@ -5236,7 +5236,7 @@ namespace Janus.Windows.CalendarCombo
 					this.edit = null;
 				}
 				// The strip goes back on this control once the inner box is gone.
-				base.ContextMenuStrip = this.elementStrip;
+				base.ContextMenuStrip = this.contextMenuStrip;
 			}
 		}
 
@@ -5266,7 +5266,7 @@ namespace Janus.Windows.CalendarCombo
 				this.edit.BorderStyle = System.Windows.Forms.BorderStyle.None;
 				// The strip moves to the inner box so a right-click on it shows the strip.
 				base.ContextMenuStrip = null;
-				this.edit.ContextMenuStrip = this.elementStrip;
+				this.edit.ContextMenuStrip = this.contextMenuStrip;
 				this.SetTextBoxValues();
 				this.Suscribe();
 				this.Controls.Add(this.edit);

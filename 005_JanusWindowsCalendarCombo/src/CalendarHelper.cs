@@ -73,7 +73,7 @@ namespace Janus.Windows.CalendarCombo
 		/// <summary>Moves c1 toward c2 by amount (0 to 1).</summary>
 		public static Color MixColors(Color c1, Color c2, float amount)
 		{
-			return JNSH.a(c1, c2, amount);
+			return PaintHelper.BlendColors(c1, c2, amount);
 		}
 
 		public static Janus.Windows.Common.OfficeColorScheme ToCommonColorScheme(OfficeColorScheme scheme)
@@ -142,7 +142,7 @@ namespace Janus.Windows.CalendarCombo
 		/// <summary>Draws an arrow of the given width in the middle of r: down when dir is positive, up when negative.</summary>
 		public static void DrawChevron(Graphics g, int width, Rectangle r, int dir, Pen p)
 		{
-			JNSH.DrawArrow(g, width, r, dir, p);
+			PaintHelper.DrawArrow(g, width, r, dir, p);
 		}
 
 		/// <summary>Shows the calendar's keyboard selection when it takes the selection.</summary>
@@ -154,10 +154,10 @@ namespace Janus.Windows.CalendarCombo
 	}
 
 	/// <summary>Colour and line helpers.</summary>
-	internal static class JNSH
+	internal static class PaintHelper
 	{
 		/// <summary>Moves c1 toward c2 by amount (0 to 1).</summary>
-		public static Color a(Color c1, Color c2, float amount)
+		public static Color BlendColors(Color c1, Color c2, float amount)
 		{
 			amount = Math.Max(0f, Math.Min(1f, amount));
 			return Color.FromArgb(
@@ -168,20 +168,9 @@ namespace Janus.Windows.CalendarCombo
 		}
 
 		/// <summary>Moves c1 toward c2 by percent (0 to 100).</summary>
-		public static Color a(Color c1, Color c2, int percent)
-		{
-			return a(c1, c2, percent / 100f);
-		}
-
 		public static Color BlendColors(Color c1, Color c2, int percent)
 		{
-			return a(c1, c2, percent);
-		}
-
-		/// <summary>Outlines r with the pen, keeping the line inside r.</summary>
-		public static void a(Graphics g, Pen p, Rectangle r)
-		{
-			CalendarHelper.DrawBorder(g, p, r);
+			return BlendColors(c1, c2, percent / 100f);
 		}
 
 		/// <summary>Draws a filled arrow at most width wide (odd, 3 to 7 pixels) in the middle of r.</summary>
@@ -200,7 +189,7 @@ namespace Janus.Windows.CalendarCombo
 	}
 
 	/// <summary>Theme data of the operating system (uxtheme); without it, the system colours.</summary>
-	internal static class JNSG
+	internal static class UxTheme
 	{
 		[DllImport("uxtheme.dll", CharSet = CharSet.Unicode)]
 		private static extern IntPtr OpenThemeData(IntPtr hwnd, string classList);
@@ -219,13 +208,13 @@ namespace Janus.Windows.CalendarCombo
 			get { return Environment.OSVersion.Platform == PlatformID.Win32NT; }
 		}
 
-		public static IntPtr a(IntPtr hwnd, string classList)
+		public static IntPtr Open(IntPtr hwnd, string classList)
 		{
 			return Windows ? OpenThemeData(hwnd, classList) : IntPtr.Zero;
 		}
 
 		/// <summary>A system colour as an OLE colour (13 highlight, 15 button face).</summary>
-		public static int a(IntPtr theme, int colorId)
+		public static int GetSysColor(IntPtr theme, int colorId)
 		{
 			if (Windows)
 				return GetThemeSysColor(theme, colorId);
@@ -233,7 +222,7 @@ namespace Janus.Windows.CalendarCombo
 		}
 
 		/// <summary>A colour of a theme part (3822 edge shadow, 3823 edge dark shadow).</summary>
-		public static void a(IntPtr theme, int partId, int stateId, int propId, ref int color)
+		public static void GetColor(IntPtr theme, int partId, int stateId, int propId, ref int color)
 		{
 			int c;
 			if (theme != IntPtr.Zero && GetThemeColor(theme, partId, stateId, propId, out c) == 0)
@@ -242,7 +231,7 @@ namespace Janus.Windows.CalendarCombo
 				color = ColorTranslator.ToOle(propId == 3823 ? SystemColors.ControlDarkDark : SystemColors.ControlDark);
 		}
 
-		public static void a(ref IntPtr theme)
+		public static void Close(ref IntPtr theme)
 		{
 			if (theme != IntPtr.Zero)
 				CloseThemeData(theme);

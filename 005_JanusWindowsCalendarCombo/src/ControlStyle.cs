@@ -44,7 +44,7 @@ namespace Janus.Windows.CalendarCombo
 		private Janus.Windows.Common.JanusColorScheme themedColors;
 		private Color flatBorderColor = Color.Empty;
 		private Pen borderPen;
-		private JNSN officeColors;
+		private Office2007ColorTable officeColors;
 
 		internal ControlStyle(IControlStyleOwner owner)
 		{
@@ -102,14 +102,14 @@ namespace Janus.Windows.CalendarCombo
 		}
 
 		/// <summary>The Office colour table of the current scheme (used for the Office-like buttons).</summary>
-		internal JNSC OfficeColors
+		internal OfficeColorTable OfficeColors
 		{
 			get
 			{
 				if (this.officeColors == null)
 				{
 					CalendarCombo combo = this.owner != null ? this.owner.CalendarCombo : null;
-					this.officeColors = new JNSN(combo != null ? combo.OfficeColorScheme : OfficeColorScheme.Default, combo != null ? combo.OfficeCustomColor : Color.Empty);
+					this.officeColors = new Office2007ColorTable(combo != null ? combo.OfficeColorScheme : OfficeColorScheme.Default, combo != null ? combo.OfficeCustomColor : Color.Empty);
 				}
 				return this.officeColors;
 			}
@@ -239,7 +239,7 @@ namespace Janus.Windows.CalendarCombo
 			if (pressed && !officeStyle)
 				arrow.Offset(1, 1);
 			using (Pen p = new Pen(enabled ? SystemColors.ControlText : SystemColors.GrayText))
-				JNSH.DrawArrow(g, arrow.Width, arrow, this.direction, p);
+				PaintHelper.DrawArrow(g, arrow.Width, arrow, this.direction, p);
 		}
 	}
 }

@@ -6,10 +6,10 @@ using System.Windows.Forms.VisualStyles;
 namespace Janus.Windows.CalendarCombo
 {
 	/// <summary>
-	/// Base of the Office colour tables (JNSN): keeps the scheme and the custom colour and has the
+	/// Base of the Office colour tables (Office2007ColorTable): keeps the scheme and the custom colour and has the
 	/// table filled as soon as it is made.
 	/// </summary>
-	internal abstract class JNSC
+	internal abstract class OfficeColorTable
 	{
 		protected OfficeColorScheme colorScheme;
 		protected Color customColor;
@@ -26,7 +26,7 @@ namespace Janus.Windows.CalendarCombo
 		public Color layoutCheckForeColor;
 		public Color layoutColorDot;
 
-		protected JNSC(OfficeColorScheme colorScheme, Color customColor)
+		protected OfficeColorTable(OfficeColorScheme colorScheme, Color customColor)
 		{
 			this.colorScheme = colorScheme;
 			this.customColor = customColor;
@@ -38,10 +38,10 @@ namespace Janus.Windows.CalendarCombo
 		public abstract void DrawOffice2007Button(Graphics g, Rectangle rect, bool hot, bool pressed, bool enabled, bool comboStyle, bool drawBorder, bool inflateBorder);
 	}
 
-	/// <summary>The Windows 7 look of the border and the buttons (drawn by JNSO).</summary>
+	/// <summary>The Windows 7 look of the border and the buttons (drawn by Windows7Painter).</summary>
 	internal class ThemeRenderer
 	{
-		private readonly JNSO painter = new JNSO();
+		private readonly Windows7Painter painter = new Windows7Painter();
 
 		public void DrawBorder(Graphics g, Rectangle r, bool enabled, bool active)
 		{

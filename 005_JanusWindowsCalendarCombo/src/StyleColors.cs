@@ -52,16 +52,16 @@ namespace Janus.Windows.CalendarCombo
 					InitializeVS2010Colors();
 					return;
 				}
-				IntPtr theme = JNSG.a(IntPtr.Zero, "ROWHEADER");
-				int color = JNSG.a(theme, 15);
+				IntPtr theme = UxTheme.Open(IntPtr.Zero, "ROWHEADER");
+				int color = UxTheme.GetSysColor(theme, 15);
 				FaceColor = ColorTranslator.FromOle(color);
-				JNSG.a(theme, 1, 1, 3823, ref color);
+				UxTheme.GetColor(theme, 1, 1, 3823, ref color);
 				EdgeDarkShadowColor = ColorTranslator.FromOle(color);
 				LightColor = SystemColors.ControlLightLight;
 				DarkColor = SystemColors.ControlDark;
-				JNSG.a(theme, 1, 1, 3822, ref color);
+				UxTheme.GetColor(theme, 1, 1, 3822, ref color);
 				EdgeShadowColor = ColorTranslator.FromOle(color);
-				JNSG.a(ref theme);
+				UxTheme.Close(ref theme);
 				TextColor = Color.Black;
 				// A scheme name not listed here leaves the normal, border and panel colours unset
 				// (Color.Empty).
@@ -177,8 +177,8 @@ namespace Janus.Windows.CalendarCombo
 			BorderColor = Color.FromArgb(133, 145, 162);
 			// Both normal colours are blended with white, with arguments of 75 and 50, which pales
 			// the VS2010 gradient.
-			NormalStartColor = JNSH.a(Color.FromArgb(188, 199, 216), Color.White, 75);
-			NormalEndColor = JNSH.a(Color.FromArgb(70, 90, 125), Color.White, 50);
+			NormalStartColor = PaintHelper.BlendColors(Color.FromArgb(188, 199, 216), Color.White, 75);
+			NormalEndColor = PaintHelper.BlendColors(Color.FromArgb(70, 90, 125), Color.White, 50);
 			ActiveBorderColor = Color.FromArgb(229, 195, 101);
 			PressedStartColor = Color.FromArgb(255, 239, 187);
 			HotPressedStartColor = Color.FromArgb(255, 232, 166);
@@ -211,10 +211,10 @@ namespace Janus.Windows.CalendarCombo
 							{
 								return true;
 							}
-							IntPtr theme = JNSG.a(IntPtr.Zero, "COMBOBOX");
-							int oleColor = JNSG.a(theme, 13);
+							IntPtr theme = UxTheme.Open(IntPtr.Zero, "COMBOBOX");
+							int oleColor = UxTheme.GetSysColor(theme, 13);
 							Color color = ColorTranslator.FromOle(oleColor);
-							JNSG.a(ref theme);
+							UxTheme.Close(ref theme);
 							theme = IntPtr.Zero;
 							// Only R, G and B are compared, so alpha plays no part in the match.
 							if (color.R == 49 && color.G == 106 && color.B == 197)
@@ -298,7 +298,7 @@ namespace Janus.Windows.CalendarCombo
 		{
 			if (shadowPen == null)
 			{
-				shadowPen = new Pen(JNSH.a(FaceColor, EdgeShadowColor, 0.75f));
+				shadowPen = new Pen(PaintHelper.BlendColors(FaceColor, EdgeShadowColor, 0.75f));
 			}
 			return shadowPen;
 		}
@@ -307,7 +307,7 @@ namespace Janus.Windows.CalendarCombo
 		{
 			if (softShadowPen == null)
 			{
-				softShadowPen = new Pen(JNSH.a(FaceColor, EdgeShadowColor, 0.5f));
+				softShadowPen = new Pen(PaintHelper.BlendColors(FaceColor, EdgeShadowColor, 0.5f));
 			}
 			return softShadowPen;
 		}
@@ -325,7 +325,7 @@ namespace Janus.Windows.CalendarCombo
 		{
 			if (darkPen == null)
 			{
-				darkPen = new Pen(JNSH.a(DarkColor, FaceColor, 0.35f));
+				darkPen = new Pen(PaintHelper.BlendColors(DarkColor, FaceColor, 0.35f));
 			}
 			return darkPen;
 		}
@@ -334,7 +334,7 @@ namespace Janus.Windows.CalendarCombo
 		{
 			if (faintDarkPen == null)
 			{
-				faintDarkPen = new Pen(JNSH.a(DarkColor, FaceColor, 0.1f));
+				faintDarkPen = new Pen(PaintHelper.BlendColors(DarkColor, FaceColor, 0.1f));
 			}
 			return faintDarkPen;
 		}
@@ -392,7 +392,7 @@ namespace Janus.Windows.CalendarCombo
 				{
 					// The gradient rectangle starts one pixel above bounds, so the top edge line
 					// at bounds.Top lies inside the gradient range rather than on its boundary.
-					brush = new LinearGradientBrush(new Rectangle(bounds.X, bounds.Y - 1, bounds.Width, bounds.Height + 1), JNSH.a(LightColor, EdgeDarkShadowColor, 0.5f), JNSH.a(FaceColor, EdgeDarkShadowColor, 0.35f), 90);
+					brush = new LinearGradientBrush(new Rectangle(bounds.X, bounds.Y - 1, bounds.Width, bounds.Height + 1), PaintHelper.BlendColors(LightColor, EdgeDarkShadowColor, 0.5f), PaintHelper.BlendColors(FaceColor, EdgeDarkShadowColor, 0.35f), 90);
 					Pen pen = new Pen(brush);
 					graphics.DrawLine(pen, bounds.Left, bounds.Top, bounds.Right - 1, bounds.Top);
 					graphics.DrawLine(pen, bounds.Left, bounds.Bottom - 1, bounds.Left, bounds.Top);
@@ -548,14 +548,14 @@ namespace Janus.Windows.CalendarCombo
 							{
 								using (Pen activePen = new Pen(ActiveBorderColor))
 								{
-									JNSH.a(graphics, activePen, bounds);
+									CalendarHelper.DrawBorder(graphics, activePen, bounds);
 								}
 							}
 							else
 							{
 								using (Pen borderPen = new Pen(BorderColor))
 								{
-									JNSH.a(graphics, borderPen, bounds);
+									CalendarHelper.DrawBorder(graphics, borderPen, bounds);
 								}
 							}
 						}
@@ -656,7 +656,7 @@ namespace Janus.Windows.CalendarCombo
 						{
 							borderPen = new Pen(BorderColor);
 						}
-						JNSH.a(graphics, borderPen, bounds);
+						CalendarHelper.DrawBorder(graphics, borderPen, bounds);
 						borderPen.Dispose();
 						borderPen = null;
 					}

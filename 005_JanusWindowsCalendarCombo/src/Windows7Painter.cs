@@ -12,7 +12,7 @@ namespace Janus.Windows.CalendarCombo
     /// Draws the drop-down button and cells in fixed colours that do not depend on the colour
     /// scheme.
     /// </summary>
-    internal class JNSO
+    internal class Windows7Painter
     {
         private Color col_b_normal1 = Color.FromArgb(171, 173, 179);
         private Color col_b_normal2 = Color.FromArgb(227, 233, 239);
@@ -53,7 +53,7 @@ namespace Janus.Windows.CalendarCombo
             // The arrow is drawn greyed when disabled, otherwise in the system text colour.
             Pen p = enabled ? new Pen(SystemColors.ControlText) : new Pen(col_b_disabled);
             int w = r.Width - 2;
-            JNSH.DrawArrow(g, w, r, borderWidth, p);
+            PaintHelper.DrawArrow(g, w, r, borderWidth, p);
             p.Dispose();
         }
 

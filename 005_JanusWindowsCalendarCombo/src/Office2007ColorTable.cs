@@ -13,7 +13,7 @@ namespace Janus.Windows.CalendarCombo
 	/// fields first and then the scheme-specific ones, so the drawing methods below can read any of
 	/// them after it has run.
 	/// </summary>
-	internal class JNSN : JNSC
+	internal class Office2007ColorTable : OfficeColorTable
 	{
 		private Color layoutButtonCheckedBorder;
 		public Color layoutButtonHotBack;
@@ -27,7 +27,7 @@ namespace Janus.Windows.CalendarCombo
 		public Color layoutButtonPressedBackLight;
 		public Color layoutButtonPressedBackDark;
 
-		internal JNSN(OfficeColorScheme colorScheme, Color customColor)
+		internal Office2007ColorTable(OfficeColorScheme colorScheme, Color customColor)
 			: base(colorScheme, customColor)
 		{
 		}
@@ -114,12 +114,12 @@ namespace Janus.Windows.CalendarCombo
             // Dark colours get the light-on-dark hot palette, the same one SilverAndOnyx uses.
             if (brightness <= 0.35f)
             {
-                this.calendarBackground = JNSH.BlendColors(c, Color.White, 23);
+                this.calendarBackground = PaintHelper.BlendColors(c, Color.White, 23);
 
-                this.titleBarBackLight = JNSH.BlendColors(c, Color.White, 68);
-                this.titleBarBackDark = JNSH.BlendColors(c, Color.White, 62);
+                this.titleBarBackLight = PaintHelper.BlendColors(c, Color.White, 68);
+                this.titleBarBackDark = PaintHelper.BlendColors(c, Color.White, 62);
 
-                this.layoutButtonCheckedBorder = JNSH.BlendColors(c, Color.White, 42);
+                this.layoutButtonCheckedBorder = PaintHelper.BlendColors(c, Color.White, 42);
 
 
                 this.layoutButtonHotBack = Color.FromArgb(247, 200, 64);
@@ -128,7 +128,7 @@ namespace Janus.Windows.CalendarCombo
                 this.layoutButtonHotForeColor = Color.FromArgb(255, 226, 119);
                 this.layoutButtonHotBackLight = Color.FromArgb(255, 255, 255);
 
-                this.layoutBarFore = JNSH.BlendColors(c, Color.White, 75);
+                this.layoutBarFore = PaintHelper.BlendColors(c, Color.White, 75);
             }
             else
             {
@@ -137,14 +137,14 @@ namespace Janus.Windows.CalendarCombo
                 // step, while 0.8 does not.
                 if (brightness >= 0.85f)
                 {
-                    c = JNSH.BlendColors(c, Color.Black, 25);
+                    c = PaintHelper.BlendColors(c, Color.Black, 25);
                 }
 
                 // Darkened before being lightened, so the background always sits below the
                 // title-bar colours, which only blend c toward white.
-                this.calendarBackground = JNSH.BlendColors(JNSH.BlendColors(c, Color.Black, 15), Color.White, 12);
+                this.calendarBackground = PaintHelper.BlendColors(PaintHelper.BlendColors(c, Color.Black, 15), Color.White, 12);
 
-                this.layoutBarFore = JNSH.BlendColors(c, Color.White, 60);
+                this.layoutBarFore = PaintHelper.BlendColors(c, Color.White, 60);
 
                 // Lighter custom colours take the hot palette that Default and Blue use.
                 this.layoutButtonHotBack = Color.FromArgb(238, 201, 88);
@@ -153,10 +153,10 @@ namespace Janus.Windows.CalendarCombo
                 this.layoutButtonHotForeColor = Color.FromArgb(249, 225, 137);
                 this.layoutButtonHotBackLight = Color.FromArgb(255, 255, 255);
 
-                this.titleBarBackLight = JNSH.BlendColors(c, Color.White, 75);
-                this.titleBarBackDark = JNSH.BlendColors(c, Color.White, 62);
+                this.titleBarBackLight = PaintHelper.BlendColors(c, Color.White, 75);
+                this.titleBarBackDark = PaintHelper.BlendColors(c, Color.White, 62);
 
-                this.layoutButtonCheckedBorder = JNSH.BlendColors(JNSH.BlendColors(c, Color.Black, 15), Color.White, 40);
+                this.layoutButtonCheckedBorder = PaintHelper.BlendColors(PaintHelper.BlendColors(c, Color.Black, 15), Color.White, 40);
             }
         }
 
