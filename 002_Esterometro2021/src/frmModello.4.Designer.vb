@@ -1,4 +1,0 @@
-Partial Class frmModello
-    Inherits System.Windows.Forms.Form
-
-End Class
