@@ -81,7 +81,7 @@ Module basCostanti
     ''' <summary> Prossimo IDCOMUNICAZIONE dal contatore CONTATOREFRONTESPIZIO. </summary>
     Public Function TrovaIDContatore() As Long
         Dim Rs As New ADODB.Recordset
-        Rs.Open("SELECT * FROM CONTATOREFRONTESPIZIO", Base, 1, 3)
+        Rs.Open("SELECT * FROM CONTATOREFRONTESPIZIO", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If Rs.EOF Then
             Rs.AddNew()
             Rs("ID").Value = 1

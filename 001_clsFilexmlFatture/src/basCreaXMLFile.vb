@@ -74,7 +74,7 @@ Module basCreaXMLFile
 
             ' Single quotes in the company code are doubled so they cannot end the SQL
             ' literal. IDCOMUNICAZIONE is a Long and goes in unquoted.
-            Frontespizio.Open("SELECT * FROM FRONTESPIZIO WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & "", basCostanti.Base, 1, 1)
+            Frontespizio.Open("SELECT * FROM FRONTESPIZIO WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & "", basCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
             If Not Frontespizio.EOF Then
 
@@ -362,7 +362,7 @@ Module basCreaXMLFile
             Elemento1 = basCostanti.docXMLFatture.CreateElement("CodiceFiscale")
             Elemento1.InnerText = NrProgressivo
 
-            Frontespizio.Open("SELECT * FROM FRONTESPIZIO WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & "", basCostanti.Base, 1, 1)
+            Frontespizio.Open("SELECT * FROM FRONTESPIZIO WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & "", basCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
             If Not Frontespizio.EOF Then
 
@@ -636,9 +636,9 @@ Module basCreaXMLFile
             Testata = New ADODB.Recordset
             ' Rows are grouped by the concatenation of IdCodice and CodiceFiscale, and sorted
             ' by the same expression so that all invoices of one counterparty arrive together.
-            ' Lock type 3 (optimistic) is needed because Rettifica_Posizione is written back
-            ' below; the other recordsets are opened read-only (1, 1).
-            Testata.Open("SELECT *, CF_IdFiscaleIVA_IdCodice+CF_CodiceFiscale AS ChiaveRag FROM VENDITE_TESTATA WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " ORDER BY  CF_IdFiscaleIVA_IdCodice+CF_CodiceFiscale", basCostanti.Base, 1, 3)
+            ' The optimistic lock is needed because Rettifica_Posizione is written back
+            ' below; the other recordsets are opened read-only.
+            Testata.Open("SELECT *, CF_IdFiscaleIVA_IdCodice+CF_CodiceFiscale AS ChiaveRag FROM VENDITE_TESTATA WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " ORDER BY  CF_IdFiscaleIVA_IdCodice+CF_CodiceFiscale", basCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
             Do While Not Testata.EOF
 
@@ -936,7 +936,7 @@ Module basCreaXMLFile
                 CORPO = New ADODB.Recordset
                 ' Summary lines are matched by IDCOMUNICAZIONE and IDTESTATA only. An invoice
                 ' with no lines still gets its DatiGenerali but no DatiRiepilogo.
-                CORPO.Open("SELECT * FROM VENDITE_CORPO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND IDTESTATA=" & Testata.Fields("IDTESTATA").Value & "", basCostanti.Base, 1, 1)
+                CORPO.Open("SELECT * FROM VENDITE_CORPO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND IDTESTATA=" & Testata.Fields("IDTESTATA").Value & "", basCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
                 Do While Not CORPO.EOF
                     ' The append order below is the element order in the output:
@@ -1065,7 +1065,7 @@ Module basCreaXMLFile
             ' Purchase rows are grouped and sorted by the same key as the sales rows. The
             ' recordset is opened for optimistic updates because Rettifica_Posizione is
             ' written back.
-            Testata.Open("SELECT *, CF_IdFiscaleIVA_IdCodice+CF_CodiceFiscale AS ChiaveRag FROM ACQUISTI_TESTATA WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " ORDER BY  CF_IdFiscaleIVA_IdCodice+CF_CodiceFiscale", basCostanti.Base, 1, 3)
+            Testata.Open("SELECT *, CF_IdFiscaleIVA_IdCodice+CF_CodiceFiscale AS ChiaveRag FROM ACQUISTI_TESTATA WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " ORDER BY  CF_IdFiscaleIVA_IdCodice+CF_CodiceFiscale", basCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
             Do While Not Testata.EOF
 
@@ -1351,7 +1351,7 @@ Module basCreaXMLFile
                 CORPO = New ADODB.Recordset
                 ' Purchase summary lines are taken per IDTESTATA. With none, the body holds
                 ' only DatiGenerali.
-                CORPO.Open("SELECT * FROM ACQUISTI_CORPO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND IDTESTATA=" & Testata.Fields("IDTESTATA").Value & "", basCostanti.Base, 1, 1)
+                CORPO.Open("SELECT * FROM ACQUISTI_CORPO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND IDTESTATA=" & Testata.Fields("IDTESTATA").Value & "", basCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
                 Do While Not CORPO.EOF
                     ' Same element order as the sales summary lines.
@@ -1460,7 +1460,7 @@ Module basCreaXMLFile
         Elemento1.InnerText = NrProgressivo
 
 
-        Frontespizio.Open("SELECT * FROM FRONTESPIZIO WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & "", basCostanti.Base, 1, 1)
+        Frontespizio.Open("SELECT * FROM FRONTESPIZIO WHERE CODICEAZ='" & Replace(basCostanti.CodAnaAzienda, "'", "''") & "' AND IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & "", basCostanti.Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
 
         If Not Frontespizio.EOF Then
 

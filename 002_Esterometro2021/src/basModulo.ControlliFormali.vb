@@ -13,9 +13,9 @@ Partial Module basModulo
     Public Function TrovaIDContatore() As Long
         TrovaIDContatore = 1
         Dim Rs As New ADODB.Recordset
-        ' CursorType 1 (keyset) and LockType 3 (optimistic) make the recordset updatable. Only the
+        ' The keyset cursor and the optimistic lock make the recordset updatable. Only the
         ' first row of CONTATOREFRONTESPIZIO is used as the counter.
-        Rs.Open("SELECT * FROM CONTATOREFRONTESPIZIO", Base, 1, 3)
+        Rs.Open("SELECT * FROM CONTATOREFRONTESPIZIO", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         ' With an empty table the counter starts at 1. Otherwise it is incremented and saved
         ' before being returned, so each call hands out the next number.
         If Rs.EOF Then

@@ -256,9 +256,8 @@ Public Class frmAnnullamento
                     mRiga = rptcListaP7M.SelectedItems(0).GetRow
                     If mRiga.IsChecked Then
                         rs = New ADODB.Recordset
-                        ' Cursor type 1 and lock type 3 are ADO's keyset and optimistic values.
-                        ' They let the counter row be added or updated in place.
-                        rs.Open("SELECT * FROM PROGRESSIVOINVIO WHERE CODICEFISCALE='" & Replace(codicefiscale, "'", "''") & "'", Base, 1, 3)
+                        ' The keyset cursor and the optimistic lock let the counter row be added or updated in place.
+                        rs.Open("SELECT * FROM PROGRESSIVOINVIO WHERE CODICEFISCALE='" & Replace(codicefiscale, "'", "''") & "'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
                         ' A fiscal code with no counter row starts at 1. Otherwise the stored
                         ' number plus one is used. The counter is saved before the overwrite
                         ' prompt, so declining the prompt still uses up the number.

@@ -67,9 +67,9 @@ Errore:
 
         rptcLista.ClearItems()
 
-        ' The recordset is forward-only and read-only (0, 1). The grid keeps this order, by
+        ' The recordset is forward-only and read-only. The grid keeps this order, by
         ' country code and then by tax code.
-        Az.Open("SELECT * FROM AZIENDE ORDER BY IdFiscaleIVA_IdPaese, IdFiscaleIVA_IdCodice", Base, 0, 1)
+        Az.Open("SELECT * FROM AZIENDE ORDER BY IdFiscaleIVA_IdPaese, IdFiscaleIVA_IdCodice", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
         ' The buttons that act on a selected company are enabled only when the table has at least
         ' one row.
         If Az.EOF = False Then
@@ -205,7 +205,7 @@ Errore:
 
         ' Once at least one company exists, adding another requires VersioneMultiaziendale() to
         ' return True. With an empty table, creation is always allowed.
-        rs.Open("SELECT CodiceAz FROM AZIENDE", Base, 0, 1)
+        rs.Open("SELECT CodiceAz FROM AZIENDE", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
         If rs.EOF = False Then
             If VersioneMultiaziendale() = False Then
                 rs.Close()

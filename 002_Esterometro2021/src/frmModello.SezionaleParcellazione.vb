@@ -23,7 +23,7 @@ Partial Public Class frmModello
             Dim RsSigla As New ADODB.Recordset
             ' CLng throws on an empty or non-numeric code, and the handler below then returns an
             ' empty label.
-            RsSigla.Open("SELECT Sigla, TIPO FROM SEZIONALI WHERE CodiceAz=" & CodiceAz & " AND CodiceSezionale=" & CLng(Sez) & "", BaseParcellazione, 1, 1)
+            RsSigla.Open("SELECT Sigla, TIPO FROM SEZIONALI WHERE CodiceAz=" & CodiceAz & " AND CodiceSezionale=" & CLng(Sez) & "", BaseParcellazione, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
             If RsSigla.EOF = False Then
                 If IsDBNull(RsSigla.Fields("Sigla").Value) = False Then
                     If Len(RsSigla.Fields("Sigla").Value) > 0 Then

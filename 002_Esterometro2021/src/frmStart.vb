@@ -100,8 +100,7 @@ Public NotInheritable Class frmStart
         Call VerificaProgrammaFirma()
 
         Dim rs As New ADODB.Recordset
-        ' 1, 1 are adOpenKeyset and adLockReadOnly.
-        rs.Open("SELECT ANNO FROM _COSTANTI", Base, 1, 1)
+        rs.Open("SELECT ANNO FROM _COSTANTI", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         If Not rs.EOF Then
             ' The archive year is compared as text with "2021".
             If (rs.Fields("ANNO").Value <> CStr(2021L)) Then
