@@ -6,15 +6,15 @@ Module basCostanti
 
         NomeF = Replace(NomeF, "http://", "")
         Dim StasrMax As Integer = 1
-        Dim fineSfsdtsdf As Integer
-        fineSfsdtsdf = InStr(StasrMax, NomeF, "/")
-        If fineSfsdtsdf > 0 Then
-            Do Until fineSfsdtsdf = 0
-                fineSfsdtsdf = InStr(StasrMax, NomeF, "/")
-                If fineSfsdtsdf > 0 Then
-                    StasrMax = fineSfsdtsdf + 1
+        Dim PosBarra As Integer
+        PosBarra = InStr(StasrMax, NomeF, "/")
+        If PosBarra > 0 Then
+            Do Until PosBarra = 0
+                PosBarra = InStr(StasrMax, NomeF, "/")
+                If PosBarra > 0 Then
+                    StasrMax = PosBarra + 1
                 End If
-                If StasrMax > Len(NomeF) Then fineSfsdtsdf = 0
+                If StasrMax > Len(NomeF) Then PosBarra = 0
             Loop
             TogliBarreHTTP = Trim(Mid(NomeF, StasrMax, 255))
         Else
