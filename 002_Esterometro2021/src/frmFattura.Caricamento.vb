@@ -59,7 +59,7 @@ Partial Public Class frmFattura
         ' default past 31/12/2021. Example: run on 15/03/2023, Inizio becomes 15/02/2023 and is
         ' replaced by 31/12/2021.
         If bModifica = False Then
-            If Year(Inizio) > 2021 Then
+            If Year(Inizio) > AnnoModello Then
                 dtpData.Value = CDate("31/12/2021")
                 dtpDataReg.Value = CDate("31/12/2021")
             End If

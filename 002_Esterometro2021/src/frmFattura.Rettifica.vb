@@ -134,7 +134,7 @@ Partial Public Class frmFattura
                 ' Checks the 11 VAT slots (0 to 10). A slot is saved only when its taxable amount,
                 ' tax and rate add up to more than zero, so a slot left all at zero is skipped.
                 For i = 0 To 10
-                    If CDec(ImponibileImporto(i)) + CDec(Imposta(i)) + CDec(Aliquota(i)) > 0 Then
+                    If ImponibileImporto(i) + Imposta(i) + Aliquota(i) > 0 Then
                         Rs.AddNew()
                         Rs.Fields("IDCOMUNICAZIONE").Value = IDCOMUN
                         Rs.Fields("IDTESTATA").Value = 1

@@ -325,7 +325,7 @@ Partial Public Class frmFattura
                     DataMax = CDate("31/12/2021")
             End Select
 
-            If Year(dtpDataReg.Value) <> 2021 Then
+            If Year(dtpDataReg.Value) <> AnnoModello Then
                 MsgBox("Anno data registrazione non gestito.", MsgBoxStyle.Exclamation, "Controllo")
                 dtpDataReg.Focus()
                 ControllaDati = False

@@ -574,11 +574,9 @@ errGestione:
             End If
 
             If Len(e.Row.Cells("ERRORI").Value) > 0 Then
-                Dim rossoTrasparente As Color = System.Drawing.Color.Red
-
                 Dim formato As Janus.Windows.GridEX.GridEXFormatStyle = New Janus.Windows.GridEX.GridEXFormatStyle()
                 formato = New Janus.Windows.GridEX.GridEXFormatStyle(e.Row.Cells("ERRORI").Column.CellStyle)
-                formato.ForeColor = rossoTrasparente
+                formato.ForeColor = System.Drawing.Color.Red
 
                 For i As Integer = 0 To e.Row.Cells.Count - 1
                     e.Row.Cells(i).FormatStyle = formato

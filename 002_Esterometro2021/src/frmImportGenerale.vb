@@ -33,8 +33,7 @@ Public Class frmImportGenerale
 
             Dim DLL As New clsFilexmlFatture.clsFIleFattureXml
 
-            ' The year is passed as the text "2021".
-            DLL.InizializzaDLL(ConnessioneVista, CodiceAz, CartellaDtb, PathAllegati, Application.StartupPath, CStr(2021L))
+            DLL.InizializzaDLL(ConnessioneVista, CodiceAz, CartellaDtb, PathAllegati, Application.StartupPath, CStr(AnnoModello))
 
             DLL.ImportazioneDichiarazione(Me)
 

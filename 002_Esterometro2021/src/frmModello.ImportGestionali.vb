@@ -80,7 +80,7 @@ Partial Public Class frmModello
         Cmd.ActiveConnection = Db
         Cmd.CommandType = ADODB.CommandTypeEnum.adCmdText
         Cmd.CommandText = "SELECT * FROM MOVIVA WHERE CodiceAz=? AND TipoRegistro=? ORDER BY NDocumento, NRigo"
-        Cmd.Parameters.Append(Cmd.CreateParameter("CodiceAz", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , CDbl(Val(CodiceAz))))
+        Cmd.Parameters.Append(Cmd.CreateParameter("CodiceAz", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , Val(CodiceAz)))
         Cmd.Parameters.Append(Cmd.CreateParameter("TipoRegistro", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 2, IIf(Vendite, "VE", "AQ")))
         Dim RSR As New Recordset
         RSR.Open(Cmd, , CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)

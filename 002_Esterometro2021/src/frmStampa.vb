@@ -71,10 +71,10 @@ Public Class frmStampa
 
     Private Sub chkAttivaFiltro_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAttivaFiltro.CheckedChanged
         If chkAttivaFiltro.Checked = True Then
-            rptcLista.FilterMode = 2
+            rptcLista.FilterMode = FilterMode.Automatic
             rptcLista.FilterRowButtonStyle = FilterRowButtonStyle.ConditionOperatorDropDown
         Else
-            rptcLista.FilterMode = 0
+            rptcLista.FilterMode = FilterMode.None
             rptcLista.FilterRowButtonStyle = FilterRowButtonStyle.NoButton
         End If
     End Sub

@@ -102,9 +102,8 @@ Public NotInheritable Class frmStart
         Dim rs As New ADODB.Recordset
         rs.Open("SELECT ANNO FROM _COSTANTI", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
         If Not rs.EOF Then
-            ' The archive year is compared as text with "2021".
-            If (rs.Fields("ANNO").Value <> CStr(2021L)) Then
-                MsgBox("L'archivio selezionato non è compatibile con il programma in esecuzione. Il programma verrà chiuso.", 48, "Controllo")
+            If (rs.Fields("ANNO").Value <> CStr(AnnoModello)) Then
+                MsgBox("L'archivio selezionato non è compatibile con il programma in esecuzione. Il programma verrà chiuso.", MsgBoxStyle.Exclamation, "Controllo")
                 rs.Close()
                 End
             Else
@@ -121,7 +120,7 @@ Public NotInheritable Class frmStart
                 End If
             End If
         Else
-            MsgBox("L'archivio selezionato non è compatibile con il programma in esecuzione. Il programma verrà chiuso.", 48, "Controllo")
+            MsgBox("L'archivio selezionato non è compatibile con il programma in esecuzione. Il programma verrà chiuso.", MsgBoxStyle.Exclamation, "Controllo")
             rs.Close()
             End
         End If
