@@ -20,17 +20,22 @@ Module basGestioneErrore
             & "Errore: " & Numero & ", " & Descrizione & ""
 
             ' Scrivo errore nel file
-            Dim file As System.IO.StreamWriter
-            ' AppendText creates the file if it is missing, but the PathAlllegati folder must
-            ' already exist.
-            file = IO.File.AppendText(PathAlllegati & "\Esterometro2021.txt")
-            Dim errore As String = "Errore nr." & Numero & ", " & Descrizione & " " & Dadove &
-                "  try:" & SenzaMessaggio & " " & Today & " " & TimeOfDay
-            file.WriteLine(errore)
-            file.Flush()
-            ' The log is closed before the remote report, so it is on disk even if that report
-            ' fails.
-            file.Close()
+            Dim file As System.IO.StreamWriter = Nothing
+            Try
+                ' AppendText creates the file if it is missing, but the PathAlllegati folder must
+                ' already exist.
+                file = IO.File.AppendText(PathAlllegati & "\Esterometro2021.txt")
+                Dim errore As String = "Errore nr." & Numero & ", " & Descrizione & " " & Dadove &
+                    "  try:" & SenzaMessaggio & " " & Today & " " & TimeOfDay
+                file.WriteLine(errore)
+                file.Flush()
+            Catch exFile As Exception
+                ' Il file di log non è scrivibile: si prosegue con l'invio al server.
+            Finally
+                ' The log is closed before the remote report, so it is on disk even if that report
+                ' fails.
+                If file IsNot Nothing Then file.Close()
+            End Try
 
             ' invio messaggio su server
             If Not SenzaMessaggio Then 'glielo chiedo se non gliel'ho già detto
@@ -39,7 +44,7 @@ Module basGestioneErrore
                 clsErrore = Nothing
             End If
         Catch ex As Exception 'se fallisce qualcosa
-            ' Any failure in logging or in the remote report lands here and shows only a generic
+            ' Any failure in the remote report lands here and shows only a generic
             ' alert, even when SenzaMessaggio is True.
             MsgBox("Errore imprevisto.", vbCritical, "Controllo:")
         End Try
