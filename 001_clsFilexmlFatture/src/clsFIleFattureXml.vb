@@ -928,6 +928,10 @@ gesterr:
                 Err.Number = 0
                 RitornoFile = False
         End Select
+        If frmProgresso IsNot Nothing Then
+            frmProgresso.Close()
+            frmProgresso.Dispose()
+        End If
         Return RitornoFile
 
     End Function
@@ -1387,6 +1391,11 @@ gesterr:
                 Err.Number = 0
                 RitornoFile = False
         End Select
+        If xmlReader IsNot Nothing Then xmlReader.Close()
+        If frmProgresso IsNot Nothing Then
+            frmProgresso.Close()
+            frmProgresso.Dispose()
+        End If
         Return RitornoFile
 
     End Function
