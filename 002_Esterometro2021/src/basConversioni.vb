@@ -119,6 +119,7 @@ errori:
                         ' stays "No" and the import is tried again at the next start.
                         Base2020.Open()
                         Dim rs_AZIENDE2020 As New ADODB.Recordset
+                        Try
                         rs_AZIENDE2020.Open("SELECT * FROM AZIENDE", Base2020, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
                         ' Each listed column is copied by name and must exist in both AZIENDE
                         ' tables. A missing one raises an error and ends the import as described
@@ -177,6 +178,11 @@ errori:
                         rs_AZIENDE2020.Close()
                         rs_AZIENDE2020 = Nothing
                         Base2020.Close()
+                        Finally
+                            If rs1 IsNot Nothing AndAlso rs1.State <> ADODB.ObjectStateEnum.adStateClosed Then rs1.Close()
+                            If rs_AZIENDE2020 IsNot Nothing AndAlso rs_AZIENDE2020.State <> ADODB.ObjectStateEnum.adStateClosed Then rs_AZIENDE2020.Close()
+                            If Base2020.State <> ADODB.ObjectStateEnum.adStateClosed Then Base2020.Close()
+                        End Try
                     End If
                 End If
             End If
@@ -229,6 +235,7 @@ errori:
             ' words fails and is reported as missing. TOP 1 keeps the check from reading the whole
             ' table.
             rs.Open("Select TOP 1 * FROM " & NOME & "", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
+            rs.Close()
         Catch ex As Exception
             VerificaEsistenzaTabella = False
         End Try

@@ -27,6 +27,11 @@ Namespace ADODB
         adLockOptimistic = 3
     End Enum
 
+    Public Enum ObjectStateEnum
+        adStateClosed = 0
+        adStateOpen = 1
+    End Enum
+
     Public Enum ParameterDirectionEnum
         adParamInput = 1
     End Enum

@@ -64,6 +64,12 @@ Namespace ADODB
             End Get
         End Property
 
+        Public ReadOnly Property State As ObjectStateEnum
+            Get
+                Return If(mAperto, ObjectStateEnum.adStateOpen, ObjectStateEnum.adStateClosed)
+            End Get
+        End Property
+
         Public Sub Open(Source As Object, Optional ActiveConnection As Object = Nothing, Optional CursorType As CursorTypeEnum = CType(-1, CursorTypeEnum), Optional LockType As LockTypeEnum = CType(-1, LockTypeEnum))
             If mAperto Then Throw New InvalidOperationException("Operation is not allowed when the object is open.")
             Dim parametri As Parameters = Nothing
