@@ -7,9 +7,12 @@ Module basGestioneErrore
         Dim bStampaRiga As StreamWriter
         ' Logging runs before the Try, so a file error reaches the caller, not the Catch.
         bStampaRiga = File.AppendText(PathAllegati & "\Esterometro2021.txt")
-        bStampaRiga.WriteLine("Errore nr." & Numero & ", " & Descrizione & " " & Dadove & "  try:" & SenzaMessaggio & " " & Today & " " & TimeOfDay)
-        bStampaRiga.Flush()
-        bStampaRiga.Close()
+        Try
+            bStampaRiga.WriteLine("Errore nr." & Numero & ", " & Descrizione & " " & Dadove & "  try:" & SenzaMessaggio & " " & Today & " " & TimeOfDay)
+            bStampaRiga.Flush()
+        Finally
+            bStampaRiga.Close()
+        End Try
         Try
             ' This number always shows the offline message and returns "N", even when
             ' SenzaMessaggio is True.
