@@ -77,7 +77,7 @@ Partial Module basModulo
                     processExitCode = processCurrent.ExitCode
                 End If
                 System.Threading.Thread.Sleep(1000)
-                For II As Integer = 1 To NOMEFILZIPCOLL.Count
+                For II As Integer = 1 To NomeFileFirmatoFIRMA.Count
 
                     If System.IO.File.Exists(NomeFileFirmatoFIRMA.Item(II)) = True Then
                         NumeroFileFirmati = NumeroFileFirmati + 1
@@ -95,7 +95,7 @@ Partial Module basModulo
 
                 ' Counts only the outputs that were found. Missing ones produce this warning but
                 ' are still in the returned collection.
-                If NumeroFileFirmati <> NOMEFILZIPCOLL.Count Then MsgBox("Attenzione, alcuni file non sono stati firmati", MsgBoxStyle.Information, "Controllo:")
+                If NumeroFileFirmati <> NomeFileFirmatoFIRMA.Count Then MsgBox("Attenzione, alcuni file non sono stati firmati", MsgBoxStyle.Information, "Controllo:")
 
                 Base.Close()
                 Base.Open()
@@ -193,6 +193,7 @@ Partial Module basModulo
             cliente.Open()
 
             RispostaFile_Type = cliente.Trasmetti(file)
+            cliente.Close()
             If IsNothing(RispostaFile_Type) = False Then
                 If IsNothing(RispostaFile_Type.IDFile) = False Then IDInvio = RispostaFile_Type.IDFile
                 If IsNothing(RispostaFile_Type.Errore) = False Then ERRORI = RispostaFile_Type.Errore
@@ -200,6 +201,7 @@ Partial Module basModulo
             Else
 
                 MsgBox("Invio non effettuato", MsgBoxStyle.Information, "Controllo:")
+                ERRORI = "Invio non effettuato"
 
             End If
             ' EE01 and EE02 get readable messages. Any other code is shown as received.
