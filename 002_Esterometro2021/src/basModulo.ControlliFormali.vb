@@ -212,8 +212,11 @@ Partial Module basModulo
 
                 If VerificaStaroEstero(CF_IdFiscaleIVA_IdPaese, "", "Cedente ", DocAnalizzato, True, False) = False Then ErroriControlloFormaleTestata = True
             End If
-            ' A missing country sets the error result without writing a log line.
-            If CF_Sede_Nazione = "" Then ErroriControlloFormaleTestata = True
+            ' A missing country sets the error result and writes a log line.
+            If CF_Sede_Nazione = "" Then
+                ScriviLogImport("Nazione sede obbligatoria. " & DocAnalizzato)
+                ErroriControlloFormaleTestata = True
+            End If
             If VerificaStaroEstero(CF_RappresentanteFiscale_IdPaese, "", "Rappresentante fiscale Cedente", DocAnalizzato, True, False) = False Then ErroriControlloFormaleTestata = True
 
             Select Case TipoDocumento
