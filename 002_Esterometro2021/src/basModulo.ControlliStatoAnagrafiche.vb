@@ -211,8 +211,9 @@ Partial Module basModulo
                     End If
                 End If
 
-                Call SpezzaDTE(ListaAnagrafiche, IDCOMUNICAZIONE, 999, 1999, False, False, "")
-                Call SpezzaDTE(ListaAnagrafiche, IDCOMUNICAZIONE, 2000, 3999, False, False, "")
+                Call SpezzaDTE(ListaAnagrafiche, IDCOMUNICAZIONE, 1000, 1999, False, False, "")
+                Call SpezzaDTE(ListaAnagrafiche, IDCOMUNICAZIONE, 2000, 2999, False, False, "")
+                Call SpezzaDTE(ListaAnagrafiche, IDCOMUNICAZIONE, 3000, 3999, False, False, "")
                 Call SpezzaDTE(ListaAnagrafiche, IDCOMUNICAZIONE, 4000, 4999, False, False, "")
                 Call SpezzaDTE(ListaAnagrafiche, IDCOMUNICAZIONE, 5000, 5999, False, False, "")
                 Call SpezzaDTE(ListaAnagrafiche, IDCOMUNICAZIONE, 6000, 6999, False, False, "")
