@@ -117,7 +117,8 @@ Partial Module basModulo
                 End If
 
                 SpezzaDTR(LV, IDCOMUNICAZIONE, 999, 1999, False, False, "")
-                SpezzaDTR(LV, IDCOMUNICAZIONE, 2000, 3999, False, False, "")
+                SpezzaDTR(LV, IDCOMUNICAZIONE, 2000, 2999, False, False, "")
+                SpezzaDTR(LV, IDCOMUNICAZIONE, 3000, 3999, False, False, "")
                 SpezzaDTR(LV, IDCOMUNICAZIONE, 4000, 4999, False, False, "")
                 SpezzaDTR(LV, IDCOMUNICAZIONE, 5000, 5999, False, False, "")
                 SpezzaDTR(LV, IDCOMUNICAZIONE, 6000, 6999, False, False, "")
@@ -153,6 +154,7 @@ Partial Module basModulo
             End Try
 
             Dim i As Integer
+            Dim Rifiutato As Boolean = False
             For i = 0 To LV.Items.Count - 1
 
                 LI = LV.Items(i)
@@ -170,8 +172,11 @@ Partial Module basModulo
                         MessaggioSpezzamento = False
                         If MsgBox("Attenzione!  Fatture ricevute:  Secondo le specifiche tecniche non è possibile trasmettere più di 1000 documenti per cessionari/cedenti nello stesso file XML, verranno create più comunicazioni." & Environment.NewLine & "Confermi la creazione di più comunicazioni?", vbInformation + vbYesNo + vbDefaultButton2, "Controllo:") = vbNo Then
                             MessaggioSpezzamentoSINO = False
-                            ' Declining skips the remaining counterparties, but the size check
-                            ' after the loop still runs.
+                            ' Declining skips the remaining counterparties and the size check
+                            ' after the loop.
+                            Rifiutato = True
+                            Rs.Close()
+                            Rs = Nothing
                             Exit For
                         End If
                     End If
@@ -246,9 +251,10 @@ Prossimo:
 
             End Try
 
-            ' Valore is overwritten here, so the result returned is that of the size check alone,
-            ' not of the counterparty checks above.
-            Valore = Controllo7500DTR(IDCOMUNICAZIONE)
+            ' The result combines the size check with the counterparty checks above.
+            If Not Rifiutato Then
+                Valore = Controllo7500DTR(IDCOMUNICAZIONE) And Valore
+            End If
 
         Catch ex As Exception
             ' Errors are reported but not rethrown; the caller gets whatever Valore held when the
