@@ -356,14 +356,14 @@ Partial Module basModulo
             BaseAbaco.ConnectionString = ConnessioneAbaco
             BaseAbaco.Open()
 
-            ApriDBAbaco = True
+            ApriDBAbaco = (BaseAbaco.State = ADODB.ObjectStateEnum.adStateOpen)
 
         End If
 
         Exit Function
 errori:
-        ' Resume Next carries on after a failed Open, so ApriDBAbaco can still be set to True. "N"
-        ' from GestioneERRORE ends the program.
+        ' Resume Next carries on after a failed Open; ApriDBAbaco then stays False because the
+        ' connection is not open. "N" from GestioneERRORE ends the program.
         If GestioneERRORE(Err.Number, Err.Description, "ApriDBAbaco", False) <> "N" Then
             Resume Next
         Else
@@ -372,8 +372,8 @@ errori:
     End Function
 
     ''' <summary>
-    ''' Returns False only when the connection opens but the NATURA query on CODICIIVA fails. A
-    ''' failure while opening is reported through GestioneERRORE and leaves the result True.
+    ''' Returns False when the connection cannot be opened or when the NATURA query on CODICIIVA
+    ''' fails. Either failure is reported through GestioneERRORE.
     ''' </summary>
     Public Function ApriDBFatturazione() As Boolean
 
@@ -417,7 +417,7 @@ errori:
 
 
         Catch ex As Exception
-
+            ApriDBFatturazione = False
             GestioneERRORE(0, ex.Message, "ApriDBFatturazione", False)
         End Try
 
@@ -465,7 +465,7 @@ errori:
 
 
         Catch ex As Exception
-
+            ApriDBParcellazione = False
             GestioneERRORE(0, ex.Message, "ApriDBParcellazione", False)
         End Try
 
@@ -662,7 +662,7 @@ errori:
         ' A code is also skipped while FILECREATI still holds rows under it, so a new company
         ' never takes over files created under that code. conta carries on from the first loop.
         Do
-            rst.Open("SELECT * FROM FILECREATI WHERE CodiceAz='" & NumeroMassimo & "'", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
+            rst.Open("SELECT CodiceAz FROM FILECREATI WHERE CodiceAz='" & NumeroMassimo & "' UNION ALL SELECT CodiceAz FROM AZIENDE WHERE CodiceAz='" & NumeroMassimo & "'", Base, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
             If rst.EOF = True Then
                 rst.Close()
                 Exit Do

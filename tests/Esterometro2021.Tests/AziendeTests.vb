@@ -54,6 +54,9 @@ Public Class AziendeTests
             Dim L = F.frmInputAzienda
             Ambiente.Attendi(Function() L.Visible)
             Assert.Equal("Nuova Srl", L.rptcLista.GetRow(0).Cells("Denominazione").Value)
+            ' Codes 0 and 3, with 2 still held by created files: the next code is 4, not the taken 3.
+            A.Sql(Azienda("3", "00743110157", "'Terza Srl'", "NULL", 0) & "INSERT INTO FILECREATI (CodiceAz) VALUES ('2');")
+            Assert.Equal("4", Esterometro2021.basModulo.CreaCodiceAzienda())
         End Using
     End Sub
 
