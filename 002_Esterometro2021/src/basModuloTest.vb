@@ -16,8 +16,8 @@ Module basModuloTest
     Public Function InviaFileASdiTest(ByVal nProgressivoInvio As Long, ByVal nNomeFileFirmato As String, ByVal IDCodice As String) As Boolean
         'INVIO DEL FILE AL CLIENT IVA SERVIZI
         MsgBox("Ambiente di test")
-        ' The result stays False on any exception or returned error code. True is set only when no
-        ' error text came back.
+        ' The result stays False on any exception or returned error code. True is set only when a
+        ' response came back with no error text.
         InviaFileASdiTest = False
         Try
             Dim cIDTRasmissione As String = ""
@@ -76,7 +76,13 @@ Module basModuloTest
             ''SOGEI METTE - EE01 ERRORE PROVVISORIO DI SISTEMA, CONTROLLATE PIU' TARDI - EE02 ERRORE DEFINITIVO - UTENTE NON ACCREDITATO
             ''AL CLIENT VIEWER
 
-            rispostaFile = channelFactory.Trasmetti(Trasmissione)
+            Try
+                rispostaFile = channelFactory.Trasmetti(Trasmissione)
+                channelFactory.Close()
+            Catch
+                channelFactory.Abort()
+                Throw
+            End Try
 
             If Not IsNothing(rispostaFile) Then
                 ' Each field is copied only when present, so missing ones keep the defaults above.
@@ -85,6 +91,7 @@ Module basModuloTest
                 If Not IsNothing(rispostaFile.DataOraRicezione) Then cDataRicezione = rispostaFile.DataOraRicezione
             Else
                 MsgBox("Invio non effettuato", vbInformation, "Controllo:")
+                Exit Function
             End If
 
             ' Only EE01 and EE02 get their own text. Any other code is shown as received. The log
@@ -186,6 +193,7 @@ Module basModuloTest
             channelFactory.Open()
 
             '***** SCARICA RICEVUTA 
+            Try
             esitoFile.IDFile = IdInvio
             risp = channelFactory.Esito(esitoFile)
 
@@ -214,6 +222,10 @@ Module basModuloTest
             End If
 
             channelFactory.Close()
+            Catch
+                channelFactory.Abort()
+                Throw
+            End Try
             Dim rsr As New ADODB.Recordset
 
             Dim cmd As New ADODB.Command
