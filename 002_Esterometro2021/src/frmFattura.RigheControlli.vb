@@ -214,7 +214,7 @@ Partial Public Class frmFattura
                     If Len(txtCF_IdFiscaleIVA_IdCodice.Text) = 0 Then
                         Me.UiTabFattura.TabPages("UiTabPage0").Selected = True
                         MsgBox("Partita IVA obbligatoria.", MsgBoxStyle.Exclamation, "Controllo")
-                        txtCF_IdFiscaleIVA_IdPaese.Focus()
+                        txtCF_IdFiscaleIVA_IdCodice.Focus()
                         ControllaDati = False
                         Exit Function
                     End If
