@@ -286,6 +286,8 @@ gest_err:
                         ControllaDati = False
                         Exit Function
                     Else
+                        rsAz.Close()
+                        rsAz = Nothing
                         'ok il cf trasmittente è unico per tipologia doppio invio (vedi controllo sopra). Il cft è uguale a quello utilizzato per tutte le aziende del data base, non mi interessa se lo modifichiamo ora o dopo
                     End If
                 End If
@@ -705,6 +707,7 @@ errGestione:
                             frm.lblCF.Text = txtCfTrasmittente.Text
                             rsModelli = New Recordset
                             rsModelli.Open("SELECT * FROM FILECREATI WHERE IDMODELLO=" & IDModelloCom & "", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
+                            Try
                             Do While Not rsModelli.EOF
                                 If rsModelli("annullamento").Value = False Then
                                     If Len(rsModelli("nomefilexml").Value) > 0 Then
@@ -723,8 +726,10 @@ errGestione:
                                 End If
                                 rsModelli.MoveNext()
                             Loop
-                            rsModelli.Close()
-                            rsModelli = Nothing
+                            Finally
+                                rsModelli.Close()
+                                rsModelli = Nothing
+                            End Try
 
                             frm.ShowDialog(Me)
                         End If
