@@ -138,6 +138,8 @@ errori:
         If GestioneERRORE(Err.Number, Err.Description, Me.Text & " Importa", False) <> "N" Then
             Resume Next
         Else
+            If (RsImportAziende.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then RsImportAziende.Close()
+            If (BaseAbaco.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then BaseAbaco.Close()
             Exit Sub
         End If
     End Sub
