@@ -83,9 +83,9 @@ Public Class frmImportAziendaFatturazione
             irow = rptcListaAziende.SelectedItems(0).GetRow()
 
             If irow.Cells(0).Value = True Then
-                ' Only rows whose first cell is True and whose sixth cell holds "X" are imported;
-                ' the loader writes "X" on every row.
-                If irow.Cells(5).Value = "X" Then
+                ' Only rows whose first cell is True, whose sixth cell holds "X" and whose code cell
+                ' is not empty are imported; the loader writes "X" on every row.
+                If irow.Cells(5).Value = "X" AndAlso CStr(irow.Cells(3).Value) <> "" Then
 
 
                     Dim cmdAzienda As New ADODB.Command
@@ -170,6 +170,8 @@ altroerrore:
             Resume Next
 
         End If
+        If (RSRIGHE.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then RSRIGHE.Close()
+        If (BaseFatturazione.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then BaseFatturazione.Close()
 
     End Sub
 
