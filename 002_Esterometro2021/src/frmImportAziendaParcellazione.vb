@@ -60,9 +60,9 @@ Public Class frmImportAziendaParcellazione
                 If objRow.Cells(0).Value = True Then
                     ' Load writes "X" into column 5 of every row, so only rows that lose it are
                     ' skipped.
-                    If objRow.Cells(5).Value = "X" Then
+                    If objRow.Cells(5).Value = "X" AndAlso CStr(objRow.Cells(3).Value) <> "" Then
                         ' A row whose CodiceAna was loaded as an empty string cannot be converted
-                        ' by CLng and goes to errore.
+                        ' by CLng, so it is skipped.
                         rsElencoAziende.Open("SELECT * FROM AZIENDE WHERE CodiceAna=" & CLng(objRow.Cells(3).Value), BaseParcellazione, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
                         Dim CodiceFisc As String = ""
                         Dim PartitaIVA As String = ""
@@ -115,6 +115,8 @@ errore:
         If GestioneERRORE(Err.Number, Err.Description, Me.Text & " Importa", False) <> "N" Then
             Resume Next
         End If
+        If rsElencoAziende.State = ObjectStateEnum.adStateOpen Then rsElencoAziende.Close()
+        If Not BaseParcellazione Is Nothing AndAlso BaseParcellazione.State = ObjectStateEnum.adStateOpen Then BaseParcellazione.Close()
     End Sub
 
     Private Sub cmdCreaNuova_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCreaNuova.Click
