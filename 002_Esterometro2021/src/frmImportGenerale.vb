@@ -52,9 +52,10 @@ Public Class frmImportGenerale
     End Sub
 
     Private Sub cmdCSV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCSV.Click
-        Dim f As New frmImportaFile
+        Using f As New frmImportaFile
 
-        f.ShowDialog()
+            f.ShowDialog()
+        End Using
     End Sub
 
     Private Sub cmdImportFatturazione_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdImportFatturazione.Click
