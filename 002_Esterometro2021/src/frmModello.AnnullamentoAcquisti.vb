@@ -16,6 +16,7 @@ Partial Public Class frmModello
 
         Dim IDModello As Long = IDCOMUNICAZIONE
         Dim NomeFileRettifica As String = ""
+        Dim InTransazione As Boolean = False
 
         ' From here on, every record is saved under the value returned here, not under IDModello.
         IDCOMUNICAZIONE = TrovaIDContatore()
@@ -32,6 +33,9 @@ Partial Public Class frmModello
         End If
         rstAppoggio0.Close()
         rstAppoggio0 = Nothing
+
+        Base.BeginTrans()
+        InTransazione = True
 
         '***** FRONTESPIZIO *****
         Dim rstAppoggio As ADODB.Recordset
@@ -198,15 +202,18 @@ Partial Public Class frmModello
             System.Windows.Forms.Application.DoEvents() 'processo i prossimi eventi nel thread UI
         Next Ciclo
         RecDettaglio.Close()
+        Base.CommitTrans()
+        InTransazione = False
         Exit Sub
 
-' Restores the cursor and re-enables the form. Unless GestioneERRORE returns "N", execution
-' resumes at the statement after the one that failed, so the save goes on with that field or row
-' missing. On "N", End terminates the whole application.
+' Restores the cursor and re-enables the form, and undoes everything written since the cover was
+' started. Unless GestioneERRORE returns "N", the save stops there with nothing stored.
+' On "N", End terminates the whole application.
 errGestioneMenuGenerale:
         Cursor.Current = Cursors.Default
         Me.Enabled = True
-        If GestioneERRORE(Err.Number, Err.Description, Me.Text & " Salva") <> "N" Then Resume Next
+        If InTransazione Then Base.RollbackTrans()
+        If GestioneERRORE(Err.Number, Err.Description, Me.Text & " Salva") <> "N" Then Exit Sub
         End
     End Sub
 End Class

@@ -49,6 +49,19 @@ Namespace ADODB
             End Using
         End Sub
 
+        ' The transaction is SQLite's own, on this connection: the recordsets write through it.
+        Public Sub BeginTrans()
+            Execute("BEGIN")
+        End Sub
+
+        Public Sub CommitTrans()
+            Execute("COMMIT")
+        End Sub
+
+        Public Sub RollbackTrans()
+            Execute("ROLLBACK")
+        End Sub
+
         Friend Function CreaComando(Sql As String, Parametri As Parameters) As SqliteCommand
             If Db Is Nothing Then Throw New InvalidOperationException("Operation is not allowed when the object is closed.")
             Dim cmd As SqliteCommand = Db.CreateCommand()
