@@ -394,10 +394,16 @@ Partial Public Class frmModello
                                                     ErroriControlloFormaleRighi(lblPeriodo.Text, Dati, Vendite)
                                                 End If
                                                 AggiungiRiga(False, Vendite, Acquisti, True)
+                                                ' The slot loop has already moved past its last row, so step
+                                                ' back one and let the MoveNext below land on the next unused row.
+                                                If Not RSR.EOF Then
+                                                    RSR.MovePrevious()
+                                                End If
                                             End If
                                         End If
                                     End If
                                 End If
+                                RSANA.Close()
                             End If
                             ' A row that failed any of the checks above is stepped over, and the
                             ' next row is tested on its own.
@@ -437,13 +443,18 @@ Partial Public Class frmModello
         Exit Sub
 
 ErrorHandler:
-        ' When the answer is "N", the routine ends after restoring the cursor and the form. The
-        ' connection and the progress panel are left as they are.
+        ' When the answer is "N", the routine ends after closing the connection, which also closes
+        ' its open recordsets, and restoring the cursor, the form and the progress panel.
         If GestioneERRORE(Err.Number, Err.Description, Me.Text & " ImportaDaAbacoEnterprise", False) <> "N" Then
             Resume Next
         End If
+        If BaseAbaco IsNot Nothing AndAlso BaseAbaco.State <> ObjectStateEnum.adStateClosed Then
+            BaseAbaco.Close()
+        End If
         Cursor.Current = Cursors.Default
         Me.Enabled = True
+        stbModello.Panels("pgbTempo").ProgressBarValue = 0
+        stbModello.Panels("pgbTempo").Visible = False
 
     End Sub
 

@@ -196,6 +196,18 @@ Namespace ADODB
             Loop While mPos < mRighe.Count AndAlso mRighe(mPos).Cancellata
         End Sub
 
+        ' BOF is not kept: a move before the first row raises the same error as a move past EOF.
+        Public Sub MovePrevious()
+            Aperto()
+            Salva()
+            Dim i As Integer = mPos
+            Do
+                i -= 1
+            Loop While i >= 0 AndAlso mRighe(i).Cancellata
+            If i < 0 Then Throw New InvalidOperationException(FuoriRiga)
+            mPos = i
+        End Sub
+
         Public Sub MoveFirst()
             Aperto()
             Salva()

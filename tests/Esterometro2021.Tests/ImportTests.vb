@@ -114,9 +114,10 @@ Public Class ImportTests
     End Sub
 
     ' The quarter's foreign documents of company Codice in the open communication (I quarter):
-    ' numbers with their type, and the count of VAT lines.
+    ' numbers with their type, and the count of VAT lines. Abaco's sales document 2 is given 12 VAT
+    ' lines: the first 11 fill one entry and the twelfth starts another.
     <Theory>
-    <InlineData("Abaco", "000001", "V", "cmdImportDaAbacoVendite", "1 TD01|1/B TD01|2 TD01", 4)>
+    <InlineData("Abaco", "000001", "V", "cmdImportDaAbacoVendite", "1 TD01|1/B TD01|2 TD01|2 TD01", 15)>
     <InlineData("Abaco", "000001", "A", "cmdImportDaAbacoAcqusiti", "DE-77 TD10|US-12 TD01", 2)>
     <InlineData("Gestionale", "1", "V", "cmdImportFatturazioneVendite", "1 TD01|2 TD01", 3)>
     <InlineData("Gestionale", "1", "A", "cmdImportFatturazioneAcquisti", "F-908 TD01", 1)>
@@ -125,6 +126,7 @@ Public Class ImportTests
     Public Sub FattureDelTrimestreImportateNellaComunicazione(ByVal Origine As String, ByVal Codice As String, ByVal Elenco As String, ByVal Chiave As String, ByVal Documenti As String, ByVal Righe As Integer)
         Using S As New Impostazioni, A As New Ambiente
             Fonti(S, A.Cartella, Origine)
+            If Chiave = "cmdImportDaAbacoVendite" Then Ambiente.Sqlite(Path.Combine(A.Cartella, "Abaco.mdb"), "WITH RECURSIVE n(i) AS (SELECT 2 UNION ALL SELECT i+1 FROM n WHERE i<12) INSERT INTO MovIVA SELECT CodiceAz, TipoRegistro, Anno, NRegistro, NTestata, i, DataOperazione, DataDoc, NDoc, TipoDocFE, SNC, IntraUE, BeniServizi, CodCF, Imponibile, Imposta, AliqIVA, CodiceIVA, SplitP, SOS FROM MovIVA, n WHERE TipoRegistro='VE' AND NTestata=2")
             A.Sql("INSERT INTO AZIENDE (CodiceAz, CodiceFiscale, IdFiscaleIVA_IdPaese, IdFiscaleIVA_IdCodice, Denominazione, CFTRASMITTENTE) VALUES ('" & Codice & "','01234567897','IT','01234567897','Alfa Srl','01234567897')")
             Esterometro2021.basModulo.CodiceAz = Codice
             Dim M = F.frmModello
