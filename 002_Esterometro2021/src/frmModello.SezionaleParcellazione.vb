@@ -19,8 +19,9 @@ Partial Public Class frmModello
         ' Reset first so a missing row or a failed lookup never leaves the flag set from an
         ' earlier call.
         SezionaleFE = False
+        Dim RsSigla As ADODB.Recordset = Nothing
         Try
-            Dim RsSigla As New ADODB.Recordset
+            RsSigla = New ADODB.Recordset
             ' CLng throws on an empty or non-numeric code, and the handler below then returns an
             ' empty label.
             RsSigla.Open("SELECT Sigla, TIPO FROM SEZIONALI WHERE CodiceAz=" & CodiceAz & " AND CodiceSezionale=" & CLng(Sez) & "", BaseParcellazione, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
@@ -40,6 +41,10 @@ Partial Public Class frmModello
             RsSigla = Nothing
         Catch ex As Exception
             GestioneERRORE(0, ex.Message, "TrovaSezionaleParcellazione", False)
+        Finally
+            If RsSigla IsNot Nothing AndAlso RsSigla.State = ADODB.ObjectStateEnum.adStateOpen Then
+                RsSigla.Close()
+            End If
         End Try
         Return Sigla
     End Function
