@@ -128,7 +128,7 @@ Partial Public Class frmModello
         'frontespizio
         CG = False
         If Len(txtCodiceFiscale.Text) > 0 Then CG = True
-        If Len(txtIdFiscaleIVA_IdPaese.Text) > 0 Then CG = True
+        If Len(txtIdFiscaleIVA_IdCodice.Text) > 0 Then CG = True
 
         If CG = False Then
             MsgBox("Nel frontespizio non è stato indicato il codice fiscale e la partita iva, alemno uno dei due deve essere varolizzato.", MsgBoxStyle.Information, "Controllo:")

@@ -96,6 +96,14 @@ Public Class ComunicazioniTests
             Assert.Equal(2, M.rptcListaVendite.RecordCount)
             Assert.Equal(3, M.dsVC.Tables("VENDITE_CORPO").Rows.Count)
             Dim Prima As String = A.Sql("SELECT IDTESTATA, CF_Denominazione, Data, Numero FROM VENDITE_TESTATA ORDER BY IDTESTATA; SELECT IDTESTATA, IDCORPO, ImponibileImporto, Natura FROM VENDITE_CORPO ORDER BY IDTESTATA, IDCORPO")
+            ' A cover with neither tax code nor VAT number, only the country, is not saved.
+            M.txtCodiceFiscale.Text = ""
+            M.txtIdFiscaleIVA_IdCodice.Text = ""
+            Comando(M, "cmdSalva")
+            Assert.StartsWith("Controllo:: Nel frontespizio non è stato indicato il codice fiscale e la partita iva", Assert.Single(A.Messaggi))
+            A.Messaggi.Clear()
+            M.txtCodiceFiscale.Text = "00743110157"
+            M.txtIdFiscaleIVA_IdCodice.Text = "00743110157"
             M.txtINTERMEDIARIO_CF.Text = "RSSMRA80A01H501U"
             Comando(M, "cmdSalva")
             Assert.Equal(Prima, A.Sql("SELECT IDTESTATA, CF_Denominazione, Data, Numero FROM VENDITE_TESTATA ORDER BY IDTESTATA; SELECT IDTESTATA, IDCORPO, ImponibileImporto, Natura FROM VENDITE_CORPO ORDER BY IDTESTATA, IDCORPO"))
