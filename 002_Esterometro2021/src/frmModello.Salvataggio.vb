@@ -24,6 +24,7 @@ Partial Public Class frmModello
         Dim rsVC As Recordset
         Dim rsAT As Recordset
         Dim rsAC As Recordset
+        Dim TransazioneAperta As Boolean = False
 
         ' The form stays disabled for the whole save so the grids cannot be edited while their
         ' rows are being read. It is re-enabled at the end and in the error handler.
@@ -34,6 +35,14 @@ Partial Public Class frmModello
         ' errors.
         stbModello.Panels("lblPresenzaDiErrori").Visible = False
 
+
+        Base.Close()
+        Base.Open()
+
+        ' Deletes and rewrites run in one transaction, so stopping on an error leaves the stored
+        ' data as it was.
+        Base.BeginTrans()
+        TransazioneAperta = True
 
         'cancello le righe sui rispettivi proseguimenti
         If IDCOMUNICAZIONE <> 0 Then
@@ -55,9 +64,6 @@ Partial Public Class frmModello
         If IDCOMUNICAZIONE <> 0 Then
             Base.Execute("DELETE * FROM ACQUISTI_CORPO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE)
         End If
-
-        Base.Close()
-        Base.Open()
 
 
         'verifico se c'è almeno 1 elemento diverso da cancella su vendite e acquisti testata
@@ -505,6 +511,10 @@ Partial Public Class frmModello
             stbModello.Panels("lblPresenzaDiErrori").Visible = True
 
         End If
+        If TransazioneAperta Then
+            Base.CommitTrans()
+            TransazioneAperta = False
+        End If
         Exit Sub
 
 errHandler:
@@ -514,6 +524,7 @@ errHandler:
         ' result resumes at the statement after the one that failed, so the save carries on with
         ' the default cursor and the form already enabled again.
         If Not GestioneERRORE(Err.Number, Err.Description, Me.Text & " Salva", False) = "N" Then Resume Next
+        If TransazioneAperta Then Base.RollbackTrans()
         End
     End Sub
 
