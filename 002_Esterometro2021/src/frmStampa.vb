@@ -142,7 +142,7 @@ ErroreFiltro:
 
                 ' The type is compared as a loosely typed Object, so any other value, including an
                 ' empty one, leaves the row unchanged.
-                If _TipoDoc = "TD04" OrElse _TipoDoc = "TD08" Then
+                If Not IsDBNull(_TipoDoc) AndAlso (_TipoDoc = "TD04" OrElse _TipoDoc = "TD08") Then
                     Dim _Imponibile As Double = r.Cells("ImponibileImporto").Value
                     Dim _Imposta As Double = r.Cells("Imposta").Value
                     r.BeginEdit()
@@ -171,15 +171,18 @@ ErroreFiltro:
 
                 ' FileMode.Create overwrites an existing file with the same name.
                 Dim FileStr As New FileStream(FileEsporta.FileName, FileMode.Create)
-                GridEXExporterLista.Export(FileStr)
-                FileStr.Close()
-                FileStr.Dispose()
+                Try
+                    GridEXExporterLista.Export(FileStr)
+                Finally
+                    FileStr.Close()
+                    FileStr.Dispose()
+                End Try
 
                 MsgBox("Esportazione terminata", MsgBoxStyle.Information, "Controllo:")
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Controllo:")
         End Try
     End Sub
 
