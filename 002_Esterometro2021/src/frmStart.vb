@@ -65,6 +65,7 @@ Public NotInheritable Class frmStart
             Enabled = True
             openfiledialogDatabase.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
             openfiledialogDatabase.ShowDialog()
+            Enabled = False
             ' The dialog starts preset to "Dati2021.mdb", and a chosen file comes back as a full
             ' path. An unchanged name therefore means nothing was picked, and the program ends.
             If Not openfiledialogDatabase.FileName = "Dati2021.mdb" Then
@@ -76,9 +77,9 @@ Public NotInheritable Class frmStart
                 End
             End If
         End If
-        ' This strips the file name only when it is "Dati2021.mdb". The saved CartellaLocale uses
-        ' GetDirectoryName instead.
-        CartellaLocale = Replace(CartellaDtb, "\Dati2021.mdb", "")
+        ' This strips the file name whatever it is, in the same way as the saved CartellaLocale,
+        ' which also uses GetDirectoryName.
+        CartellaLocale = Path.GetDirectoryName(CartellaDtb)
         SaveSetting("Esterometro2021", "Costanti", "CartellaLocale", Path.GetDirectoryName(CartellaDtb))
         PathAllegati = Path.GetDirectoryName(CartellaDtb) + "\Allegati"
         If Not Directory.Exists(PathAllegati) Then
