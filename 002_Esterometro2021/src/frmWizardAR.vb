@@ -13,10 +13,10 @@ Public Class frmWizardAR
             ' to it. When Owner is Nothing it opens with no owner.
             frm.Show(frmPrinc)
             Try
-
-            Catch ex As Exception
                 Me.Close()
                 Me.Dispose()
+            Catch ex As Exception
+
             End Try
         Catch ex As Exception
             GestioneERRORE(0, ex.Message, "cmdAnnulla_Click", False)
