@@ -38,6 +38,8 @@ Module basCostanti
             NuovoP.StartInfo.FileName = "rundll32.exe"
             NuovoP.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
             NuovoP.Start()
+        Finally
+            NuovoP.Dispose()
         End Try
     End Sub
 
