@@ -96,7 +96,7 @@ Public Class frmStartClient
                 If CreaAggiornamento = True Then
 
                     Me.NotifyIcon.BalloonTipTitle = NomeProgrammaSM
-                    Me.NotifyIcon.Text = "Aggiornamento " & NomeProgrammaSM & " disponibile"
+                    Me.NotifyIcon.Text = Strings.Left("Aggiornamento " & NomeProgrammaSM & " disponibile", 63)
                     Me.NotifyIcon.Visible = True
                     Me.NotifyIcon.ShowBalloonTip(1)
                     Exit Sub
@@ -104,7 +104,7 @@ Public Class frmStartClient
 
                     If AutoVerAggiornamento = "No" Then
                         Me.NotifyIcon.BalloonTipTitle = NomeProgrammaSM
-                        Me.NotifyIcon.Text = "Nessun aggiornamento " & NomeProgrammaSM & " disponibile"
+                        Me.NotifyIcon.Text = Strings.Left("Nessun aggiornamento " & NomeProgrammaSM & " disponibile", 63)
                         Me.NotifyIcon.Visible = True
                         Me.NotifyIcon.BalloonTipText = "Nessun aggiornamento " & NomeProgrammaSM & " disponibile"
                         Me.NotifyIcon.ShowBalloonTip(1)

@@ -22,7 +22,7 @@ Public Class AggiornamentoTests
         l.Start()
         _porta = CType(l.LocalEndpoint, IPEndPoint).Port
         l.Stop()
-        For Each k As String In {"InfoProgramma|NomeProgramma", "InfoProgramma|RelProgramma", "Esterometro2021|Priorità"}
+        For Each k As String In {"InfoProgramma|NomeProgramma", "InfoProgramma|RelProgramma", "Esterometro2021|Priorità", "ImportBilanci|Priorità"}
             _vecchi(k) = GetSetting("ElvaRo", k.Split("|"c)(0), k.Split("|"c)(1), vbNullChar)
         Next
         ' As 002 basModulo writes them for version 1.0.0 (Major & Format(Minor,"000") & Format(Revision,"000")).
@@ -67,7 +67,8 @@ Public Class AggiornamentoTests
 
     <Fact>
     Public Sub NuovaRelease_MostraVersioneEScaricaApreIlLink()
-        AvviaServizio("Esterometro2021" & vbTab & "1002003" & vbTab & "http://127.0.0.1:9/Esterometro2021/setup.exe" & vbTab & "2021-01-01" & vbTab & "10")
+        AvviaServizio("Esterometro2021" & vbTab & "1002003" & vbTab & "http://127.0.0.1:9/Esterometro2021/setup.exe" & vbTab & "2021-01-01" & vbTab & "10" & vbLf &
+                      "ImportBilanci" & vbTab & "1002003" & vbTab & "http://127.0.0.1:9/ImportBilanci/setup.exe" & vbTab & "2021-01-01" & vbTab & "10")
 
         ' Scarica opens the release's URL and ends the program.
         Dim p As Process = AvviaElvaRo()
@@ -92,6 +93,16 @@ Public Class AggiornamentoTests
             Assert.True(f.Visible)
             Assert.Equal("Esterometro2021 Versione 1.2.3", f.Controls.Find("lblMessaggio", True)(0).Text)
         End Using
+
+        ' A program whose tray text would pass 63 characters is offered its update too.
+        SaveSetting("ElvaRo", "InfoProgramma", "NomeProgramma", "ImportBilanci")
+        p = AvviaElvaRo()
+        Try
+            XDoTool("search --sync --onlyvisible --name ""^ZallaFen LiveUpdate$""")
+            Assert.False(p.WaitForExit(3000))
+        Finally
+            If Not p.HasExited Then p.Kill()
+        End Try
     End Sub
 
     <Fact>
