@@ -4,14 +4,15 @@ Module basGestioneErrore
 
     Public Function GestioneERRORE(ByVal Numero As Integer, ByVal Descrizione As String, ByVal Dadove As String, Optional ByVal SenzaMessaggio As Boolean = False) As String
         Dim bGestire As String = "N"
-        Dim bStampaRiga As StreamWriter
-        ' Logging runs before the Try, so a file error reaches the caller, not the Catch.
-        bStampaRiga = File.AppendText(PathAllegati & "\Esterometro2021.txt")
+        Dim bStampaRiga As StreamWriter = Nothing
         Try
+            bStampaRiga = File.AppendText(PathAllegati & "\Esterometro2021.txt")
             bStampaRiga.WriteLine("Errore nr." & Numero & ", " & Descrizione & " " & Dadove & "  try:" & SenzaMessaggio & " " & Today & " " & TimeOfDay)
             bStampaRiga.Flush()
+        Catch exFile As Exception
+            ' Il file di log non è scrivibile: si prosegue con la segnalazione.
         Finally
-            bStampaRiga.Close()
+            If bStampaRiga IsNot Nothing Then bStampaRiga.Close()
         End Try
         Try
             ' This number always shows the offline message and returns "N", even when
