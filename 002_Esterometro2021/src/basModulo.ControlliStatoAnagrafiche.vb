@@ -251,6 +251,7 @@ Partial Module basModulo
 
             End Try
 
+            Dim Rifiutato As Boolean = False
             For i As Integer = 0 To ListaAnagrafiche.Items.Count - 1
 
                 ItemXX = ListaAnagrafiche.Items(i)
@@ -276,7 +277,10 @@ Partial Module basModulo
                         MsgBxRisp = MsgBox("Attenzione!  Fatture emesse:  Secondo le specifiche tecniche non è possibile trasmettere più di 1000 documenti per cessionari/cedenti nello stesso file XML, verranno create più comunicazioni." & Environment.NewLine & "Confermi la creazione di più comunicazioni?", vbInformation + vbYesNo + vbDefaultButton2, "Controllo:")
                         If MsgBxRisp = MsgBoxResult.No Then
                             MessaggioSpezzamentoSINO = False
-                            ' On No, the loop stops, but Controllo7500DTE still runs below.
+                            ' On No, the loop stops and Controllo7500DTE below is skipped.
+                            Rifiutato = True
+                            rs.Close()
+                            rs = Nothing
                             Exit For
 
                         End If
@@ -376,9 +380,10 @@ LabelProssimo:
 
             End Try
 
-            ' The return value is the result of Controllo7500DTE, which replaces any False set
-            ' earlier in this function.
-            FlagOK = Controllo7500DTE(IDCOMUNICAZIONE)
+            ' The result combines the size check with the counterparty checks above.
+            If Not Rifiutato Then
+                FlagOK = Controllo7500DTE(IDCOMUNICAZIONE) And FlagOK
+            End If
 
         Catch ex As Exception
             ' On an exception, the function returns FlagOK as it stood when the exception was

@@ -176,7 +176,7 @@ Public Class InvioTests
             A.Risposte.Enqueue(DialogResult.Yes)
             Telematico("cmdCrea", "cmdCrea")
             Assert.Contains("1000 cessionari", A.Messaggi(0))
-            Assert.Equal({"Controllo:: Creazione terminata", "Controllo:: Creazione terminata"}, A.Messaggi.Skip(1))
+            Assert.Equal({"Controllo:: Le comunicazioni oltre i limiti del file non sono state create. Se sono state divise, verificare l'elenco e ripetere la creazione.", "Controllo:: Creazione terminata"}, A.Messaggi.Skip(1))
             Assert.Equal("5|1000|1000" & vbLf & "6|1|1", A.Sql("SELECT IDCOMUNICAZIONE, (SELECT COUNT(*) FROM VENDITE_TESTATA T WHERE T.IDCOMUNICAZIONE=F.IDCOMUNICAZIONE), (SELECT COUNT(*) FROM VENDITE_CORPO C JOIN VENDITE_TESTATA T ON C.IDCOMUNICAZIONE=T.IDCOMUNICAZIONE AND C.IDTESTATA=T.IDTESTATA WHERE C.IDCOMUNICAZIONE=F.IDCOMUNICAZIONE) FROM FRONTESPIZIO F ORDER BY 1"))
             Dim Controparti = A.Sql("SELECT NOMEFILEXML FROM FILECREATI ORDER BY IDMODELLO").Split(ControlChars.Lf).Select(Function(f) XDocument.Load(Path.Combine(A.Cartella, "Allegati", "Filexml", f)).Descendants().Count(Function(x) x.Name.LocalName = "CessionarioCommittenteDTE"))
             Assert.Equal({1000, 1}, Controparti)
