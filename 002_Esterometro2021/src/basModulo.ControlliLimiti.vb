@@ -116,7 +116,7 @@ Partial Module basModulo
                     End If
                 End If
 
-                SpezzaDTR(LV, IDCOMUNICAZIONE, 999, 1999, False, False, "")
+                SpezzaDTR(LV, IDCOMUNICAZIONE, 1000, 1999, False, False, "")
                 SpezzaDTR(LV, IDCOMUNICAZIONE, 2000, 2999, False, False, "")
                 SpezzaDTR(LV, IDCOMUNICAZIONE, 3000, 3999, False, False, "")
                 SpezzaDTR(LV, IDCOMUNICAZIONE, 4000, 4999, False, False, "")
