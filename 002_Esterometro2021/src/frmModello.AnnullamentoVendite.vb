@@ -22,6 +22,7 @@ Partial Public Class frmModello
         ' field and this old id is the only way to find the sending id of the file that was sent.
         Dim MyIDComunicazione As Long = Me.IDCOMUNICAZIONE
         Dim xIDInvio As String = ""
+        Dim InTransazione As Boolean = False
 
         ' From here on the field holds the new id, and the header, the invoice rows and the VAT
         ' rows below are all written under it.
@@ -40,6 +41,9 @@ Partial Public Class frmModello
         If Not RdoAnnulla.EOF Then xIDInvio = RdoAnnulla!IDInvio
         RdoAnnulla.Close()
         RdoAnnulla = Nothing
+
+        Base.BeginTrans()
+        InTransazione = True
 
         RdoAnnulla = New Recordset
         ' If a DTE header already exists for the new id, it is updated rather than duplicated.
@@ -186,6 +190,8 @@ Partial Public Class frmModello
             End With
         Next indice
         RdoCorp.Close()
+        Base.CommitTrans()
+        InTransazione = False
 
         Exit Sub
 
@@ -196,10 +202,11 @@ errorHandler:
         System.Windows.Forms.Cursor.Current = Cursors.Default
         Me.Enabled = True
 
-        ' Any answer other than "N" resumes at the statement after the failing one, so the rest of
-        ' the save still runs on partial data. "N" ends the whole application.
+        ' Everything written since the header was started is undone. Any answer other than "N"
+        ' then leaves the save with nothing stored. "N" ends the whole application.
+        If InTransazione Then Base.RollbackTrans()
         If GestioneERRORE(Err.Number, Err.Description, Me.Text & " Salva", False) <> "N" Then
-            Resume Next
+            Exit Sub
         End If
 
         End
