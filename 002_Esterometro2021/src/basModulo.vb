@@ -160,6 +160,8 @@ Partial Module basModulo
             PBrowser.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
             PBrowser.Start()
 
+        Finally
+            PBrowser.Dispose()
         End Try
 
     End Sub

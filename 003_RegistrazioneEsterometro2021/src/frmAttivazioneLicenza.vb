@@ -193,6 +193,8 @@ Public Class frmAttivazioneLicenza
             proc.StartInfo.FileName = "rundll32.exe"
             proc.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
             proc.Start()
+        Finally
+            proc.Dispose()
         End Try
     End Sub
 

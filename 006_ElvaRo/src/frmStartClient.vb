@@ -161,6 +161,8 @@ Errore:
 
             myproc.StartInfo.Arguments = "shell32.dll,OpenAs_RunDLL " & ILink
             myproc.Start()
+        Finally
+            myproc.Dispose()
         End Try
     End Sub
 
