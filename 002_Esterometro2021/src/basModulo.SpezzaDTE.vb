@@ -43,9 +43,9 @@ Partial Module basModulo
             If Not IsNothing(Lista) Then
                 If Not SpezzaTestata Then
 
-                    ' Only the per-key mode reads list items. A start index equal to Count also
-                    ' copies nothing, because of the check further down.
-                    If Partenza > Lista.Items.Count Then
+                    ' Only the per-key mode reads list items. A start index equal to Count has
+                    ' nothing to move either, so no empty copy of the cover is made.
+                    If Partenza >= Lista.Items.Count Then
                         Exit Sub
                     End If
                 End If

@@ -9,7 +9,7 @@ Partial Module basModulo
             Dim ClsProgresso As frmProgresso1000
             If Not IsNothing(Lista) Then
                 If Not SpezzaTestata Then
-                    If Partenza > Lista.Items.Count Then Exit Sub
+                    If Partenza >= Lista.Items.Count Then Exit Sub
                 End If
             End If
             ClsProgresso = New frmProgresso1000
