@@ -511,10 +511,8 @@ Partial Public Class frmModello
             stbModello.Panels("lblPresenzaDiErrori").Visible = True
 
         End If
-        If TransazioneAperta Then
-            Base.CommitTrans()
-            TransazioneAperta = False
-        End If
+        Base.CommitTrans()
+        TransazioneAperta = False
         Exit Sub
 
 errHandler:
