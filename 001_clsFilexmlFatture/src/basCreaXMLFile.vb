@@ -96,10 +96,10 @@ Module basCreaXMLFile
                             End If
                         End If
                     End If
+                End If
 
-                    ' DTE is created only when Dichiarante_CodiceFiscale is not null, even if
-                    ' it is empty. With no FRONTESPIZIO row, or with a null there, DTE keeps
-                    ' whatever module value it had, and CreaCorpo12DTE appends to that.
+                    ' DTE is created whenever the FRONTESPIZIO row exists. With no row, DTE
+                    ' keeps whatever module value it had, and CreaCorpo12DTE appends to that.
                     DTE = basCostanti.docXMLFatture.CreateNode("element", "DTE", "")
                     NodoPadre.AppendChild(DTE)
                     DTE.AppendChild(CedentePrestatore)
@@ -296,7 +296,6 @@ Module basCreaXMLFile
                     End If
                     CedentePrestatoreRappresentanteFiscale.AppendChild(Elemento1)
 
-                End If
             End If
 
             Frontespizio.Close()
@@ -383,9 +382,10 @@ Module basCreaXMLFile
                             End If
                         End If
                     End If
+                End If
 
 
-                    ' DTR is created only when Dichiarante_CodiceFiscale is not null.
+                    ' DTR is created whenever the FRONTESPIZIO row exists.
                     ' CreaCorpo12DTR appends every counterparty block to this module-level
                     ' node.
                     DTR = basCostanti.docXMLFatture.CreateNode("element", "DTR", "")
@@ -567,7 +567,6 @@ Module basCreaXMLFile
                         Elemento1.InnerText = Frontespizio.Fields("RappresentanteFiscale_Cognome").Value
                     End If
                     CessionarioCommittenteRappresentanteFiscale.AppendChild(Elemento1)
-                End If
             End If
 
             Frontespizio.Close()

@@ -75,6 +75,11 @@ Public Class FileFattureXmlTest
         Assert.Equal("220.00", Prima.SelectSingleNode("DatiRiepilogo/DatiIVA/Imposta").InnerText)
         Assert.Equal("N2.1", Prima.SelectSingleNode("DatiRiepilogo/Natura").InnerText)
         Assert.Equal("Gamma Sarl", Clienti(1).SelectSingleNode("AltriDatiIdentificativi/Denominazione").InnerText)
+        ' a cover with no declarant still gives DTE and the company
+        Cn.Execute("UPDATE FRONTESPIZIO SET Dichiarante_CodiceFiscale=NULL")
+        Doc = Crea("DTE", "IT01234567890_DF_00005.xml", False)
+        Assert.Null(Doc.SelectSingleNode("/*/DatiFatturaHeader/Dichiarante"))
+        Assert.Equal("Alfa Srl", Testo(Doc, "/*/DTE/CedentePrestatoreDTE/AltriDatiIdentificativi/Denominazione"))
     End Sub
 
     <Fact>
@@ -87,6 +92,9 @@ Public Class FileFattureXmlTest
         Assert.Equal({"A-7", "A-9"}, Fornitori(0).SelectNodes("DatiFatturaBodyDTR/DatiGenerali/Numero").Cast(Of XmlNode).Select(Function(n) n.InnerText))
         Assert.Equal("2021-01-25", Testo(Doc, "//DatiFatturaBodyDTR[DatiGenerali/Numero='A-7']/DatiGenerali/DataRegistrazione"))
         Assert.Equal("N3.2", Testo(Doc, "//DatiFatturaBodyDTR[DatiGenerali/Numero='A-9']/DatiRiepilogo/Natura"))
+        Cn.Execute("UPDATE FRONTESPIZIO SET Dichiarante_CodiceFiscale=NULL")
+        Doc = Crea("DTR", "IT01234567890_DF_00006.xml", False)
+        Assert.Equal("01234567890", Testo(Doc, "/*/DTR/CessionarioCommittenteDTR/IdentificativiFiscali/IdFiscaleIVA/IdCodice"))
     End Sub
 
     <Fact>
