@@ -339,12 +339,14 @@ Module basAvvia
             Select Case Programma
                 Case "F"
                     VersioneDB = GetSetting("Fatturazione", "Costanti", "Versione", "")
-                    ' RETE is not read here. For F and P, Connessione is used unchanged as the
-                    ' folder, unlike AvviaBKP, which may switch to RETE or to the parent folder.
+                    ' For F and P, Connessione is used unchanged as the folder, and a non-empty
+                    ' RETE replaces it, as in AvviaBKP, so the data go back where they were saved.
                     PathDataBase = GetSetting("Fatturazione", "Costanti", "Connessione", "")
+                    If Len(GetSetting("Fatturazione", "Costanti", "RETE", "")) > 0 Then PathDataBase = GetSetting("Fatturazione", "Costanti", "RETE", "")
                 Case "P"
                     VersioneDB = GetSetting("Parcellazione", "Costanti", "Versione", "")
                     PathDataBase = GetSetting("Parcellazione", "Costanti", "Connessione", "")
+                    If Len(GetSetting("Parcellazione", "Costanti", "RETE", "")) > 0 Then PathDataBase = GetSetting("Parcellazione", "Costanti", "RETE", "")
                 Case "PA"
                     VersioneDB = GetSetting("FatturaPA", "Costanti", "Versione", "")
                     PathDataBase = GetSetting("FatturaPA", "Costanti", "Connessione", "")
@@ -500,12 +502,12 @@ Module basAvvia
                 End
             End Try
 
-            ' Unzip returns the number of files extracted, or -1 on failure. On -1 only the error
-            ' text is shown. No rollback runs: the previous data stay in PathTemp, and the folder
-            ' keeps whatever was extracted.
+            ' Unzip returns the number of files extracted, or -1 on failure. On -1 the error text
+            ' is shown and RipristinaErrore puts the previous folder back.
             num = zip.Unzip(PathDataBase)
             If (num = -1) Then
                 MsgBox(zip.LastErrorText)
+                RipristinaErrore(PathDataBase, PathTemp)
             Else
                 ' Only the presence of the expected database file at the folder root is checked,
                 ' not its content. When the file is missing, RipristinaErrore puts the previous
@@ -940,6 +942,15 @@ Module basAvvia
                                 Exit Sub
                             End If
                             MsgBox("Ripristino terminato correttamente.", MsgBoxStyle.Information, "Controllo:")
+                        Else
+                            MsgBox("Ripristino terminato correttamente.", MsgBoxStyle.Information, "Controllo:")
+                        End If
+                    Case "CU2019", "CU2020", "CU2021", "IMPCORXML"
+                        ' These keep the database file's own name in Connessione.
+                        Dim FileDB As String = PathDataBase & "\" & System.IO.Path.GetFileName(GetSetting(Programma, "Costanti", "Connessione", ""))
+                        If System.IO.File.Exists(FileDB) = False Then
+                            MsgBox("Ripristino non effettuato, impossibile trovare il file " & FileDB, MsgBoxStyle.Critical, "Controllo:")
+                            RipristinaErrore(PathDataBase, PathTemp)
                         Else
                             MsgBox("Ripristino terminato correttamente.", MsgBoxStyle.Information, "Controllo:")
                         End If

@@ -29,8 +29,8 @@ Public Class GallaLorTests
         Directory.Delete(Radice, True)
     End Sub
 
-    Private Function Avvia(ByVal Lavoro As String) As Process
-        Dim Info As New ProcessStartInfo("mono", """" & New Uri(GetType(GallaLor.frmStart).Assembly.CodeBase).LocalPath & """ CDF2021 " & Lavoro) With {.UseShellExecute = False}
+    Private Function Avvia(ByVal Lavoro As String, Optional ByVal Codice As String = "CDF2021") As Process
+        Dim Info As New ProcessStartInfo("mono", """" & New Uri(GetType(GallaLor.frmStart).Assembly.CodeBase).LocalPath & """ " & Codice & " " & Lavoro) With {.UseShellExecute = False}
         Info.EnvironmentVariables("HOME") = Radice
         Info.EnvironmentVariables("XDG_DESKTOP_DIR") = Scrivania
         Info.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(Radice, ".config")
@@ -67,6 +67,12 @@ Public Class GallaLorTests
         Assert.True(p.HasExited AndAlso p.ExitCode = 0, "GallaLor did not end")
     End Sub
 
+    ' The settings of another program under the registry that GallaLor reads.
+    Private Sub Impostazioni(ByVal Chiave As String, ByVal Valori As String)
+        Directory.CreateDirectory(Path.Combine(Radice, ".mono/registry/CurrentUser/software/vb and vba program settings", Chiave, "costanti"))
+        File.WriteAllText(Path.Combine(Radice, ".mono/registry/CurrentUser/software/vb and vba program settings", Chiave, "costanti", "values.xml"), "<values>" & Valori & "</values>")
+    End Sub
+
     Private Shared Function Contenuto(ByVal Cartella As String) As String
         Return String.Join("|", Directory.GetFiles(Cartella, "*", SearchOption.AllDirectories).Select(Function(f) f.Substring(Cartella.Length) & "=" & File.ReadAllText(f)).OrderBy(Function(s) s))
     End Function
@@ -96,6 +102,21 @@ Public Class GallaLorTests
         Fine(p)
         Assert.Equal(Prima, Contenuto(Dati))
         Assert.Equal(Dopo, Contenuto(Directory.GetDirectories(Radice, "dati*").Single(Function(d) d <> Dati)))
+
+        ' F with a network folder restores there, where the backup took the data from
+        Dim Rete As String = Path.Combine(Radice, "rete")
+        Directory.CreateDirectory(Rete)
+        Directory.CreateDirectory(Path.Combine(Radice, "locale"))
+        File.WriteAllText(Path.Combine(Rete, "DatiNet.mdb"), "fatture")
+        ZipFile.CreateFromDirectory(Rete, Path.Combine(Scrivania, "fatture.zip"))
+        File.WriteAllText(Path.Combine(Rete, "DatiNet.mdb"), "cambiato")
+        Impostazioni("fatturazione", "<value name=""Connessione"" type=""string"">" & Path.Combine(Radice, "locale") & "</value><value name=""RETE"" type=""string"">" & Rete & "</value>")
+        p = Avvia("RIPRISTINO", "F")
+        Rispondi(p, "^Open$", "fatture.zip")
+        Rispondi(p, "^Controllo:$")
+        Fine(p)
+        Assert.Equal("fatture", File.ReadAllText(Path.Combine(Rete, "DatiNet.mdb")))
+        Assert.Empty(Directory.GetFileSystemEntries(Path.Combine(Radice, "locale")))
     End Sub
 
     <Fact>
@@ -109,6 +130,32 @@ Public Class GallaLorTests
         Rispondi(p, "^Controllo:$")
         Fine(p)
         Assert.Equal(Prima, Contenuto(Dati))
-        Assert.True(File.Exists(Path.Combine(Directory.GetDirectories(Radice, "dati*err").Single(), "altro.txt")))
+        Dim Errore As String = Directory.GetDirectories(Radice, "dati*err").Single()
+        Assert.True(File.Exists(Path.Combine(Errore, "altro.txt")))
+
+        ' CU2021 checks for the database file its Connessione names
+        Directory.Delete(Errore, True)
+        Impostazioni("cu2021", "<value name=""Connessione"" type=""string"">" & Dati & "\DatiCU2021.mdb</value>")
+        p = Avvia("RIPRISTINO", "CU2021")
+        Rispondi(p, "^Open$", "vuoto.zip")
+        Rispondi(p, "^Controllo:$")
+        Fine(p)
+        Assert.Equal(Prima, Contenuto(Dati))
+
+        ' an archive whose data can't be extracted
+        Directory.Delete(Directory.GetDirectories(Radice, "dati*err").Single(), True)
+        Using Archivio As ZipArchive = ZipFile.Open(Path.Combine(Scrivania, "guasto.zip"), ZipArchiveMode.Create)
+            Using Scrittura As New StreamWriter(Archivio.CreateEntry("Dati2021.mdb").Open())
+                Scrittura.Write(New String("x"c, 1000))
+            End Using
+        End Using
+        Dim Guasto As Byte() = File.ReadAllBytes(Path.Combine(Scrivania, "guasto.zip"))
+        Guasto(30 + BitConverter.ToUInt16(Guasto, 26) + BitConverter.ToUInt16(Guasto, 28)) = &HFF
+        File.WriteAllBytes(Path.Combine(Scrivania, "guasto.zip"), Guasto)
+        p = Avvia("RIPRISTINO")
+        Rispondi(p, "^Open$", "guasto.zip")
+        Rispondi(p, "^GallaLor$")
+        Fine(p)
+        Assert.Equal(Prima, Contenuto(Dati))
     End Sub
 End Class
