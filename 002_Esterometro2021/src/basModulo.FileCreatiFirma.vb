@@ -80,8 +80,8 @@ Partial Module basModulo
             Dim raccolta As Collection
             raccolta = New Collection
 
-            ' Only the first matching row supplies the zip progressive. If none matches,
-            ' NProgressivoInvioZip stays 0 and the next query looks for zip progressive 0.
+            ' Only the first matching row supplies the zip progressive. If none matches, or its
+            ' progressive is null, NProgressivoInvioZip stays 0 and only IDModello is reopened.
             rs.Open("SELECT * FROM FILECREATI WHERE  IDMODELLO=" & IDModello & swsql, Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
             If Not rs.EOF Then
                 If Not IsDBNull(rs.Fields("PRogressivoInvioZip").Value) Then
@@ -90,17 +90,21 @@ Partial Module basModulo
             End If
             rs.Close()
             rs = Nothing
-            rs = New Recordset
-            ' GROUP BY returns each model once, so each one gets one pair of updates.
-            rs.Open("SELECT idmodello FROM FILECREATI WHERE  PRogressivoInvioZip=" & NProgressivoInvioZip & swsql & " group by idmodello", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
-            While Not rs.EOF
-                If Not IsDBNull(rs.Fields("idmodello").Value) Then
-                    raccolta.Add(rs.Fields("idmodello").Value)
-                End If
-                rs.MoveNext()
-            End While
-            rs.Close()
-            rs = Nothing
+            If NProgressivoInvioZip = 0 Then
+                raccolta.Add(IDModello)
+            Else
+                rs = New Recordset
+                ' GROUP BY returns each model once, so each one gets one pair of updates.
+                rs.Open("SELECT idmodello FROM FILECREATI WHERE  PRogressivoInvioZip=" & NProgressivoInvioZip & swsql & " group by idmodello", Base, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockReadOnly)
+                While Not rs.EOF
+                    If Not IsDBNull(rs.Fields("idmodello").Value) Then
+                        raccolta.Add(rs.Fields("idmodello").Value)
+                    End If
+                    rs.MoveNext()
+                End While
+                rs.Close()
+                rs = Nothing
+            End If
             Dim i As Integer
             ' Collection is 1-based, so the loop runs from 1 to Count.
             For i = 1 To raccolta.Count
