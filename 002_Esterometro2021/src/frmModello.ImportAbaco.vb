@@ -55,7 +55,7 @@ Partial Public Class frmModello
             Dim DataInizio As String = ""
             Dim DataFine As String = ""
             ' Dates are written month/day/year. Any label other than the four quarters leaves both
-            ' dates empty, which makes the filter malformed.
+            ' dates empty, so no valid filter can be built.
             Select Case lblPeriodo.Text
                 Case "I trimestre"
                     DataInizio = "1/1/2021"
@@ -71,12 +71,12 @@ Partial Public Class frmModello
                     DataFine = "12/31/2021"
             End Select
 
-            ' Access needs date literals between # signs. Other servers get the same text as a
-            ' quoted string.
+            ' Access needs date literals between # signs. SQL Server gets them as quoted yyyyMMdd
+            ' strings, which it reads the same whatever the session's date format.
             If TipoServer = "ACCESS" Then
                 FiltroRegistriAbaco = " AND DataOperazione>=#" & DataInizio & "# AND DataOperazione<=#" & DataFine & "#"
             Else
-                FiltroRegistriAbaco = " AND DataOperazione>='" & DataInizio & "' AND DataOperazione<='" & DataFine & "'"
+                FiltroRegistriAbaco = " AND DataOperazione>='" & Date.Parse(DataInizio, Globalization.CultureInfo.InvariantCulture).ToString("yyyyMMdd") & "' AND DataOperazione<='" & Date.Parse(DataFine, Globalization.CultureInfo.InvariantCulture).ToString("yyyyMMdd") & "'"
             End If
 
             ' Defaults to sales. It switches to purchases only when Vendite is False and Acquisti
