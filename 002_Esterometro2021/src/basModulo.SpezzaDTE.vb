@@ -22,6 +22,7 @@ Partial Module basModulo
     ''' they are copied and then deleted from the original.
     ''' </summary>
     Private Sub SpezzaDTE(ByVal Lista As System.Windows.Forms.ListView, ByVal IDCOMUNICAZIONE As Long, ByVal Partenza As Integer, ByVal Fine As Integer, ByVal SpezzaTestata As Boolean, ByVal SETTEMILAC As Boolean, Optional ByVal ChiaveRag As String = "")
+        Dim InTransazione As Boolean = False
         Try
 
             'PROGRHESSBAR
@@ -69,6 +70,10 @@ Partial Module basModulo
                     Exit For
                 Next
             End If
+            ' Copies, moves and deletes run in one transaction, so an error partway leaves the
+            ' source report as it was.
+            Base.BeginTrans()
+            InTransazione = True
 
 
             RTESTATAORIGINE.Open("SELECT * FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND TIPO='DTE'", Base, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockReadOnly)
@@ -203,8 +208,7 @@ Partial Module basModulo
                                 RCORPOORIGINE = Nothing
 
                                 ' Deletion waits until phase 2. If an error occurs while copying,
-                                ' no delete runs, and the originals stay alongside any copies
-                                ' already written.
+                                ' no delete runs, and the copies already written are rolled back.
                                 IDDaCancellare.Add(RTESTATAORIGINE.Fields("IDTESTATA").Value)
                                 Try
                                     Inf.Pbar.Value = Inf.Pbar.Value + 1
@@ -327,10 +331,12 @@ Partial Module basModulo
 
                 End Try
             End If
+            Base.CommitTrans()
+            InTransazione = False
 
         Catch ex As Exception
-            ' There is no transaction. Rows already added, updated or deleted before the error
-            ' stay as they are.
+            ' Rows already added, updated or deleted before the error are rolled back.
+            If InTransazione Then Base.RollbackTrans()
             GestioneERRORE(0, ex.Message, "SpezzaDTE", False)
         End Try
     End Sub

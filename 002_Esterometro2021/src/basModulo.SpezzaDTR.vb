@@ -5,6 +5,7 @@ Imports ADODB.LockTypeEnum
 Partial Module basModulo
 
     Private Sub SpezzaDTR(Lista As ListView, IDCOMUNICAZIONE As Long, Partenza As Integer, Fine As Integer, SpezzaTestata As Boolean, SETTEMILAC As Boolean, Optional ChiaveRag As String = "")
+        Dim InTransazione As Boolean = False
         Try
             Dim ClsProgresso As frmProgresso1000
             If Not IsNothing(Lista) Then
@@ -29,6 +30,10 @@ Partial Module basModulo
             'Trova l'id contatore, ma lo memorizza nella classe !!
             RsT = New ADODB.Recordset
             IDCOMUNICAZIONEN = TrovaIDContatore()
+            ' Copies, moves and deletes run in one transaction, so an error partway leaves the
+            ' source report as it was.
+            Base.BeginTrans()
+            InTransazione = True
 
             RsT.Open("SELECT * FROM FRONTESPIZIO WHERE IDCOMUNICAZIONE=" & IDCOMUNICAZIONE & " AND TIPO='DTR'", basModulo.Base, adOpenStatic, adLockReadOnly)
 
@@ -51,8 +56,6 @@ Partial Module basModulo
             RsT = Nothing
             RsT1000.Close()
             RsT1000 = Nothing
-            ' The new report id is collected for the caller, whichever branch runs.
-            IdComunicazioneSpezzatoLista.Add(IDCOMUNICAZIONEN)
 
             ' This branch moves rows by changing IDCOMUNICAZIONE instead of copying them. With
             ' LimiteMB = 1000, up to 999 headers and their lines move.
@@ -141,9 +144,8 @@ Partial Module basModulo
                                 RsT1000.Close()
                                 RsT1000 = Nothing
                                 ' Originals are deleted only in phase 2, after every copy
-                                ' succeeded. If a copy fails, the outer Catch skips phase 2, so
-                                ' the source rows stay and the rows already copied remain under
-                                ' the new id.
+                                ' succeeded. If a copy fails, the outer Catch skips phase 2 and
+                                ' rolls back the rows already copied under the new id.
                                 CollSpeedtesta.Add(RsT.Fields("IDTESTATA").Value)
                                 ' Progress updates are wrapped in their own Try, so a failing UI
                                 ' update never interrupts the copy.
@@ -246,11 +248,16 @@ Partial Module basModulo
                 End Try
 
             End If
+            Base.CommitTrans()
+            InTransazione = False
+            ' The new report id is collected for the caller, whichever branch runs.
+            IdComunicazioneSpezzatoLista.Add(IDCOMUNICAZIONEN)
 
         Catch Ex As Exception
 
-            ' The error is reported and not rethrown, so the caller gets no sign that the split
-            ' stopped partway.
+            ' The error is reported and not rethrown. The split is undone, and its new report id
+            ' is not collected for the caller.
+            If InTransazione Then Base.RollbackTrans()
             basGestioneErrore.GestioneERRORE(0, Ex.Message, "SpezzaDTR", False)
         End Try
     End Sub
