@@ -14,12 +14,10 @@ Public Class GallaLorTests
     Private Programma As Process
 
     Public Sub New()
-        Dim Chiave As String = Path.Combine(Radice, ".mono/registry/CurrentUser/software/vb and vba program settings/esterometro2021/costanti")
-        Directory.CreateDirectory(Chiave)
         Directory.CreateDirectory(Scrivania)
         Directory.CreateDirectory(Path.Combine(Dati, "Allegati"))
         ' Connessione as 002 writes it: the folder, then "\Dati2021.mdb".
-        File.WriteAllText(Path.Combine(Chiave, "values.xml"), "<values><value name=""Connessione"" type=""string"">" & Dati & "\Dati2021.mdb</value></values>")
+        Impostazioni("esterometro2021", "<value name=""Connessione"" type=""string"">" & Dati & "\Dati2021.mdb</value>")
         File.WriteAllText(Path.Combine(Dati, "Dati2021.mdb"), "db")
         File.WriteAllText(Path.Combine(Dati, "Allegati", "a.xml"), "<a/>")
     End Sub
@@ -67,10 +65,11 @@ Public Class GallaLorTests
         Assert.True(p.HasExited AndAlso p.ExitCode = 0, "GallaLor did not end")
     End Sub
 
-    ' The settings of another program under the registry that GallaLor reads.
-    Private Sub Impostazioni(ByVal Chiave As String, ByVal Valori As String)
-        Directory.CreateDirectory(Path.Combine(Radice, ".mono/registry/CurrentUser/software/vb and vba program settings", Chiave, "costanti"))
-        File.WriteAllText(Path.Combine(Radice, ".mono/registry/CurrentUser/software/vb and vba program settings", Chiave, "costanti", "values.xml"), "<values>" & Valori & "</values>")
+    ' A program's Costanti settings, in the registry that GallaLor reads.
+    Private Sub Impostazioni(ByVal Nome As String, ByVal Valori As String)
+        Dim Chiave As String = Path.Combine(Radice, ".mono/registry/CurrentUser/software/vb and vba program settings", Nome, "costanti")
+        Directory.CreateDirectory(Chiave)
+        File.WriteAllText(Path.Combine(Chiave, "values.xml"), "<values>" & Valori & "</values>")
     End Sub
 
     Private Shared Function Contenuto(ByVal Cartella As String) As String
